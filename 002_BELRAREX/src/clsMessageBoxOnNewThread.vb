@@ -1,0 +1,48 @@
+''' <summary>
+''' Shows a message box without blocking the calling thread.
+''' </summary>
+Public Class clsMessageBoxOnNewThread
+
+    Private textToBeDisplayedInMessageBox As String
+
+    Public Sub show(ByVal TextToDisp As String, Optional ByVal MessageBoxIcon As MessageBoxIcon = MessageBoxIcon.Exclamation)
+        ' Each started thread reads this field when it runs, so a second show call made before
+        ' then changes the text of the first box.
+        textToBeDisplayedInMessageBox = TextToDisp
+
+        ' A new Thread is foreground by default, so the process stays up until the box is closed.
+        Dim newThread As Threading.Thread
+
+        Select Case MessageBoxIcon
+            Case MessageBoxIcon.Information
+                newThread = New Threading.Thread(AddressOf subLowLevelShowMessageBoxInformation)
+            Case MessageBoxIcon.Warning
+                ' Warning and Exclamation share one enum value, so the default Exclamation also
+                ' takes this branch. Only other icons such as Error reach Else.
+                newThread = New Threading.Thread(AddressOf subLowLevelShowMessageBoxWarning)
+            Case Else
+                newThread = New Threading.Thread(AddressOf subLowLevelShowMessageBoxExclamation)
+        End Select
+
+        ' Start the new thread
+        newThread.Start()
+    End Sub
+
+    Public Sub subLowLevelShowMessageBoxExclamation()
+        MessageBox.Show(textToBeDisplayedInMessageBox, "BELRAREX", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+
+
+    End Sub
+
+    Public Sub subLowLevelShowMessageBoxInformation()
+        MessageBox.Show(textToBeDisplayedInMessageBox, "BELRAREX", MessageBoxButtons.OK, MessageBoxIcon.Information)
+
+
+    End Sub
+
+    Public Sub subLowLevelShowMessageBoxWarning()
+        MessageBox.Show(textToBeDisplayedInMessageBox, "BELRAREX", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+
+
+    End Sub
+End Class
