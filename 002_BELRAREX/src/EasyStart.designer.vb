@@ -87,7 +87,6 @@ Partial Class EasyStart
     Private ExternalContactorIsRequired As Boolean = False
 
 
-    Private Const BatteryCRatingLead As Single = 10
     Private BatteryCRatingLGChem As Single = 1.5
     Private BatteryCRating As Single = BatteryCRatingLead
 

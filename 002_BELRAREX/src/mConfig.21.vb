@@ -19,13 +19,6 @@ Partial Module mConfig
         FirmwareTemp = 3
     End Enum
 
-    'Enumeration to store the three Views on the Configuration Tab
-    Friend Enum enConfigTabViewMode As Byte
-        QuickStart
-        Settings
-        AdvancedSettings
-    End Enum
-
     Public Enum enDisplayConfigErrors As Byte
         Singles
         Collected

@@ -22,6 +22,10 @@ Partial Module mConfig
         ConfigControlsAllAvailable      ' The Tabs are currently being used to configure the unit, currently no Application or Battery Type defined
         ConfigControlsRestricted        ' The Tabs are currently being used to configure the unit, currently Application Nad or Battery Type defined but sub menus are not locked
         ConfigControlsLockedForUser     ' The Tabs are currently being used to configure the unit, currently Application and Battery Type defined and sub menus are     locked
+        'Enumeration to store the three Views on the Configuration Tab
+        QuickStart
+        Settings
+        AdvancedSettings
     End Enum
 #End Region
 
