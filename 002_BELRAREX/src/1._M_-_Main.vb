@@ -101,14 +101,14 @@ Partial Module mDataDisplay
                         ' map of 20 or above always reads words 34-35 whatever the configuration
                         ' version. Only when both are older is the filtered path taken.
                         If InverterMemoryMapVersionNumber >= 20 Then 'New 32 bit value of LoadAcPower present
-                            .Text = fnConvert32bitSignedACPowerValueToString(ValueArray(34), ValueArray(35), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2)
+                            .Text = fnConvert32bitSignedACPowerValueToString(ValueArray(34), ValueArray(35), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2)
                         ElseIf InverterConfigurationSettingsVersionNumber >= 25 Then
-                            .Text = fnConvert32bitSignedACPowerValueToString(ValueArray(59), ValueArray(60), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2)
+                            .Text = fnConvert32bitSignedACPowerValueToString(ValueArray(59), ValueArray(60), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2)
                         Else 'Old non tracking value
                             ' The current .Text is handed to the filter as its previous value, so
                             ' this control's text carries the filter state from one call to the
                             ' next. TimeConstInSeconds only matters on this path.
-                            .Text = fnConvert32bitSignedACPowerValueToStringWithOptionalTimeConstant(ValueArray(59), ValueArray(60), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2, TimeConstInSeconds, .Text)
+                            .Text = fnConvert32bitSignedACPowerValueToStringWithOptionalTimeConstant(ValueArray(59), ValueArray(60), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2, TimeConstInSeconds, .Text)
                         End If
                     End If
                 End If
@@ -124,7 +124,7 @@ Partial Module mDataDisplay
                     Else
                         ' Relies on InverterIsInSync, set from word 37 at the top of this method
                         ' in the same call.
-                        .Text = fnConvertUnSignedACLoadVoltageValueClampedToSourceVoltageInSyncToString(ValueArray(56), ValueArray(61), fclsMain.InverterIsInSync, DispDataCommonScaleForAcVolts, , 0)
+                        .Text = fnConvertUnSignedACLoadVoltageValueClampedToSourceVoltageInSyncToString(ValueArray(56), ValueArray(61), fclsMain.InverterIsInSync, DispDataCommonScaleForAcVolts, True, 0)
                     End If
                 End If
             End With 'Name = "tbACInverterRmsVolts"
@@ -137,7 +137,7 @@ Partial Module mDataDisplay
                     If HideReadingForSlaves Then
                         .Text = "-"
                     Else
-                        .Text = fnConvertSignedACFrequencyValueInCentiHzToString(ValueArray(58), , 2)
+                        .Text = fnConvertSignedACFrequencyValueInCentiHzToString(ValueArray(58), True, 2)
                     End If
                 End If
             End With 'Name = "tbInvFreq"
@@ -164,7 +164,7 @@ Partial Module mDataDisplay
                     If HideReadingForNonL1 Then
                         .Text = "-"
                     Else
-                        .Text = fnConvertUnSignedSOCPercentageValueToString(ValueArray(41), , 1)
+                        .Text = fnConvertUnSignedSOCPercentageValueToString(ValueArray(41), True, 1)
                     End If
                 End If
             End With 'Name = "tbBattSocPercent"
@@ -177,7 +177,7 @@ Partial Module mDataDisplay
                     If HideReadingForNonL1 Then
                         .Text = "-"
                     Else
-                        .Text = fnConvertSignedDCVoltageValueToString(ValueArray(4), DispDataCommonScaleForDcVolts, , 1)
+                        .Text = fnConvertSignedDCVoltageValueToString(ValueArray(4), DispDataCommonScaleForDcVolts, True, 1)
                     End If
                 End If
             End With 'Name = "tbBatteryVolts"
@@ -190,7 +190,7 @@ Partial Module mDataDisplay
                     If HideReadingForNonL1 Then
                         .Text = "-"
                     Else
-                        .Text = fnConvert32bitSignedDCBatteryCurrentValueToString(ValueArray(44), ValueArray(45), DispDataCommonScaleForDcCurrent, , 1)
+                        .Text = fnConvert32bitSignedDCBatteryCurrentValueToString(ValueArray(44), ValueArray(45), DispDataCommonScaleForDcCurrent, True, 1)
 
                         ' The time estimate only runs when DavesGui is set and the battery reading
                         ' is not hidden, and it only updates the tooltip, never the displayed
@@ -271,7 +271,7 @@ Partial Module mDataDisplay
                 If DisplayControlNameForDebug Then
                     .Text = .Name
                 Else
-                    .Text = fnConvertSignedDCCurrentValueToString(ValueArray(43), DispDataCommonScaleForDcCurrent, , 1)
+                    .Text = fnConvertSignedDCCurrentValueToString(ValueArray(43), DispDataCommonScaleForDcCurrent, True, 1)
                 End If
             End With 'Name = "tbDCCurrent"
 
@@ -283,7 +283,7 @@ Partial Module mDataDisplay
                     If HideReadingForNonL1 Then
                         .Text = "-"
                     Else
-                        .Text = fnConvertSignedDCShuntCurrentValueToString(ValueArray(46), Shunt1Name, ExpansionCardEnabled, DispDataCommonScaleForDcCurrent, , 1)
+                        .Text = fnConvertSignedDCShuntCurrentValueToString(ValueArray(46), Shunt1Name, ExpansionCardEnabled, DispDataCommonScaleForDcCurrent, True, 1)
                     End If
                 End If
             End With 'Name = "tbShunt1Amps"
@@ -296,7 +296,7 @@ Partial Module mDataDisplay
                     If HideReadingForNonL1 Then
                         .Text = "-"
                     Else
-                        .Text = fnConvertSignedDCShuntPowerValueToString(ValueArray(48), Shunt1Name, ExpansionCardEnabled, DispDataCommonScaleForDcVolts, DispDataCommonScaleForDcCurrent, , 2)
+                        .Text = fnConvertSignedDCShuntPowerValueToString(ValueArray(48), Shunt1Name, ExpansionCardEnabled, DispDataCommonScaleForDcVolts, DispDataCommonScaleForDcCurrent, True, 2)
                     End If
                 End If
             End With 'Name = "tbShunt1Power"
@@ -309,7 +309,7 @@ Partial Module mDataDisplay
                     If HideReadingForNonL1 Then
                         .Text = "-"
                     Else
-                        .Text = fnConvertSignedDCShuntCurrentValueToString(ValueArray(47), Shunt2Name, ExpansionCardEnabled, DispDataCommonScaleForDcCurrent, , 1)
+                        .Text = fnConvertSignedDCShuntCurrentValueToString(ValueArray(47), Shunt2Name, ExpansionCardEnabled, DispDataCommonScaleForDcCurrent, True, 1)
                     End If
                 End If
             End With 'Name = "tbShunt2Amps"
@@ -322,7 +322,7 @@ Partial Module mDataDisplay
                     If HideReadingForNonL1 Then
                         .Text = "-"
                     Else
-                        .Text = fnConvertSignedDCShuntPowerValueToString(ValueArray(49), Shunt2Name, ExpansionCardEnabled, DispDataCommonScaleForDcVolts, DispDataCommonScaleForDcCurrent, , 2)
+                        .Text = fnConvertSignedDCShuntPowerValueToString(ValueArray(49), Shunt2Name, ExpansionCardEnabled, DispDataCommonScaleForDcVolts, DispDataCommonScaleForDcCurrent, True, 2)
                     End If
                 End If
             End With 'Name = "tbShunt2Power"
@@ -336,7 +336,7 @@ Partial Module mDataDisplay
                     If HideReadingForNonL1 Then
                         .Text = "-"
                     Else
-                        .Text = fnConvert32bitSignedDCBatteryPowerValueToStringSupressingNegValues(ValueArray(63), ValueArray(64), DispDataCommonScaleForDcVolts, DispDataCommonScaleForDcCurrent, , 2)
+                        .Text = fnConvert32bitSignedDCBatteryPowerValueToStringSupressingNegValues(ValueArray(63), ValueArray(64), DispDataCommonScaleForDcVolts, DispDataCommonScaleForDcCurrent, True, 2)
                     End If
                 End If
             End With 'Name = " tb5MinBattLoad"
@@ -350,7 +350,7 @@ Partial Module mDataDisplay
                     If HideReadingForNonL1 Then
                         .Text = "-"
                     Else
-                        .Text = fnConvert32bitSignedDCBatteryPowerValueToStringSupressingNegValues(ValueArray(65), ValueArray(66), DispDataCommonScaleForDcVolts, DispDataCommonScaleForDcCurrent, , 2)
+                        .Text = fnConvert32bitSignedDCBatteryPowerValueToStringSupressingNegValues(ValueArray(65), ValueArray(66), DispDataCommonScaleForDcVolts, DispDataCommonScaleForDcCurrent, True, 2)
                     End If
                 End If
             End With 'Name = "tb15MinBattLoad"
@@ -378,9 +378,9 @@ Partial Module mDataDisplay
                     Else
                         ' Map version 20 and above reads word 83; older maps read word 50.
                         If InverterMemoryMapVersionNumber >= 20 Then 'New AC Power value
-                            .Text = fnConvertSignedACPowerValueToString(ValueArray(83), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2, False)
+                            .Text = fnConvertSignedACPowerValueToString(ValueArray(83), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2, False)
                         Else 'Old non tracking value
-                            .Text = fnConvertSignedACPowerValueToString(ValueArray(50), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2, False)
+                            .Text = fnConvertSignedACPowerValueToString(ValueArray(50), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2, False)
                         End If
                     End If
                 End If
@@ -394,7 +394,7 @@ Partial Module mDataDisplay
                     If HideReadingForSlaves Then
                         .Text = "-"
                     Else
-                        .Text = fnConvertSignedACPowerValueToString(ValueArray(51), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2, False)
+                        .Text = fnConvertSignedACPowerValueToString(ValueArray(51), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2, False)
                     End If
                 End If
             End With 'Name = "tbACGeneratorPower5minAvg"
@@ -407,7 +407,7 @@ Partial Module mDataDisplay
                     If HideReadingForSlaves Then
                         .Text = "-"
                     Else
-                        .Text = fnConvertUnSignedACVoltageValueToString(ValueArray(61), DispDataCommonScaleForAcVolts, , 0)
+                        .Text = fnConvertUnSignedACVoltageValueToString(ValueArray(61), DispDataCommonScaleForAcVolts, True, 0)
                     End If
                 End If
             End With 'Name = "tbACGeneratorRmsVolts"
@@ -420,7 +420,7 @@ Partial Module mDataDisplay
                     If HideReadingForSlaves Then
                         .Text = "-"
                     Else
-                        .Text = fnConvertSignedACCurrentValueToString(ValueArray(52), DispDataCommonScaleForAcCurrent, , 1)
+                        .Text = fnConvertSignedACCurrentValueToString(ValueArray(52), DispDataCommonScaleForAcCurrent, True, 1)
                     End If
                 End If
             End With 'Name = "tbACGeneratorRmsAmps"
@@ -433,7 +433,7 @@ Partial Module mDataDisplay
                     If HideReadingForSlaves Then
                         .Text = "-"
                     Else
-                        .Text = fnConvertSignedACFrequencyValueInCentiHzToString(ValueArray(53), , 2)
+                        .Text = fnConvertSignedACFrequencyValueInCentiHzToString(ValueArray(53), True, 2)
                     End If
                 End If
             End With 'Name = "tbInputACHz"
@@ -446,7 +446,7 @@ Partial Module mDataDisplay
                     If HideReadingForSlaves Then
                         .Text = "-"
                     Else
-                        .Text = fnConvert32bitSignedACPowerValueToString(ValueArray(54), ValueArray(55), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2)
+                        .Text = fnConvert32bitSignedACPowerValueToString(ValueArray(54), ValueArray(55), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2)
                     End If
                 End If
             End With 'Name = "tbMaxAvailableInputkW"
@@ -458,7 +458,7 @@ Partial Module mDataDisplay
                     .Text = .Name
                 Else
                     ' Uses the R&D sign convention conversion, unlike the other AC power fields.
-                    .Text = fnConvert32bitSignedACPowerValueToStringUsingRnDSignConv(ValueArray(0), ValueArray(1), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2)
+                    .Text = fnConvert32bitSignedACPowerValueToStringUsingRnDSignConv(ValueArray(0), ValueArray(1), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2)
                 End If
             End With 'Name = "tbACInverterPower"
 
@@ -467,7 +467,7 @@ Partial Module mDataDisplay
                 If DisplayControlNameForDebug Then
                     .Text = .Name
                 Else
-                    .Text = fnConvertSignedACCurrentValueToStringUsingRnDSignConvention(ValueArray(57), DispDataCommonScaleForAcCurrent, , 1)
+                    .Text = fnConvertSignedACCurrentValueToStringUsingRnDSignConvention(ValueArray(57), DispDataCommonScaleForAcCurrent, True, 1)
                 End If
             End With 'Name = "tbACInverterRmsAmps"
 
@@ -488,13 +488,13 @@ Partial Module mDataDisplay
                         ' configuration version is below 26. Only a newer configuration with no
                         ' model configured shows "Inverter Offline".
                         If ActualMultipleKacoModels And InverterMemoryMapVersionNumber >= 20 Then
-                            .Text = fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(84), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2)
+                            .Text = fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(84), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2)
                             ' The same conversion is called again with False as the fourth
                             ' argument, and its result is parsed by CDec. That form must return
                             ' plain numeric text or this line throws.
                             TotalAcPowerKaco = CDec((fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(84), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, False, 2)))
                         ElseIf ActualMultipleKacoModels Or InverterConfigurationSettingsVersionNumber < 26 Then
-                            .Text = fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(67), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2)
+                            .Text = fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(67), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2)
                             TotalAcPowerKaco = CDec((fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(67), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, False, 2)))
                         Else
                             .Text = "Inverter Offline"
@@ -518,7 +518,7 @@ Partial Module mDataDisplay
                             ' Configuration versions below 26 show the reading regardless of the
                             ' model setting. From 26 on, an unset model shows "Inverter Offline".
                             If ActualKacoModel1 > 0 Or InverterConfigurationSettingsVersionNumber < 26 Then
-                                .Text = fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(68), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2)
+                                .Text = fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(68), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2)
                             Else
                                 .Text = "Inverter Offline"
                             End If
@@ -536,7 +536,7 @@ Partial Module mDataDisplay
                         .Text = "-"
                     Else
                         If ActualKacoModel2 > 0 Or InverterConfigurationSettingsVersionNumber < 26 Then
-                            .Text = fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(69), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2)
+                            .Text = fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(69), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2)
                         Else
                             .Text = "Inverter Offline"
                         End If
@@ -553,7 +553,7 @@ Partial Module mDataDisplay
                         .Text = "-"
                     Else
                         If ActualKacoModel3 > 0 Or InverterConfigurationSettingsVersionNumber < 26 Then
-                            .Text = fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(70), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2)
+                            .Text = fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(70), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2)
                         Else
                             .Text = "Inverter Offline"
                         End If
@@ -570,7 +570,7 @@ Partial Module mDataDisplay
                         .Text = "-"
                     Else
                         If ActualKacoModel4 > 0 Or InverterConfigurationSettingsVersionNumber < 26 Then
-                            .Text = fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(71), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2)
+                            .Text = fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(71), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2)
                         Else
                             .Text = "Inverter Offline"
                         End If
@@ -586,7 +586,7 @@ Partial Module mDataDisplay
                         .Text = "-"
                     Else
                         If ActualKacoModel5 > 0 Or InverterConfigurationSettingsVersionNumber < 26 Then
-                            .Text = fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(72), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2)
+                            .Text = fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(72), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2)
                         Else
                             .Text = "Inverter Offline"
                         End If
@@ -636,7 +636,7 @@ Partial Module mDataDisplay
                             ' 75.5 % of an ActualKacoTotalCapacity of 10000 gives 7550, in the
                             ' units of that capacity.
                             ActualKacoTargetPower = CDec(TargetPowerValueForPercentage * ActualKacoTotalCapacity / 100.0F)
-                            .Text = fnConvertDecimalACPowerValueToStringAndRemoveSign(ActualKacoTargetPower, , 2, False)
+                            .Text = fnConvertDecimalACPowerValueToStringAndRemoveSign(ActualKacoTargetPower, True, 2, False)
                         End If
                     End If
                 End If
@@ -680,10 +680,10 @@ Partial Module mDataDisplay
                         ' BackColor, so the warning colour clears once recovery ends; the "-" and
                         ' debug branches leave the colour as it was.
                         If ValueArray(33) > 0 Then
-                            .Text = fnConvertSignedACPowerValueToString(ValueArray(25), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2, False) & " Recovering"
+                            .Text = fnConvertSignedACPowerValueToString(ValueArray(25), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2, False) & " Recovering"
                             .BackColor = Colour_DisplayTextBackWarning
                         Else
-                            .Text = fnConvertSignedACPowerValueToString(ValueArray(25), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2, False)
+                            .Text = fnConvertSignedACPowerValueToString(ValueArray(25), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2, False)
                             .BackColor = Colour_DisplayTextBackNormal
                         End If
                     End If
@@ -698,7 +698,7 @@ Partial Module mDataDisplay
                     If HideReadingForSlaves Then
                         .Text = "-"
                     Else
-                        .Text = fnConvertSignedACPowerValueToString(ValueArray(26), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2, False)
+                        .Text = fnConvertSignedACPowerValueToString(ValueArray(26), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2, False)
                     End If
                 End If
             End With 'Name = "tbSysRegExportPowerLimit"
@@ -711,7 +711,7 @@ Partial Module mDataDisplay
                     If HideReadingForSlaves Then
                         .Text = "-"
                     Else
-                        .Text = fnConvertSignedACPowerValueToString(ValueArray(27), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2, False)
+                        .Text = fnConvertSignedACPowerValueToString(ValueArray(27), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2, False)
                     End If
                 End If
             End With 'Name = "tbSysRegChargePowerLimit"
@@ -726,10 +726,10 @@ Partial Module mDataDisplay
                     Else
                         ' Same recovery flag in word 33 as the input power limit.
                         If ValueArray(33) > 0 Then
-                            .Text = fnConvertSignedACPowerValueToString(ValueArray(28), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2, False) & " Recovering"
+                            .Text = fnConvertSignedACPowerValueToString(ValueArray(28), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2, False) & " Recovering"
                             .BackColor = Colour_DisplayTextBackWarning
                         Else
-                            .Text = fnConvertSignedACPowerValueToString(ValueArray(28), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2, False)
+                            .Text = fnConvertSignedACPowerValueToString(ValueArray(28), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2, False)
                             .BackColor = Colour_DisplayTextBackNormal
                         End If
                     End If
@@ -748,17 +748,17 @@ Partial Module mDataDisplay
                         ' decawatts, takes precedence. Zero falls back to the local target and its
                         ' recovery flag.
                         If InverterMemoryMapVersionNumber >= 19 And ValueArray(80) > 0 Then
-                            .Text = fnConvertSignedACPowerValueInDecaWattsToString(ValueArray(80), , 2, True) & " External"
+                            .Text = fnConvertSignedACPowerValueInDecaWattsToString(ValueArray(80), True, 2, True) & " External"
                             .BackColor = Colour_DisplayTextBackNormal
                         Else
                             If ValueArray(33) > 0 Then
                                 ' BmsModuleAddressesToReadOriginal is 32, so this reads word 32 of
                                 ' ValueArray as the local export-on-demand target. Changing that
                                 ' constant for any other use moves this reading too.
-                                .Text = fnConvertSignedACPowerValueToString(ValueArray(BmsModuleAddressesToReadOriginal), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2, True) & " Recovering"
+                                .Text = fnConvertSignedACPowerValueToString(ValueArray(BmsModuleAddressesToReadOriginal), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2, True) & " Recovering"
                                 .BackColor = Colour_DisplayTextBackWarning
                             Else
-                                .Text = fnConvertSignedACPowerValueToString(ValueArray(BmsModuleAddressesToReadOriginal), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, , 2, True)
+                                .Text = fnConvertSignedACPowerValueToString(ValueArray(BmsModuleAddressesToReadOriginal), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2, True)
                                 .BackColor = Colour_DisplayTextBackNormal
                             End If
                         End If

@@ -26,6 +26,15 @@ Partial Public Class EasyStart
         Zyc
         Dyness
         Discover
+        PylonCan48v
+        PylonCan50ahFreedomwon
+        TeslaPowerPackV2
+        Catl372ahEu
+        Catl372ahAu
+        PylonCan362
+        CustomCan
+        CustomCan1kwh
+        CustomCan2kwh
     End Enum
 
 

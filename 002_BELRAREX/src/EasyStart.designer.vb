@@ -102,10 +102,10 @@ Partial Class EasyStart
 
     Private UserHasChangedMaxSupport As Boolean = False
     Private COLOUR_CLICK_HIGHLIGHT As System.Drawing.Color = System.Drawing.Color.Red
-    Private COLOUR_BAD As System.Drawing.Color = System.Drawing.Color.Red
+    Private Shared ReadOnly COLOUR_BAD As System.Drawing.Color = System.Drawing.Color.Red
     Private COLOUR_WARN As System.Drawing.Color = System.Drawing.Color.DarkOrange
-    Private COLOUR_BLUE As System.Drawing.Color = System.Drawing.Color.Blue
-    Private COLOUR_NORMAL As System.Drawing.Color = System.Drawing.SystemColors.ControlText
+    Private Shared ReadOnly COLOUR_BLUE As System.Drawing.Color = System.Drawing.Color.Blue
+    Private Shared ReadOnly COLOUR_NORMAL As System.Drawing.Color = System.Drawing.SystemColors.ControlText
 
     Private ConfigVersionMinimumRequired As UInt16 = 0
 

@@ -55,6 +55,11 @@ Class clsSendBuffer
                                      SectionOfBELRAREXMakingTheRequest)
         AddRequestToEnd(a)
     End Sub
+    Public Sub AddWriteRequestToEnd(ByVal StartAddress As UInt32, _
+                                 ByVal DataToWrite As UInt16, _
+                                 ByVal SectionOfBELRAREXMakingTheRequest As mGLOBALS.enFrom)
+        AddWriteRequestToEnd(StartAddress, New UInt16() {DataToWrite}, SectionOfBELRAREXMakingTheRequest)
+    End Sub
     Public Sub AddRequestToFront(ByVal NewReq As clsMessage)
 
         ' An identical request already queued is not moved to the front; it stays where it is.

@@ -54,34 +54,34 @@ Partial Module mDataDisplay
   Friend Sub subMakeDataDispTextBoxesDisplayTheirName() 'on initialisation fill those displayed only with the textbox name
 
     ' All covers every phase, so no phase display is left unfilled at startup.
-    subDisplayData_NowSubTab(vbNullString, True, enPhaseDisplayTarget.All)
+    subDisplayData_NowSubTab(Nothing, True, enPhaseDisplayTarget.All)
 
-    subDisplayData_NowNetworkPowerSubTab(vbNullString, True)
+    subDisplayData_NowNetworkPowerSubTab(Nothing, True)
 
-    subDisplayData_Now_Today_Tech_KacoModelsCapacityAndOEM(vbNullString, True)
+    subDisplayData_Now_Today_Tech_KacoModelsCapacityAndOEM(Nothing, True)
     'tried this as it worked fine for filing the capacity and OEM but it obviously goes and grabs data from the translated variables so only works when language has been changed
     ResetKacoModelsToBlank(True)
 
-    subDisplayData_TodaySubTab(vbNullString, True)
-    subDisplayData_DCHistorySubTab(vbNullString, True)
-    subDisplayData_ACHistorySubTab(vbNullString, True)
-    subDisplayData_ACHistorySubTab2(vbNullString, True)
-    subDisplayData_TechnicalDataSubTab(vbNullString, True)
-    subDisplayData_TechnicalDataSubTab2_Kaco(vbNullString, True)
-    subDisplayData_TechnicalDataSubTab3_Charger(vbNullString, True)
-    subDisplayData_TechnicalDataSubTab4_DRM(vbNullString, True)
-    subDisplayData_Now_Tech_MPPT(vbNullString, True)
+    subDisplayData_TodaySubTab(Nothing, True)
+    subDisplayData_DCHistorySubTab(Nothing, True)
+    subDisplayData_ACHistorySubTab(Nothing, True)
+    subDisplayData_ACHistorySubTab2(Nothing, True)
+    subDisplayData_TechnicalDataSubTab(Nothing, True)
+    subDisplayData_TechnicalDataSubTab2_Kaco(Nothing, True)
+    subDisplayData_TechnicalDataSubTab3_Charger(Nothing, True)
+    subDisplayData_TechnicalDataSubTab4_DRM(Nothing, True)
+    subDisplayData_Now_Tech_MPPT(Nothing, True)
 
-    subDisplayData_Bms(vbNullString, True)
-    subDisplayData_BmsModules(vbNullString, True)
+    subDisplayData_Bms(Nothing, True)
+    subDisplayData_BmsModules(Nothing, True)
 
-    subDisplayServiceSettings(vbNullString, True)
-    subDisplayServiceReadings1(vbNullString, True)
+    subDisplayServiceSettings(Nothing, True)
+    subDisplayServiceReadings1(Nothing, True)
 
-    subDisplayData_RAndDOnlyDataSubTab(vbNullString, True)
+    subDisplayData_RAndDOnlyDataSubTab(Nothing, True)
 
-    subDisplayDataMultiPhase1(vbNullString, True)
-    subDisplayDataMultiPhase2(vbNullString, True)
+    subDisplayDataMultiPhase1(Nothing, True)
+    subDisplayDataMultiPhase2(Nothing, True)
 
   End Sub
 
