@@ -397,6 +397,7 @@ Friend Module FirmwareGlobals
     Public Enum FirmwareDestination As UShort
         SPPRO = 0
         ACC = 1
+        CommsCard = 1
     End Enum
 
     Friend CurrentVersionNumber As UShort
