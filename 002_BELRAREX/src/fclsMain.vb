@@ -41,8 +41,32 @@ Partial Public Class fclsMain
     Friend Sub subReleaseSerialComms()
     End Sub
 
+    ''' <summary>
+    ''' Records the link state, shows it in the status bar and hands it to every tab's SetState.
+    ''' </summary>
     Friend Sub ChangeConnectionStatus(ByVal NewStatus As enConnectionStatus)
         ConnectionStatus = NewStatus
+        Select Case NewStatus
+            Case enConnectionStatus.Connecting_InitialisingConnection
+                tsslConnectionStatus.Text = statusConnecting
+            Case enConnectionStatus.Connecting_ObtainingLinkDelays, enConnectionStatus.Connecting_TestingConnection
+                tsslConnectionStatus.Text = statusNegotiating
+            Case enConnectionStatus.Connected
+                tsslConnectionStatus.Text = statusConnected
+            Case enConnectionStatus.Connected_BusyDownloading
+                tsslConnectionStatus.Text = statusConnectedBusy
+            Case enConnectionStatus.Disconnecting
+                tsslConnectionStatus.Text = statusDisconnecting
+            Case enConnectionStatus.Disconnected
+                tsslConnectionStatus.Text = statusDisconnected
+        End Select
+        mnuConnect.Text = If(NewStatus = enConnectionStatus.Disconnected, "&Connect", "&Disconnect")
+        mSite.SetState(NewStatus)
+        mConfig.SetState(NewStatus)
+        mDataDisplay.subSetState(NewStatus)
+        mMultiPhase.SetState(NewStatus)
+        mQuickView.subSetState(NewStatus)
+        mServiceTab.SetState(NewStatus)
     End Sub
 
     Friend Sub UpdateConnectionSettings()
