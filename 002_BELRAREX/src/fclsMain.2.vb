@@ -16,7 +16,9 @@ Partial Public Class fclsMain
     ''' </summary>
     Friend Sub subInitialiseProgram(ByVal CommandLine() As String)
         SoftwareMode = enSoftwareMode.Splash
-        StartupPath = Application.StartupPath
+        ' The program's folder (Application.StartupPath is the host's when another program
+        ' loads this one).
+        StartupPath = Path.GetDirectoryName(GetType(fclsMain).Assembly.Location)
         ResourceFolderPath = StartupPath & "\Resources\"
         HelpFile_NameAndPath = ResourceFolderPath & BELRAREXManual_DocID & ".pdf"
         RegistryPathUser = "Software\" & RegistryTitle
@@ -33,7 +35,6 @@ Partial Public Class fclsMain
         subReadCommandLine(CommandLine)
         LoadLastSiteOnStartup = (GetRegistryValueDWord(RegLoadLastSiteOnStartup, 1, "") = 1)
 
-        SplashScreen_BelraRex.UpdateLoadingLabel("Loading")
         MyWelrivikEntry = New mMyWelrivik.MyWelrivik(Me)
         mruManager = New MRUManager(mnuSite, RegistryPathUser, AddressOf mnuRecentSite_Click)
 
@@ -128,8 +129,7 @@ Partial Public Class fclsMain
         For Row As Integer = 0 To SP_PRO_ExpansionCardTypes.GetLength(0) - 1
             cbExpansionCardType.Items.Add(SP_PRO_ExpansionCardTypes(Row, 0))
         Next
-        cbInverterModel.Items.Clear()
-        cbInverterModel.Items.AddRange(SP_PRO_ModelNumbers)
+        LoadInverterModelsToInverterModelCombobox(False)
     End Sub
 
     Private Sub subLoadColours()

@@ -2235,38 +2235,38 @@ Partial Class fclsMain
         Me.gbTimedAssertOutput = New System.Windows.Forms.GroupBox()
         Me.gbShunt1 = New System.Windows.Forms.GroupBox()
         Me.gbShunt2 = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_tabIoSchedule = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn2_tabSystem = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_tabIoBattery = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn2_tabAC_Source = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_TabShunts = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_tabInverter = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_tabIoControl = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_tabSystem = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn2_TabShunts = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn2_tabIoControl = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn1_tabInverter = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_tabIoBattery = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn3_tabAC_Source = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_tabIoControl = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_tabIoSchedule = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_tabSystem = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_tabAC_Source = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_tabAC_Source = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn2_tabIoBattery = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_tabInverter = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_tabIoControl = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn2_TabShunts = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_tabSystem = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn2_tabInverter = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_TabShunts = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_tabIoBattery = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_tabIoSchedule = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_tabSystem = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn2_tabSystem = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn3_tabIoBattery = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_tabSystem = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_tabIoBattery = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_tabInverter = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_tabIoSchedule = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_tabIoSchedule = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_tabIoControl = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_tabIoControl = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_tabAC_Source = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn2_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn1_TabShunts = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_tabIoControl = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_tabAC_Source = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_TabShunts = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_TabShunts = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn2_tabIoSchedule = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_tabIoSchedule = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_tabSystem = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_tabInverter = New System.Windows.Forms.GroupBox()
         Me.mnuFile = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuView = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuDownload = New System.Windows.Forms.ToolStripMenuItem()
@@ -3726,38 +3726,38 @@ Partial Class fclsMain
         Me.gbTimedAssertOutput.SuspendLayout()
         Me.gbShunt1.SuspendLayout()
         Me.gbShunt2.SuspendLayout()
-        Me.gbPhaseColumn4_tabIoSchedule.SuspendLayout()
-        Me.gbPhaseColumn2_tabSystem.SuspendLayout()
+        Me.gbPhaseColumn1_tabIoBattery.SuspendLayout()
         Me.gbPhaseColumn2_tabAC_Source.SuspendLayout()
-        Me.gbPhaseColumn3_TabShunts.SuspendLayout()
-        Me.gbPhaseColumn3_tabInverter.SuspendLayout()
-        Me.gbPhaseColumn4_tabIoControl.SuspendLayout()
-        Me.gbPhaseColumn3_tabSystem.SuspendLayout()
-        Me.gbPhaseColumn3_tabMultiPhaseData.SuspendLayout()
-        Me.gbPhaseColumn2_TabShunts.SuspendLayout()
         Me.gbPhaseColumn2_tabIoControl.SuspendLayout()
         Me.gbPhaseColumn1_tabInverter.SuspendLayout()
-        Me.gbPhaseColumn4_tabMultiPhaseData.SuspendLayout()
-        Me.gbPhaseColumn1_tabIoBattery.SuspendLayout()
         Me.gbPhaseColumn3_tabAC_Source.SuspendLayout()
-        Me.gbPhaseColumn3_tabIoControl.SuspendLayout()
-        Me.gbPhaseColumn1_tabIoSchedule.SuspendLayout()
-        Me.gbPhaseColumn4_tabSystem.SuspendLayout()
-        Me.gbPhaseColumn4_tabAC_Source.SuspendLayout()
-        Me.gbPhaseColumn1_tabAC_Source.SuspendLayout()
         Me.gbPhaseColumn2_tabIoBattery.SuspendLayout()
+        Me.gbPhaseColumn4_tabInverter.SuspendLayout()
+        Me.gbPhaseColumn1_tabIoControl.SuspendLayout()
+        Me.gbPhaseColumn2_TabShunts.SuspendLayout()
+        Me.gbPhaseColumn4_tabSystem.SuspendLayout()
         Me.gbPhaseColumn2_tabInverter.SuspendLayout()
-        Me.gbPhaseColumn4_TabShunts.SuspendLayout()
-        Me.gbPhaseColumn4_tabIoBattery.SuspendLayout()
-        Me.gbPhaseColumn1_tabMultiPhaseData.SuspendLayout()
+        Me.gbPhaseColumn3_tabIoSchedule.SuspendLayout()
+        Me.gbPhaseColumn3_tabMultiPhaseData.SuspendLayout()
+        Me.gbPhaseColumn1_tabSystem.SuspendLayout()
+        Me.gbPhaseColumn2_tabSystem.SuspendLayout()
         Me.gbPhaseColumn3_tabIoBattery.SuspendLayout()
+        Me.gbPhaseColumn3_tabSystem.SuspendLayout()
+        Me.gbPhaseColumn4_tabIoBattery.SuspendLayout()
+        Me.gbPhaseColumn3_tabInverter.SuspendLayout()
+        Me.gbPhaseColumn1_tabMultiPhaseData.SuspendLayout()
+        Me.gbPhaseColumn1_tabIoSchedule.SuspendLayout()
+        Me.gbPhaseColumn4_tabIoSchedule.SuspendLayout()
+        Me.gbPhaseColumn4_tabIoControl.SuspendLayout()
+        Me.gbPhaseColumn3_tabIoControl.SuspendLayout()
+        Me.gbPhaseColumn4_tabAC_Source.SuspendLayout()
         Me.gbPhaseColumn2_tabMultiPhaseData.SuspendLayout()
         Me.gbPhaseColumn1_TabShunts.SuspendLayout()
-        Me.gbPhaseColumn1_tabIoControl.SuspendLayout()
+        Me.gbPhaseColumn1_tabAC_Source.SuspendLayout()
+        Me.gbPhaseColumn4_tabMultiPhaseData.SuspendLayout()
+        Me.gbPhaseColumn4_TabShunts.SuspendLayout()
+        Me.gbPhaseColumn3_TabShunts.SuspendLayout()
         Me.gbPhaseColumn2_tabIoSchedule.SuspendLayout()
-        Me.gbPhaseColumn3_tabIoSchedule.SuspendLayout()
-        Me.gbPhaseColumn1_tabSystem.SuspendLayout()
-        Me.gbPhaseColumn4_tabInverter.SuspendLayout()
         Me.pnlFrontPanelEmulator.SuspendLayout()
         Me.pnlDisplayDataInQuickViewTab.SuspendLayout()
         CType(Me.picbACInputPreview, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -4699,10 +4699,10 @@ Partial Class fclsMain
         Me.tabInverter.Controls.Add(Me.lblEnableIOCS_PrimarySource)
         Me.tabInverter.Controls.Add(Me.lblMultiplePhase)
         Me.tabInverter.Controls.Add(Me.tbConfigFilePathInConfig)
-        Me.tabInverter.Controls.Add(Me.gbPhaseColumn1_tabInverter)
         Me.tabInverter.Controls.Add(Me.gbPhaseColumn3_tabInverter)
-        Me.tabInverter.Controls.Add(Me.gbPhaseColumn4_tabInverter)
+        Me.tabInverter.Controls.Add(Me.gbPhaseColumn1_tabInverter)
         Me.tabInverter.Controls.Add(Me.gbPhaseColumn2_tabInverter)
+        Me.tabInverter.Controls.Add(Me.gbPhaseColumn4_tabInverter)
         Me.tabInverter.Controls.Add(Me.Label163)
         Me.tabInverter.Controls.Add(Me.Label164)
         Me.tabInverter.Controls.Add(Me.Label165)
@@ -5005,10 +5005,10 @@ Partial Class fclsMain
         Me.tabAC_Source.Controls.Add(Me.tbACFreqMaxConnect)
         Me.tabAC_Source.Controls.Add(Me.lblAcCoupledPowerReductionFromAcSource)
         Me.tabAC_Source.Controls.Add(Me.lblAcCoupledPowerReductionFromAcSourceRange)
-        Me.tabAC_Source.Controls.Add(Me.gbPhaseColumn3_tabAC_Source)
-        Me.tabAC_Source.Controls.Add(Me.gbPhaseColumn1_tabAC_Source)
-        Me.tabAC_Source.Controls.Add(Me.gbPhaseColumn4_tabAC_Source)
         Me.tabAC_Source.Controls.Add(Me.gbPhaseColumn2_tabAC_Source)
+        Me.tabAC_Source.Controls.Add(Me.gbPhaseColumn3_tabAC_Source)
+        Me.tabAC_Source.Controls.Add(Me.gbPhaseColumn4_tabAC_Source)
+        Me.tabAC_Source.Controls.Add(Me.gbPhaseColumn1_tabAC_Source)
         Me.tabAC_Source.Controls.Add(Me.Label263)
         Me.tabAC_Source.Controls.Add(Me.Label264)
         Me.tabAC_Source.Controls.Add(Me.Label265)
@@ -5326,10 +5326,10 @@ Partial Class fclsMain
         Me.tabSystem.Controls.Add(Me.lblAcCoupledFrequencyRampLimit)
         Me.tabSystem.Controls.Add(Me.lblAcCoupledFrequencyRampLimitRange)
         Me.tabSystem.Controls.Add(Me.lblEnableIOCS_VoltVar)
-        Me.tabSystem.Controls.Add(Me.gbPhaseColumn3_tabSystem)
         Me.tabSystem.Controls.Add(Me.gbPhaseColumn2_tabSystem)
-        Me.tabSystem.Controls.Add(Me.gbPhaseColumn1_tabSystem)
+        Me.tabSystem.Controls.Add(Me.gbPhaseColumn3_tabSystem)
         Me.tabSystem.Controls.Add(Me.gbPhaseColumn4_tabSystem)
+        Me.tabSystem.Controls.Add(Me.gbPhaseColumn1_tabSystem)
         Me.tabSystem.Controls.Add(Me.Label385)
         Me.tabSystem.Controls.Add(Me.Label386)
         Me.tabSystem.Controls.Add(Me.Label387)
@@ -5380,10 +5380,10 @@ Partial Class fclsMain
         '
         'TabShunts
         '
-        Me.TabShunts.Controls.Add(Me.gbPhaseColumn2_TabShunts)
-        Me.TabShunts.Controls.Add(Me.gbPhaseColumn1_TabShunts)
-        Me.TabShunts.Controls.Add(Me.gbPhaseColumn4_TabShunts)
         Me.TabShunts.Controls.Add(Me.gbPhaseColumn3_TabShunts)
+        Me.TabShunts.Controls.Add(Me.gbPhaseColumn2_TabShunts)
+        Me.TabShunts.Controls.Add(Me.gbPhaseColumn4_TabShunts)
+        Me.TabShunts.Controls.Add(Me.gbPhaseColumn1_TabShunts)
         Me.TabShunts.AutoScroll = True
         Me.TabShunts.Location = New System.Drawing.Point(4, 22)
         Me.TabShunts.Name = "TabShunts"
@@ -5465,10 +5465,10 @@ Partial Class fclsMain
         Me.tabIoControl.Controls.Add(Me.lblInverterLockoutInput)
         Me.tabIoControl.Controls.Add(Me.lblInverterLockoutInputEdge)
         Me.tabIoControl.Controls.Add(Me.pnlWiringDiagramPictureConfig)
-        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn1_tabIoControl)
-        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn3_tabIoControl)
-        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn2_tabIoControl)
         Me.tabIoControl.Controls.Add(Me.gbPhaseColumn4_tabIoControl)
+        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn2_tabIoControl)
+        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn3_tabIoControl)
+        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn1_tabIoControl)
         Me.tabIoControl.Controls.Add(Me.Label481)
         Me.tabIoControl.Controls.Add(Me.Label482)
         Me.tabIoControl.Controls.Add(Me.Label483)
@@ -5524,9 +5524,9 @@ Partial Class fclsMain
         Me.tabIoBattery.Controls.Add(Me.lblBulkInputEdge)
         Me.tabIoBattery.Controls.Add(Me.lblAbsorbInputEdge)
         Me.tabIoBattery.Controls.Add(Me.lblEqualiseInputEdge)
+        Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn1_tabIoBattery)
         Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn2_tabIoBattery)
         Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn4_tabIoBattery)
-        Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn1_tabIoBattery)
         Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn3_tabIoBattery)
         Me.tabIoBattery.Controls.Add(Me.Label548)
         Me.tabIoBattery.Controls.Add(Me.Label549)
@@ -5561,10 +5561,10 @@ Partial Class fclsMain
         Me.tabIoSchedule.Controls.Add(Me.cbShutdownTimeSchedule4Day)
         Me.tabIoSchedule.Controls.Add(Me.dtpShutdownTimeSchedule4StartTime)
         Me.tabIoSchedule.Controls.Add(Me.dtpShutdownTimeSchedule4StopTime)
-        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn3_tabIoSchedule)
-        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn1_tabIoSchedule)
         Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn4_tabIoSchedule)
+        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn1_tabIoSchedule)
         Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn2_tabIoSchedule)
+        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn3_tabIoSchedule)
         Me.tabIoSchedule.Controls.Add(Me.Label622)
         Me.tabIoSchedule.Controls.Add(Me.Label623)
         Me.tabIoSchedule.Controls.Add(Me.Label624)
@@ -6506,9 +6506,9 @@ Partial Class fclsMain
         Me.tabMultiPhaseData.Controls.Add(Me.tbMultiAcOutStatus)
         Me.tabMultiPhaseData.Controls.Add(Me.tbMultiInputAcHz)
         Me.tabMultiPhaseData.Controls.Add(Me.tbMultiInvFreq)
+        Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn3_tabMultiPhaseData)
         Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn4_tabMultiPhaseData)
         Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn1_tabMultiPhaseData)
-        Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn3_tabMultiPhaseData)
         Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn2_tabMultiPhaseData)
         Me.tabMultiPhaseData.Controls.Add(Me.Label1178)
         Me.tabMultiPhaseData.Controls.Add(Me.Label1179)
@@ -26137,144 +26137,44 @@ Partial Class fclsMain
         Me.gbShunt2.Size = New System.Drawing.Size(442, 100)
         Me.gbShunt2.TabIndex = 1
         '
-        'gbPhaseColumn1_tabIoControl
+        'gbPhaseColumn4_tabIoSchedule
         '
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbBackupSelectOutput)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.lblAcCoupledAlarmOutput)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.gbAnalogControl)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.gbACLoadOutputs)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.Label443)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.Label444)
-        Me.gbPhaseColumn1_tabIoControl.Text = "L1"
-        Me.gbPhaseColumn1_tabIoControl.Location = New System.Drawing.Point(6, 250)
-        Me.gbPhaseColumn1_tabIoControl.Name = "gbPhaseColumn1_tabIoControl"
-        Me.gbPhaseColumn1_tabIoControl.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn1_tabIoControl.TabIndex = 37
+        Me.gbPhaseColumn4_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L4)
+        Me.gbPhaseColumn4_tabIoSchedule.Text = "L4"
+        Me.gbPhaseColumn4_tabIoSchedule.Location = New System.Drawing.Point(1164, 154)
+        Me.gbPhaseColumn4_tabIoSchedule.Name = "gbPhaseColumn4_tabIoSchedule"
+        Me.gbPhaseColumn4_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
+        Me.gbPhaseColumn4_tabIoSchedule.TabIndex = 16
         '
-        'gbPhaseColumn3_tabIoSchedule
+        'gbPhaseColumn2_tabSystem
         '
-        Me.gbPhaseColumn3_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L3)
-        Me.gbPhaseColumn3_tabIoSchedule.Text = "L3"
-        Me.gbPhaseColumn3_tabIoSchedule.Location = New System.Drawing.Point(778, 154)
-        Me.gbPhaseColumn3_tabIoSchedule.Name = "gbPhaseColumn3_tabIoSchedule"
-        Me.gbPhaseColumn3_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
-        Me.gbPhaseColumn3_tabIoSchedule.TabIndex = 16
+        Me.gbPhaseColumn2_tabSystem.Controls.Add(Me.gbStringInverter_L2)
+        Me.gbPhaseColumn2_tabSystem.Text = "L2"
+        Me.gbPhaseColumn2_tabSystem.Location = New System.Drawing.Point(392, 1091)
+        Me.gbPhaseColumn2_tabSystem.Name = "gbPhaseColumn2_tabSystem"
+        Me.gbPhaseColumn2_tabSystem.Size = New System.Drawing.Size(378, 132)
+        Me.gbPhaseColumn2_tabSystem.TabIndex = 83
         '
-        'gbPhaseColumn3_tabAC_Source
+        'gbPhaseColumn2_tabAC_Source
         '
-        Me.gbPhaseColumn3_tabAC_Source.Controls.Add(Me.cbRemoteAcInputContactor_L3)
-        Me.gbPhaseColumn3_tabAC_Source.Controls.Add(Me.lblRemoteAcInputContactor_L3)
-        Me.gbPhaseColumn3_tabAC_Source.Controls.Add(Me.Label261)
-        Me.gbPhaseColumn3_tabAC_Source.Text = "L3"
-        Me.gbPhaseColumn3_tabAC_Source.Location = New System.Drawing.Point(746, 394)
-        Me.gbPhaseColumn3_tabAC_Source.Name = "gbPhaseColumn3_tabAC_Source"
-        Me.gbPhaseColumn3_tabAC_Source.Size = New System.Drawing.Size(362, 52)
-        Me.gbPhaseColumn3_tabAC_Source.TabIndex = 59
+        Me.gbPhaseColumn2_tabAC_Source.Controls.Add(Me.cbRemoteAcInputContactor_L2)
+        Me.gbPhaseColumn2_tabAC_Source.Controls.Add(Me.lblRemoteAcInputContactor_L2)
+        Me.gbPhaseColumn2_tabAC_Source.Controls.Add(Me.Label260)
+        Me.gbPhaseColumn2_tabAC_Source.Text = "L2"
+        Me.gbPhaseColumn2_tabAC_Source.Location = New System.Drawing.Point(376, 394)
+        Me.gbPhaseColumn2_tabAC_Source.Name = "gbPhaseColumn2_tabAC_Source"
+        Me.gbPhaseColumn2_tabAC_Source.Size = New System.Drawing.Size(362, 52)
+        Me.gbPhaseColumn2_tabAC_Source.TabIndex = 59
         '
-        'gbPhaseColumn2_TabShunts
+        'gbPhaseColumn3_TabShunts
         '
-        Me.gbPhaseColumn2_TabShunts.Controls.Add(Me.gbShunt1_L2)
-        Me.gbPhaseColumn2_TabShunts.Controls.Add(Me.gbShunt2_L2)
-        Me.gbPhaseColumn2_TabShunts.Text = "L2"
-        Me.gbPhaseColumn2_TabShunts.Location = New System.Drawing.Point(472, 6)
-        Me.gbPhaseColumn2_TabShunts.Name = "gbPhaseColumn2_TabShunts"
-        Me.gbPhaseColumn2_TabShunts.Size = New System.Drawing.Size(378, 236)
-        Me.gbPhaseColumn2_TabShunts.TabIndex = 0
-        '
-        'gbPhaseColumn2_tabIoBattery
-        '
-        Me.gbPhaseColumn2_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L2)
-        Me.gbPhaseColumn2_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L2)
-        Me.gbPhaseColumn2_tabIoBattery.Text = "L2"
-        Me.gbPhaseColumn2_tabIoBattery.Location = New System.Drawing.Point(392, 130)
-        Me.gbPhaseColumn2_tabIoBattery.Name = "gbPhaseColumn2_tabIoBattery"
-        Me.gbPhaseColumn2_tabIoBattery.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn2_tabIoBattery.TabIndex = 22
-        '
-        'gbPhaseColumn3_tabIoControl
-        '
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbBackupSelectOutput_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.gbAnalogControl_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.gbACLoadOutputs_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.lblAcSourceInToleranceOutput_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.lblBackupSelectOutput_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label466)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label467)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label468)
-        Me.gbPhaseColumn3_tabIoControl.Text = "L3"
-        Me.gbPhaseColumn3_tabIoControl.Location = New System.Drawing.Point(778, 250)
-        Me.gbPhaseColumn3_tabIoControl.Name = "gbPhaseColumn3_tabIoControl"
-        Me.gbPhaseColumn3_tabIoControl.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn3_tabIoControl.TabIndex = 38
-        '
-        'gbPhaseColumn1_TabShunts
-        '
-        Me.gbPhaseColumn1_TabShunts.Controls.Add(Me.gbShunt1)
-        Me.gbPhaseColumn1_TabShunts.Controls.Add(Me.gbShunt2)
-        Me.gbPhaseColumn1_TabShunts.Text = "L1"
-        Me.gbPhaseColumn1_TabShunts.Location = New System.Drawing.Point(6, 6)
-        Me.gbPhaseColumn1_TabShunts.Name = "gbPhaseColumn1_TabShunts"
-        Me.gbPhaseColumn1_TabShunts.Size = New System.Drawing.Size(458, 236)
-        Me.gbPhaseColumn1_TabShunts.TabIndex = 1
-        '
-        'gbPhaseColumn1_tabInverter
-        '
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbPort2DTRDCD)
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbPort2Baudrate)
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L1)
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label151)
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label152)
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label153)
-        Me.gbPhaseColumn1_tabInverter.Text = "L1"
-        Me.gbPhaseColumn1_tabInverter.Location = New System.Drawing.Point(6, 610)
-        Me.gbPhaseColumn1_tabInverter.Name = "gbPhaseColumn1_tabInverter"
-        Me.gbPhaseColumn1_tabInverter.Size = New System.Drawing.Size(362, 100)
-        Me.gbPhaseColumn1_tabInverter.TabIndex = 43
-        '
-        'gbPhaseColumn3_tabSystem
-        '
-        Me.gbPhaseColumn3_tabSystem.Controls.Add(Me.gbStringInverter_L3)
-        Me.gbPhaseColumn3_tabSystem.Text = "L3"
-        Me.gbPhaseColumn3_tabSystem.Location = New System.Drawing.Point(778, 1091)
-        Me.gbPhaseColumn3_tabSystem.Name = "gbPhaseColumn3_tabSystem"
-        Me.gbPhaseColumn3_tabSystem.Size = New System.Drawing.Size(378, 132)
-        Me.gbPhaseColumn3_tabSystem.TabIndex = 83
-        '
-        'gbPhaseColumn4_tabIoBattery
-        '
-        Me.gbPhaseColumn4_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L4)
-        Me.gbPhaseColumn4_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L4)
-        Me.gbPhaseColumn4_tabIoBattery.Text = "L4"
-        Me.gbPhaseColumn4_tabIoBattery.Location = New System.Drawing.Point(1164, 130)
-        Me.gbPhaseColumn4_tabIoBattery.Name = "gbPhaseColumn4_tabIoBattery"
-        Me.gbPhaseColumn4_tabIoBattery.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn4_tabIoBattery.TabIndex = 23
-        '
-        'gbPhaseColumn4_tabMultiPhaseData
-        '
-        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L4)
-        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L4)
-        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.Label1176)
-        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.Label1177)
-        Me.gbPhaseColumn4_tabMultiPhaseData.Text = "L4"
-        Me.gbPhaseColumn4_tabMultiPhaseData.Location = New System.Drawing.Point(996, 463)
-        Me.gbPhaseColumn4_tabMultiPhaseData.Name = "gbPhaseColumn4_tabMultiPhaseData"
-        Me.gbPhaseColumn4_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
-        Me.gbPhaseColumn4_tabMultiPhaseData.TabIndex = 56
-        '
-        'gbPhaseColumn4_TabShunts
-        '
-        Me.gbPhaseColumn4_TabShunts.Controls.Add(Me.gbShunt1_L4)
-        Me.gbPhaseColumn4_TabShunts.Controls.Add(Me.gbShunt2_L4)
-        Me.gbPhaseColumn4_TabShunts.Text = "L4"
-        Me.gbPhaseColumn4_TabShunts.Location = New System.Drawing.Point(1244, 6)
-        Me.gbPhaseColumn4_TabShunts.Name = "gbPhaseColumn4_TabShunts"
-        Me.gbPhaseColumn4_TabShunts.Size = New System.Drawing.Size(378, 236)
-        Me.gbPhaseColumn4_TabShunts.TabIndex = 2
+        Me.gbPhaseColumn3_TabShunts.Controls.Add(Me.gbShunt1_L3)
+        Me.gbPhaseColumn3_TabShunts.Controls.Add(Me.gbShunt2_L3)
+        Me.gbPhaseColumn3_TabShunts.Text = "L3"
+        Me.gbPhaseColumn3_TabShunts.Location = New System.Drawing.Point(858, 6)
+        Me.gbPhaseColumn3_TabShunts.Name = "gbPhaseColumn3_TabShunts"
+        Me.gbPhaseColumn3_TabShunts.Size = New System.Drawing.Size(378, 236)
+        Me.gbPhaseColumn3_TabShunts.TabIndex = 0
         '
         'gbPhaseColumn3_tabInverter
         '
@@ -26288,194 +26188,7 @@ Partial Class fclsMain
         Me.gbPhaseColumn3_tabInverter.Location = New System.Drawing.Point(746, 610)
         Me.gbPhaseColumn3_tabInverter.Name = "gbPhaseColumn3_tabInverter"
         Me.gbPhaseColumn3_tabInverter.Size = New System.Drawing.Size(362, 100)
-        Me.gbPhaseColumn3_tabInverter.TabIndex = 44
-        '
-        'gbPhaseColumn1_tabIoBattery
-        '
-        Me.gbPhaseColumn1_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs)
-        Me.gbPhaseColumn1_tabIoBattery.Controls.Add(Me.gbBatteryOutput)
-        Me.gbPhaseColumn1_tabIoBattery.Text = "L1"
-        Me.gbPhaseColumn1_tabIoBattery.Location = New System.Drawing.Point(6, 130)
-        Me.gbPhaseColumn1_tabIoBattery.Name = "gbPhaseColumn1_tabIoBattery"
-        Me.gbPhaseColumn1_tabIoBattery.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn1_tabIoBattery.TabIndex = 24
-        '
-        'gbPhaseColumn3_TabShunts
-        '
-        Me.gbPhaseColumn3_TabShunts.Controls.Add(Me.gbShunt1_L3)
-        Me.gbPhaseColumn3_TabShunts.Controls.Add(Me.gbShunt2_L3)
-        Me.gbPhaseColumn3_TabShunts.Text = "L3"
-        Me.gbPhaseColumn3_TabShunts.Location = New System.Drawing.Point(858, 6)
-        Me.gbPhaseColumn3_TabShunts.Name = "gbPhaseColumn3_TabShunts"
-        Me.gbPhaseColumn3_TabShunts.Size = New System.Drawing.Size(378, 236)
-        Me.gbPhaseColumn3_TabShunts.TabIndex = 3
-        '
-        'gbPhaseColumn2_tabSystem
-        '
-        Me.gbPhaseColumn2_tabSystem.Controls.Add(Me.gbStringInverter_L2)
-        Me.gbPhaseColumn2_tabSystem.Text = "L2"
-        Me.gbPhaseColumn2_tabSystem.Location = New System.Drawing.Point(392, 1091)
-        Me.gbPhaseColumn2_tabSystem.Name = "gbPhaseColumn2_tabSystem"
-        Me.gbPhaseColumn2_tabSystem.Size = New System.Drawing.Size(378, 132)
-        Me.gbPhaseColumn2_tabSystem.TabIndex = 84
-        '
-        'gbPhaseColumn1_tabMultiPhaseData
-        '
-        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L1)
-        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L1)
-        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.Label1170)
-        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.Label1171)
-        Me.gbPhaseColumn1_tabMultiPhaseData.Text = "L1"
-        Me.gbPhaseColumn1_tabMultiPhaseData.Location = New System.Drawing.Point(6, 463)
-        Me.gbPhaseColumn1_tabMultiPhaseData.Name = "gbPhaseColumn1_tabMultiPhaseData"
-        Me.gbPhaseColumn1_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
-        Me.gbPhaseColumn1_tabMultiPhaseData.TabIndex = 57
-        '
-        'gbPhaseColumn1_tabSystem
-        '
-        Me.gbPhaseColumn1_tabSystem.Controls.Add(Me.gbStringInverter)
-        Me.gbPhaseColumn1_tabSystem.Text = "L1"
-        Me.gbPhaseColumn1_tabSystem.Location = New System.Drawing.Point(6, 1091)
-        Me.gbPhaseColumn1_tabSystem.Name = "gbPhaseColumn1_tabSystem"
-        Me.gbPhaseColumn1_tabSystem.Size = New System.Drawing.Size(378, 132)
-        Me.gbPhaseColumn1_tabSystem.TabIndex = 85
-        '
-        'gbPhaseColumn4_tabInverter
-        '
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L4)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbPort2Baudrate_L4)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L4)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label160)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label161)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label162)
-        Me.gbPhaseColumn4_tabInverter.Text = "L4"
-        Me.gbPhaseColumn4_tabInverter.Location = New System.Drawing.Point(1116, 610)
-        Me.gbPhaseColumn4_tabInverter.Name = "gbPhaseColumn4_tabInverter"
-        Me.gbPhaseColumn4_tabInverter.Size = New System.Drawing.Size(362, 100)
-        Me.gbPhaseColumn4_tabInverter.TabIndex = 45
-        '
-        'gbPhaseColumn3_tabMultiPhaseData
-        '
-        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L3)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L3)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.Label1174)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.Label1175)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Text = "L3"
-        Me.gbPhaseColumn3_tabMultiPhaseData.Location = New System.Drawing.Point(666, 463)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Name = "gbPhaseColumn3_tabMultiPhaseData"
-        Me.gbPhaseColumn3_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
-        Me.gbPhaseColumn3_tabMultiPhaseData.TabIndex = 58
-        '
-        'gbPhaseColumn2_tabInverter
-        '
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L2)
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbPort2Baudrate_L2)
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L2)
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label154)
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label155)
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label156)
-        Me.gbPhaseColumn2_tabInverter.Text = "L2"
-        Me.gbPhaseColumn2_tabInverter.Location = New System.Drawing.Point(376, 610)
-        Me.gbPhaseColumn2_tabInverter.Name = "gbPhaseColumn2_tabInverter"
-        Me.gbPhaseColumn2_tabInverter.Size = New System.Drawing.Size(362, 100)
-        Me.gbPhaseColumn2_tabInverter.TabIndex = 46
-        '
-        'gbPhaseColumn2_tabMultiPhaseData
-        '
-        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L2)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L2)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.Label1172)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.Label1173)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Text = "L2"
-        Me.gbPhaseColumn2_tabMultiPhaseData.Location = New System.Drawing.Point(336, 463)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Name = "gbPhaseColumn2_tabMultiPhaseData"
-        Me.gbPhaseColumn2_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
-        Me.gbPhaseColumn2_tabMultiPhaseData.TabIndex = 59
-        '
-        'gbPhaseColumn4_tabSystem
-        '
-        Me.gbPhaseColumn4_tabSystem.Controls.Add(Me.gbStringInverter_L4)
-        Me.gbPhaseColumn4_tabSystem.Text = "L4"
-        Me.gbPhaseColumn4_tabSystem.Location = New System.Drawing.Point(1164, 1091)
-        Me.gbPhaseColumn4_tabSystem.Name = "gbPhaseColumn4_tabSystem"
-        Me.gbPhaseColumn4_tabSystem.Size = New System.Drawing.Size(378, 132)
-        Me.gbPhaseColumn4_tabSystem.TabIndex = 86
-        '
-        'gbPhaseColumn1_tabIoSchedule
-        '
-        Me.gbPhaseColumn1_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput)
-        Me.gbPhaseColumn1_tabIoSchedule.Text = "L1"
-        Me.gbPhaseColumn1_tabIoSchedule.Location = New System.Drawing.Point(6, 154)
-        Me.gbPhaseColumn1_tabIoSchedule.Name = "gbPhaseColumn1_tabIoSchedule"
-        Me.gbPhaseColumn1_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
-        Me.gbPhaseColumn1_tabIoSchedule.TabIndex = 17
-        '
-        'gbPhaseColumn3_tabIoBattery
-        '
-        Me.gbPhaseColumn3_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L3)
-        Me.gbPhaseColumn3_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L3)
-        Me.gbPhaseColumn3_tabIoBattery.Text = "L3"
-        Me.gbPhaseColumn3_tabIoBattery.Location = New System.Drawing.Point(778, 130)
-        Me.gbPhaseColumn3_tabIoBattery.Name = "gbPhaseColumn3_tabIoBattery"
-        Me.gbPhaseColumn3_tabIoBattery.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn3_tabIoBattery.TabIndex = 25
-        '
-        'gbPhaseColumn1_tabAC_Source
-        '
-        Me.gbPhaseColumn1_tabAC_Source.Controls.Add(Me.cbRemoteAcInputContactor)
-        Me.gbPhaseColumn1_tabAC_Source.Controls.Add(Me.Label259)
-        Me.gbPhaseColumn1_tabAC_Source.Text = "L1"
-        Me.gbPhaseColumn1_tabAC_Source.Location = New System.Drawing.Point(6, 394)
-        Me.gbPhaseColumn1_tabAC_Source.Name = "gbPhaseColumn1_tabAC_Source"
-        Me.gbPhaseColumn1_tabAC_Source.Size = New System.Drawing.Size(362, 52)
-        Me.gbPhaseColumn1_tabAC_Source.TabIndex = 60
-        '
-        'gbPhaseColumn4_tabAC_Source
-        '
-        Me.gbPhaseColumn4_tabAC_Source.Controls.Add(Me.cbRemoteAcInputContactor_L4)
-        Me.gbPhaseColumn4_tabAC_Source.Controls.Add(Me.lblRemoteAcInputContactor_L4)
-        Me.gbPhaseColumn4_tabAC_Source.Controls.Add(Me.Label262)
-        Me.gbPhaseColumn4_tabAC_Source.Text = "L4"
-        Me.gbPhaseColumn4_tabAC_Source.Location = New System.Drawing.Point(1116, 394)
-        Me.gbPhaseColumn4_tabAC_Source.Name = "gbPhaseColumn4_tabAC_Source"
-        Me.gbPhaseColumn4_tabAC_Source.Size = New System.Drawing.Size(362, 52)
-        Me.gbPhaseColumn4_tabAC_Source.TabIndex = 61
-        '
-        'gbPhaseColumn2_tabIoControl
-        '
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput_L2)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.cbBackupSelectOutput_L2)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput_L2)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.gbAnalogControl_L2)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.gbACLoadOutputs_L2)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.lblAcSourceInToleranceOutput_L2)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.lblBackupSelectOutput_L2)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label454)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label455)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label456)
-        Me.gbPhaseColumn2_tabIoControl.Text = "L2"
-        Me.gbPhaseColumn2_tabIoControl.Location = New System.Drawing.Point(392, 250)
-        Me.gbPhaseColumn2_tabIoControl.Name = "gbPhaseColumn2_tabIoControl"
-        Me.gbPhaseColumn2_tabIoControl.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn2_tabIoControl.TabIndex = 39
-        '
-        'gbPhaseColumn4_tabIoSchedule
-        '
-        Me.gbPhaseColumn4_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L4)
-        Me.gbPhaseColumn4_tabIoSchedule.Text = "L4"
-        Me.gbPhaseColumn4_tabIoSchedule.Location = New System.Drawing.Point(1164, 154)
-        Me.gbPhaseColumn4_tabIoSchedule.Name = "gbPhaseColumn4_tabIoSchedule"
-        Me.gbPhaseColumn4_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
-        Me.gbPhaseColumn4_tabIoSchedule.TabIndex = 18
-        '
-        'gbPhaseColumn2_tabIoSchedule
-        '
-        Me.gbPhaseColumn2_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L2)
-        Me.gbPhaseColumn2_tabIoSchedule.Text = "L2"
-        Me.gbPhaseColumn2_tabIoSchedule.Location = New System.Drawing.Point(392, 154)
-        Me.gbPhaseColumn2_tabIoSchedule.Name = "gbPhaseColumn2_tabIoSchedule"
-        Me.gbPhaseColumn2_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
-        Me.gbPhaseColumn2_tabIoSchedule.TabIndex = 19
+        Me.gbPhaseColumn3_tabInverter.TabIndex = 43
         '
         'gbPhaseColumn4_tabIoControl
         '
@@ -26493,193 +26206,480 @@ Partial Class fclsMain
         Me.gbPhaseColumn4_tabIoControl.Location = New System.Drawing.Point(1164, 250)
         Me.gbPhaseColumn4_tabIoControl.Name = "gbPhaseColumn4_tabIoControl"
         Me.gbPhaseColumn4_tabIoControl.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn4_tabIoControl.TabIndex = 40
+        Me.gbPhaseColumn4_tabIoControl.TabIndex = 37
         '
-        'gbPhaseColumn2_tabAC_Source
+        'gbPhaseColumn3_tabSystem
         '
-        Me.gbPhaseColumn2_tabAC_Source.Controls.Add(Me.cbRemoteAcInputContactor_L2)
-        Me.gbPhaseColumn2_tabAC_Source.Controls.Add(Me.lblRemoteAcInputContactor_L2)
-        Me.gbPhaseColumn2_tabAC_Source.Controls.Add(Me.Label260)
-        Me.gbPhaseColumn2_tabAC_Source.Text = "L2"
-        Me.gbPhaseColumn2_tabAC_Source.Location = New System.Drawing.Point(376, 394)
-        Me.gbPhaseColumn2_tabAC_Source.Name = "gbPhaseColumn2_tabAC_Source"
-        Me.gbPhaseColumn2_tabAC_Source.Size = New System.Drawing.Size(362, 52)
-        Me.gbPhaseColumn2_tabAC_Source.TabIndex = 62
+        Me.gbPhaseColumn3_tabSystem.Controls.Add(Me.gbStringInverter_L3)
+        Me.gbPhaseColumn3_tabSystem.Text = "L3"
+        Me.gbPhaseColumn3_tabSystem.Location = New System.Drawing.Point(778, 1091)
+        Me.gbPhaseColumn3_tabSystem.Name = "gbPhaseColumn3_tabSystem"
+        Me.gbPhaseColumn3_tabSystem.Size = New System.Drawing.Size(378, 132)
+        Me.gbPhaseColumn3_tabSystem.TabIndex = 84
+        '
+        'gbPhaseColumn3_tabMultiPhaseData
+        '
+        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L3)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L3)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.Label1174)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.Label1175)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Text = "L3"
+        Me.gbPhaseColumn3_tabMultiPhaseData.Location = New System.Drawing.Point(666, 463)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Name = "gbPhaseColumn3_tabMultiPhaseData"
+        Me.gbPhaseColumn3_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
+        Me.gbPhaseColumn3_tabMultiPhaseData.TabIndex = 56
+        '
+        'gbPhaseColumn2_TabShunts
+        '
+        Me.gbPhaseColumn2_TabShunts.Controls.Add(Me.gbShunt1_L2)
+        Me.gbPhaseColumn2_TabShunts.Controls.Add(Me.gbShunt2_L2)
+        Me.gbPhaseColumn2_TabShunts.Text = "L2"
+        Me.gbPhaseColumn2_TabShunts.Location = New System.Drawing.Point(472, 6)
+        Me.gbPhaseColumn2_TabShunts.Name = "gbPhaseColumn2_TabShunts"
+        Me.gbPhaseColumn2_TabShunts.Size = New System.Drawing.Size(378, 236)
+        Me.gbPhaseColumn2_TabShunts.TabIndex = 1
+        '
+        'gbPhaseColumn2_tabIoControl
+        '
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput_L2)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.cbBackupSelectOutput_L2)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput_L2)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.gbAnalogControl_L2)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.gbACLoadOutputs_L2)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.lblAcSourceInToleranceOutput_L2)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.lblBackupSelectOutput_L2)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label454)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label455)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label456)
+        Me.gbPhaseColumn2_tabIoControl.Text = "L2"
+        Me.gbPhaseColumn2_tabIoControl.Location = New System.Drawing.Point(392, 250)
+        Me.gbPhaseColumn2_tabIoControl.Name = "gbPhaseColumn2_tabIoControl"
+        Me.gbPhaseColumn2_tabIoControl.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn2_tabIoControl.TabIndex = 38
+        '
+        'gbPhaseColumn1_tabInverter
+        '
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbPort2DTRDCD)
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbPort2Baudrate)
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L1)
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label151)
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label152)
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label153)
+        Me.gbPhaseColumn1_tabInverter.Text = "L1"
+        Me.gbPhaseColumn1_tabInverter.Location = New System.Drawing.Point(6, 610)
+        Me.gbPhaseColumn1_tabInverter.Name = "gbPhaseColumn1_tabInverter"
+        Me.gbPhaseColumn1_tabInverter.Size = New System.Drawing.Size(362, 100)
+        Me.gbPhaseColumn1_tabInverter.TabIndex = 44
+        '
+        'gbPhaseColumn4_tabMultiPhaseData
+        '
+        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L4)
+        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L4)
+        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.Label1176)
+        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.Label1177)
+        Me.gbPhaseColumn4_tabMultiPhaseData.Text = "L4"
+        Me.gbPhaseColumn4_tabMultiPhaseData.Location = New System.Drawing.Point(996, 463)
+        Me.gbPhaseColumn4_tabMultiPhaseData.Name = "gbPhaseColumn4_tabMultiPhaseData"
+        Me.gbPhaseColumn4_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
+        Me.gbPhaseColumn4_tabMultiPhaseData.TabIndex = 57
+        '
+        'gbPhaseColumn1_tabIoBattery
+        '
+        Me.gbPhaseColumn1_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs)
+        Me.gbPhaseColumn1_tabIoBattery.Controls.Add(Me.gbBatteryOutput)
+        Me.gbPhaseColumn1_tabIoBattery.Text = "L1"
+        Me.gbPhaseColumn1_tabIoBattery.Location = New System.Drawing.Point(6, 130)
+        Me.gbPhaseColumn1_tabIoBattery.Name = "gbPhaseColumn1_tabIoBattery"
+        Me.gbPhaseColumn1_tabIoBattery.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn1_tabIoBattery.TabIndex = 22
+        '
+        'gbPhaseColumn3_tabAC_Source
+        '
+        Me.gbPhaseColumn3_tabAC_Source.Controls.Add(Me.cbRemoteAcInputContactor_L3)
+        Me.gbPhaseColumn3_tabAC_Source.Controls.Add(Me.lblRemoteAcInputContactor_L3)
+        Me.gbPhaseColumn3_tabAC_Source.Controls.Add(Me.Label261)
+        Me.gbPhaseColumn3_tabAC_Source.Text = "L3"
+        Me.gbPhaseColumn3_tabAC_Source.Location = New System.Drawing.Point(746, 394)
+        Me.gbPhaseColumn3_tabAC_Source.Name = "gbPhaseColumn3_tabAC_Source"
+        Me.gbPhaseColumn3_tabAC_Source.Size = New System.Drawing.Size(362, 52)
+        Me.gbPhaseColumn3_tabAC_Source.TabIndex = 60
+        '
+        'gbPhaseColumn3_tabIoControl
+        '
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbBackupSelectOutput_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.gbAnalogControl_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.gbACLoadOutputs_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.lblAcSourceInToleranceOutput_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.lblBackupSelectOutput_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label466)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label467)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label468)
+        Me.gbPhaseColumn3_tabIoControl.Text = "L3"
+        Me.gbPhaseColumn3_tabIoControl.Location = New System.Drawing.Point(778, 250)
+        Me.gbPhaseColumn3_tabIoControl.Name = "gbPhaseColumn3_tabIoControl"
+        Me.gbPhaseColumn3_tabIoControl.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn3_tabIoControl.TabIndex = 39
+        '
+        'gbPhaseColumn1_tabIoSchedule
+        '
+        Me.gbPhaseColumn1_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput)
+        Me.gbPhaseColumn1_tabIoSchedule.Text = "L1"
+        Me.gbPhaseColumn1_tabIoSchedule.Location = New System.Drawing.Point(6, 154)
+        Me.gbPhaseColumn1_tabIoSchedule.Name = "gbPhaseColumn1_tabIoSchedule"
+        Me.gbPhaseColumn1_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
+        Me.gbPhaseColumn1_tabIoSchedule.TabIndex = 17
+        '
+        'gbPhaseColumn4_tabSystem
+        '
+        Me.gbPhaseColumn4_tabSystem.Controls.Add(Me.gbStringInverter_L4)
+        Me.gbPhaseColumn4_tabSystem.Text = "L4"
+        Me.gbPhaseColumn4_tabSystem.Location = New System.Drawing.Point(1164, 1091)
+        Me.gbPhaseColumn4_tabSystem.Name = "gbPhaseColumn4_tabSystem"
+        Me.gbPhaseColumn4_tabSystem.Size = New System.Drawing.Size(378, 132)
+        Me.gbPhaseColumn4_tabSystem.TabIndex = 85
+        '
+        'gbPhaseColumn4_tabAC_Source
+        '
+        Me.gbPhaseColumn4_tabAC_Source.Controls.Add(Me.cbRemoteAcInputContactor_L4)
+        Me.gbPhaseColumn4_tabAC_Source.Controls.Add(Me.lblRemoteAcInputContactor_L4)
+        Me.gbPhaseColumn4_tabAC_Source.Controls.Add(Me.Label262)
+        Me.gbPhaseColumn4_tabAC_Source.Text = "L4"
+        Me.gbPhaseColumn4_tabAC_Source.Location = New System.Drawing.Point(1116, 394)
+        Me.gbPhaseColumn4_tabAC_Source.Name = "gbPhaseColumn4_tabAC_Source"
+        Me.gbPhaseColumn4_tabAC_Source.Size = New System.Drawing.Size(362, 52)
+        Me.gbPhaseColumn4_tabAC_Source.TabIndex = 61
+        '
+        'gbPhaseColumn1_tabAC_Source
+        '
+        Me.gbPhaseColumn1_tabAC_Source.Controls.Add(Me.cbRemoteAcInputContactor)
+        Me.gbPhaseColumn1_tabAC_Source.Controls.Add(Me.Label259)
+        Me.gbPhaseColumn1_tabAC_Source.Text = "L1"
+        Me.gbPhaseColumn1_tabAC_Source.Location = New System.Drawing.Point(6, 394)
+        Me.gbPhaseColumn1_tabAC_Source.Name = "gbPhaseColumn1_tabAC_Source"
+        Me.gbPhaseColumn1_tabAC_Source.Size = New System.Drawing.Size(362, 52)
+        Me.gbPhaseColumn1_tabAC_Source.TabIndex = 62
+        '
+        'gbPhaseColumn2_tabIoBattery
+        '
+        Me.gbPhaseColumn2_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L2)
+        Me.gbPhaseColumn2_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L2)
+        Me.gbPhaseColumn2_tabIoBattery.Text = "L2"
+        Me.gbPhaseColumn2_tabIoBattery.Location = New System.Drawing.Point(392, 130)
+        Me.gbPhaseColumn2_tabIoBattery.Name = "gbPhaseColumn2_tabIoBattery"
+        Me.gbPhaseColumn2_tabIoBattery.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn2_tabIoBattery.TabIndex = 23
+        '
+        'gbPhaseColumn2_tabInverter
+        '
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L2)
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbPort2Baudrate_L2)
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L2)
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label154)
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label155)
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label156)
+        Me.gbPhaseColumn2_tabInverter.Text = "L2"
+        Me.gbPhaseColumn2_tabInverter.Location = New System.Drawing.Point(376, 610)
+        Me.gbPhaseColumn2_tabInverter.Name = "gbPhaseColumn2_tabInverter"
+        Me.gbPhaseColumn2_tabInverter.Size = New System.Drawing.Size(362, 100)
+        Me.gbPhaseColumn2_tabInverter.TabIndex = 45
+        '
+        'gbPhaseColumn4_TabShunts
+        '
+        Me.gbPhaseColumn4_TabShunts.Controls.Add(Me.gbShunt1_L4)
+        Me.gbPhaseColumn4_TabShunts.Controls.Add(Me.gbShunt2_L4)
+        Me.gbPhaseColumn4_TabShunts.Text = "L4"
+        Me.gbPhaseColumn4_TabShunts.Location = New System.Drawing.Point(1244, 6)
+        Me.gbPhaseColumn4_TabShunts.Name = "gbPhaseColumn4_TabShunts"
+        Me.gbPhaseColumn4_TabShunts.Size = New System.Drawing.Size(378, 236)
+        Me.gbPhaseColumn4_TabShunts.TabIndex = 2
+        '
+        'gbPhaseColumn4_tabIoBattery
+        '
+        Me.gbPhaseColumn4_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L4)
+        Me.gbPhaseColumn4_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L4)
+        Me.gbPhaseColumn4_tabIoBattery.Text = "L4"
+        Me.gbPhaseColumn4_tabIoBattery.Location = New System.Drawing.Point(1164, 130)
+        Me.gbPhaseColumn4_tabIoBattery.Name = "gbPhaseColumn4_tabIoBattery"
+        Me.gbPhaseColumn4_tabIoBattery.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn4_tabIoBattery.TabIndex = 24
+        '
+        'gbPhaseColumn1_tabMultiPhaseData
+        '
+        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L1)
+        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L1)
+        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.Label1170)
+        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.Label1171)
+        Me.gbPhaseColumn1_tabMultiPhaseData.Text = "L1"
+        Me.gbPhaseColumn1_tabMultiPhaseData.Location = New System.Drawing.Point(6, 463)
+        Me.gbPhaseColumn1_tabMultiPhaseData.Name = "gbPhaseColumn1_tabMultiPhaseData"
+        Me.gbPhaseColumn1_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
+        Me.gbPhaseColumn1_tabMultiPhaseData.TabIndex = 58
+        '
+        'gbPhaseColumn3_tabIoBattery
+        '
+        Me.gbPhaseColumn3_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L3)
+        Me.gbPhaseColumn3_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L3)
+        Me.gbPhaseColumn3_tabIoBattery.Text = "L3"
+        Me.gbPhaseColumn3_tabIoBattery.Location = New System.Drawing.Point(778, 130)
+        Me.gbPhaseColumn3_tabIoBattery.Name = "gbPhaseColumn3_tabIoBattery"
+        Me.gbPhaseColumn3_tabIoBattery.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn3_tabIoBattery.TabIndex = 25
+        '
+        'gbPhaseColumn2_tabMultiPhaseData
+        '
+        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L2)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L2)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.Label1172)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.Label1173)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Text = "L2"
+        Me.gbPhaseColumn2_tabMultiPhaseData.Location = New System.Drawing.Point(336, 463)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Name = "gbPhaseColumn2_tabMultiPhaseData"
+        Me.gbPhaseColumn2_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
+        Me.gbPhaseColumn2_tabMultiPhaseData.TabIndex = 59
+        '
+        'gbPhaseColumn1_TabShunts
+        '
+        Me.gbPhaseColumn1_TabShunts.Controls.Add(Me.gbShunt1)
+        Me.gbPhaseColumn1_TabShunts.Controls.Add(Me.gbShunt2)
+        Me.gbPhaseColumn1_TabShunts.Text = "L1"
+        Me.gbPhaseColumn1_TabShunts.Location = New System.Drawing.Point(6, 6)
+        Me.gbPhaseColumn1_TabShunts.Name = "gbPhaseColumn1_TabShunts"
+        Me.gbPhaseColumn1_TabShunts.Size = New System.Drawing.Size(458, 236)
+        Me.gbPhaseColumn1_TabShunts.TabIndex = 3
+        '
+        'gbPhaseColumn1_tabIoControl
+        '
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbBackupSelectOutput)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.lblAcCoupledAlarmOutput)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.gbAnalogControl)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.gbACLoadOutputs)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.Label443)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.Label444)
+        Me.gbPhaseColumn1_tabIoControl.Text = "L1"
+        Me.gbPhaseColumn1_tabIoControl.Location = New System.Drawing.Point(6, 250)
+        Me.gbPhaseColumn1_tabIoControl.Name = "gbPhaseColumn1_tabIoControl"
+        Me.gbPhaseColumn1_tabIoControl.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn1_tabIoControl.TabIndex = 40
+        '
+        'gbPhaseColumn2_tabIoSchedule
+        '
+        Me.gbPhaseColumn2_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L2)
+        Me.gbPhaseColumn2_tabIoSchedule.Text = "L2"
+        Me.gbPhaseColumn2_tabIoSchedule.Location = New System.Drawing.Point(392, 154)
+        Me.gbPhaseColumn2_tabIoSchedule.Name = "gbPhaseColumn2_tabIoSchedule"
+        Me.gbPhaseColumn2_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
+        Me.gbPhaseColumn2_tabIoSchedule.TabIndex = 18
+        '
+        'gbPhaseColumn3_tabIoSchedule
+        '
+        Me.gbPhaseColumn3_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L3)
+        Me.gbPhaseColumn3_tabIoSchedule.Text = "L3"
+        Me.gbPhaseColumn3_tabIoSchedule.Location = New System.Drawing.Point(778, 154)
+        Me.gbPhaseColumn3_tabIoSchedule.Name = "gbPhaseColumn3_tabIoSchedule"
+        Me.gbPhaseColumn3_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
+        Me.gbPhaseColumn3_tabIoSchedule.TabIndex = 19
+        '
+        'gbPhaseColumn1_tabSystem
+        '
+        Me.gbPhaseColumn1_tabSystem.Controls.Add(Me.gbStringInverter)
+        Me.gbPhaseColumn1_tabSystem.Text = "L1"
+        Me.gbPhaseColumn1_tabSystem.Location = New System.Drawing.Point(6, 1091)
+        Me.gbPhaseColumn1_tabSystem.Name = "gbPhaseColumn1_tabSystem"
+        Me.gbPhaseColumn1_tabSystem.Size = New System.Drawing.Size(378, 132)
+        Me.gbPhaseColumn1_tabSystem.TabIndex = 86
+        '
+        'gbPhaseColumn4_tabInverter
+        '
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L4)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbPort2Baudrate_L4)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L4)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label160)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label161)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label162)
+        Me.gbPhaseColumn4_tabInverter.Text = "L4"
+        Me.gbPhaseColumn4_tabInverter.Location = New System.Drawing.Point(1116, 610)
+        Me.gbPhaseColumn4_tabInverter.Name = "gbPhaseColumn4_tabInverter"
+        Me.gbPhaseColumn4_tabInverter.Size = New System.Drawing.Size(362, 100)
+        Me.gbPhaseColumn4_tabInverter.TabIndex = 46
         '
         'Label1
         '
         Me.Label1.Location = New System.Drawing.Point(14, 68)
         Me.Label1.Name = "Label1"
         Me.Label1.Size = New System.Drawing.Size(64, 30)
-        Me.Label1.Text = "X AC Source"
+        Me.Label1.Text = "AC Source"
         '
         'Label2
         '
         Me.Label2.Location = New System.Drawing.Point(82, 68)
         Me.Label2.Name = "Label2"
         Me.Label2.Size = New System.Drawing.Size(64, 30)
-        Me.Label2.Text = "X Transfer"
+        Me.Label2.Text = "Transfer"
         '
         'Label3
         '
         Me.Label3.Location = New System.Drawing.Point(150, 68)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(64, 30)
-        Me.Label3.Text = "X AC Load"
+        Me.Label3.Text = "AC Load"
         '
         'Label4
         '
         Me.Label4.Location = New System.Drawing.Point(218, 68)
         Me.Label4.Name = "Label4"
         Me.Label4.Size = New System.Drawing.Size(64, 30)
-        Me.Label4.Text = "X Battery 1"
+        Me.Label4.Text = "Battery 1"
         '
         'Label5
         '
         Me.Label5.Location = New System.Drawing.Point(286, 68)
         Me.Label5.Name = "Label5"
         Me.Label5.Size = New System.Drawing.Size(64, 30)
-        Me.Label5.Text = "X Battery 2"
+        Me.Label5.Text = "Battery 2"
         '
         'Label6
         '
         Me.Label6.Location = New System.Drawing.Point(354, 68)
         Me.Label6.Name = "Label6"
         Me.Label6.Size = New System.Drawing.Size(64, 30)
-        Me.Label6.Text = "X Battery 3"
+        Me.Label6.Text = "Battery 3"
         '
         'Label7
         '
         Me.Label7.Location = New System.Drawing.Point(422, 68)
         Me.Label7.Name = "Label7"
         Me.Label7.Size = New System.Drawing.Size(64, 30)
-        Me.Label7.Text = "X Battery 4"
+        Me.Label7.Text = "Battery 4"
         '
         'Label8
         '
         Me.Label8.Location = New System.Drawing.Point(490, 68)
         Me.Label8.Name = "Label8"
         Me.Label8.Size = New System.Drawing.Size(64, 30)
-        Me.Label8.Text = "X Battery 5"
+        Me.Label8.Text = "Battery 5"
         '
         'Label9
         '
         Me.Label9.Location = New System.Drawing.Point(558, 68)
         Me.Label9.Name = "Label9"
         Me.Label9.Size = New System.Drawing.Size(64, 30)
-        Me.Label9.Text = "X Battery 6"
+        Me.Label9.Text = "Battery 6"
         '
         'Label10
         '
         Me.Label10.Location = New System.Drawing.Point(626, 68)
         Me.Label10.Name = "Label10"
         Me.Label10.Size = New System.Drawing.Size(64, 30)
-        Me.Label10.Text = "X Battery 7"
+        Me.Label10.Text = "Battery 7"
         '
         'Label11
         '
         Me.Label11.Location = New System.Drawing.Point(694, 68)
         Me.Label11.Name = "Label11"
         Me.Label11.Size = New System.Drawing.Size(64, 30)
-        Me.Label11.Text = "X Initial"
+        Me.Label11.Text = "Initial"
         '
         'Label12
         '
         Me.Label12.Location = New System.Drawing.Point(14, 158)
         Me.Label12.Name = "Label12"
         Me.Label12.Size = New System.Drawing.Size(64, 30)
-        Me.Label12.Text = "X Absorption"
+        Me.Label12.Text = "Absorption"
         '
         'Label13
         '
         Me.Label13.Location = New System.Drawing.Point(82, 158)
         Me.Label13.Name = "Label13"
         Me.Label13.Size = New System.Drawing.Size(64, 30)
-        Me.Label13.Text = "X Float"
+        Me.Label13.Text = "Float"
         '
         'Label14
         '
         Me.Label14.Location = New System.Drawing.Point(150, 158)
         Me.Label14.Name = "Label14"
         Me.Label14.Size = New System.Drawing.Size(64, 30)
-        Me.Label14.Text = "X Equalize"
+        Me.Label14.Text = "Equalize"
         '
         'Label15
         '
         Me.Label15.Location = New System.Drawing.Point(218, 158)
         Me.Label15.Name = "Label15"
         Me.Label15.Size = New System.Drawing.Size(64, 30)
-        Me.Label15.Text = "X Charge Source AC"
+        Me.Label15.Text = "Charge Source AC"
         '
         'Label16
         '
         Me.Label16.Location = New System.Drawing.Point(286, 158)
         Me.Label16.Name = "Label16"
         Me.Label16.Size = New System.Drawing.Size(64, 30)
-        Me.Label16.Text = "X Charge Source Renew"
+        Me.Label16.Text = "Charge Source Renew"
         '
         'Label17
         '
         Me.Label17.Location = New System.Drawing.Point(354, 158)
         Me.Label17.Name = "Label17"
         Me.Label17.Size = New System.Drawing.Size(64, 30)
-        Me.Label17.Text = "X Export"
+        Me.Label17.Text = "Export"
         '
         'Label18
         '
         Me.Label18.Location = New System.Drawing.Point(422, 158)
         Me.Label18.Name = "Label18"
         Me.Label18.Size = New System.Drawing.Size(64, 30)
-        Me.Label18.Text = "X Generator"
+        Me.Label18.Text = "Generator"
         '
         'Label19
         '
         Me.Label19.Location = New System.Drawing.Point(490, 158)
         Me.Label19.Name = "Label19"
         Me.Label19.Size = New System.Drawing.Size(64, 30)
-        Me.Label19.Text = "X Output Mode"
+        Me.Label19.Text = "Output Mode"
         '
         'Label20
         '
         Me.Label20.Location = New System.Drawing.Point(558, 158)
         Me.Label20.Name = "Label20"
         Me.Label20.Size = New System.Drawing.Size(64, 30)
-        Me.Label20.Text = "X Over Temperature"
+        Me.Label20.Text = "Over Temperature"
         '
         'Label21
         '
         Me.Label21.Location = New System.Drawing.Point(626, 158)
         Me.Label21.Name = "Label21"
         Me.Label21.Size = New System.Drawing.Size(64, 30)
-        Me.Label21.Text = "X Service Required"
+        Me.Label21.Text = "Service Required"
         '
         'Label22
         '
         Me.Label22.Location = New System.Drawing.Point(694, 158)
         Me.Label22.Name = "Label22"
         Me.Label22.Size = New System.Drawing.Size(64, 30)
-        Me.Label22.Text = "X Shut Down"
+        Me.Label22.Text = "Shut Down"
         '
         'Label23
         '
         Me.Label23.Location = New System.Drawing.Point(150, 272)
         Me.Label23.Name = "Label23"
         Me.Label23.Size = New System.Drawing.Size(100, 17)
-        Me.Label23.Text = "X Generator"
+        Me.Label23.Text = "Generator"
         '
         'Label24
         '
         Me.Label24.Location = New System.Drawing.Point(330, 272)
         Me.Label24.Name = "Label24"
         Me.Label24.Size = New System.Drawing.Size(100, 17)
-        Me.Label24.Text = "X Output Mode"
+        Me.Label24.Text = "Output Mode"
         '
         'Label25
         '
         Me.Label25.Location = New System.Drawing.Point(510, 272)
         Me.Label25.Name = "Label25"
         Me.Label25.Size = New System.Drawing.Size(100, 17)
-        Me.Label25.Text = "X Alarm Silence"
+        Me.Label25.Text = "Alarm Silence"
         '
         'Label26
         '
@@ -35694,70 +35694,70 @@ Partial Class fclsMain
         CType(Me.picbACInputPreview, System.ComponentModel.ISupportInitialize).EndInit()
         Me.pnlDisplayDataInQuickViewTab.ResumeLayout(False)
         Me.pnlFrontPanelEmulator.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabInverter.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabInverter.PerformLayout()
-        Me.gbPhaseColumn1_tabSystem.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabSystem.PerformLayout()
-        Me.gbPhaseColumn3_tabIoSchedule.ResumeLayout(False)
-        Me.gbPhaseColumn3_tabIoSchedule.PerformLayout()
         Me.gbPhaseColumn2_tabIoSchedule.ResumeLayout(False)
         Me.gbPhaseColumn2_tabIoSchedule.PerformLayout()
-        Me.gbPhaseColumn1_tabIoControl.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabIoControl.PerformLayout()
+        Me.gbPhaseColumn3_TabShunts.ResumeLayout(False)
+        Me.gbPhaseColumn3_TabShunts.PerformLayout()
+        Me.gbPhaseColumn4_TabShunts.ResumeLayout(False)
+        Me.gbPhaseColumn4_TabShunts.PerformLayout()
+        Me.gbPhaseColumn4_tabMultiPhaseData.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabMultiPhaseData.PerformLayout()
+        Me.gbPhaseColumn1_tabAC_Source.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabAC_Source.PerformLayout()
         Me.gbPhaseColumn1_TabShunts.ResumeLayout(False)
         Me.gbPhaseColumn1_TabShunts.PerformLayout()
         Me.gbPhaseColumn2_tabMultiPhaseData.ResumeLayout(False)
         Me.gbPhaseColumn2_tabMultiPhaseData.PerformLayout()
-        Me.gbPhaseColumn3_tabIoBattery.ResumeLayout(False)
-        Me.gbPhaseColumn3_tabIoBattery.PerformLayout()
-        Me.gbPhaseColumn1_tabMultiPhaseData.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabMultiPhaseData.PerformLayout()
-        Me.gbPhaseColumn4_tabIoBattery.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabIoBattery.PerformLayout()
-        Me.gbPhaseColumn4_TabShunts.ResumeLayout(False)
-        Me.gbPhaseColumn4_TabShunts.PerformLayout()
-        Me.gbPhaseColumn2_tabInverter.ResumeLayout(False)
-        Me.gbPhaseColumn2_tabInverter.PerformLayout()
-        Me.gbPhaseColumn2_tabIoBattery.ResumeLayout(False)
-        Me.gbPhaseColumn2_tabIoBattery.PerformLayout()
-        Me.gbPhaseColumn1_tabAC_Source.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabAC_Source.PerformLayout()
         Me.gbPhaseColumn4_tabAC_Source.ResumeLayout(False)
         Me.gbPhaseColumn4_tabAC_Source.PerformLayout()
-        Me.gbPhaseColumn4_tabSystem.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabSystem.PerformLayout()
-        Me.gbPhaseColumn1_tabIoSchedule.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabIoSchedule.PerformLayout()
         Me.gbPhaseColumn3_tabIoControl.ResumeLayout(False)
         Me.gbPhaseColumn3_tabIoControl.PerformLayout()
+        Me.gbPhaseColumn4_tabIoControl.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabIoControl.PerformLayout()
+        Me.gbPhaseColumn4_tabIoSchedule.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabIoSchedule.PerformLayout()
+        Me.gbPhaseColumn1_tabIoSchedule.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabIoSchedule.PerformLayout()
+        Me.gbPhaseColumn1_tabMultiPhaseData.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabMultiPhaseData.PerformLayout()
+        Me.gbPhaseColumn3_tabInverter.ResumeLayout(False)
+        Me.gbPhaseColumn3_tabInverter.PerformLayout()
+        Me.gbPhaseColumn4_tabIoBattery.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabIoBattery.PerformLayout()
+        Me.gbPhaseColumn3_tabSystem.ResumeLayout(False)
+        Me.gbPhaseColumn3_tabSystem.PerformLayout()
+        Me.gbPhaseColumn3_tabIoBattery.ResumeLayout(False)
+        Me.gbPhaseColumn3_tabIoBattery.PerformLayout()
+        Me.gbPhaseColumn2_tabSystem.ResumeLayout(False)
+        Me.gbPhaseColumn2_tabSystem.PerformLayout()
+        Me.gbPhaseColumn1_tabSystem.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabSystem.PerformLayout()
+        Me.gbPhaseColumn3_tabMultiPhaseData.ResumeLayout(False)
+        Me.gbPhaseColumn3_tabMultiPhaseData.PerformLayout()
+        Me.gbPhaseColumn3_tabIoSchedule.ResumeLayout(False)
+        Me.gbPhaseColumn3_tabIoSchedule.PerformLayout()
+        Me.gbPhaseColumn2_tabInverter.ResumeLayout(False)
+        Me.gbPhaseColumn2_tabInverter.PerformLayout()
+        Me.gbPhaseColumn4_tabSystem.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabSystem.PerformLayout()
+        Me.gbPhaseColumn2_TabShunts.ResumeLayout(False)
+        Me.gbPhaseColumn2_TabShunts.PerformLayout()
+        Me.gbPhaseColumn1_tabIoControl.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabIoControl.PerformLayout()
+        Me.gbPhaseColumn4_tabInverter.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabInverter.PerformLayout()
+        Me.gbPhaseColumn2_tabIoBattery.ResumeLayout(False)
+        Me.gbPhaseColumn2_tabIoBattery.PerformLayout()
         Me.gbPhaseColumn3_tabAC_Source.ResumeLayout(False)
         Me.gbPhaseColumn3_tabAC_Source.PerformLayout()
-        Me.gbPhaseColumn1_tabIoBattery.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabIoBattery.PerformLayout()
-        Me.gbPhaseColumn4_tabMultiPhaseData.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabMultiPhaseData.PerformLayout()
         Me.gbPhaseColumn1_tabInverter.ResumeLayout(False)
         Me.gbPhaseColumn1_tabInverter.PerformLayout()
         Me.gbPhaseColumn2_tabIoControl.ResumeLayout(False)
         Me.gbPhaseColumn2_tabIoControl.PerformLayout()
-        Me.gbPhaseColumn2_TabShunts.ResumeLayout(False)
-        Me.gbPhaseColumn2_TabShunts.PerformLayout()
-        Me.gbPhaseColumn3_tabMultiPhaseData.ResumeLayout(False)
-        Me.gbPhaseColumn3_tabMultiPhaseData.PerformLayout()
-        Me.gbPhaseColumn3_tabSystem.ResumeLayout(False)
-        Me.gbPhaseColumn3_tabSystem.PerformLayout()
-        Me.gbPhaseColumn4_tabIoControl.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabIoControl.PerformLayout()
-        Me.gbPhaseColumn3_tabInverter.ResumeLayout(False)
-        Me.gbPhaseColumn3_tabInverter.PerformLayout()
-        Me.gbPhaseColumn3_TabShunts.ResumeLayout(False)
-        Me.gbPhaseColumn3_TabShunts.PerformLayout()
         Me.gbPhaseColumn2_tabAC_Source.ResumeLayout(False)
         Me.gbPhaseColumn2_tabAC_Source.PerformLayout()
-        Me.gbPhaseColumn2_tabSystem.ResumeLayout(False)
-        Me.gbPhaseColumn2_tabSystem.PerformLayout()
-        Me.gbPhaseColumn4_tabIoSchedule.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabIoSchedule.PerformLayout()
+        Me.gbPhaseColumn1_tabIoBattery.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabIoBattery.PerformLayout()
         Me.gbShunt2.ResumeLayout(False)
         Me.gbShunt2.PerformLayout()
         Me.gbShunt1.ResumeLayout(False)
@@ -38366,38 +38366,38 @@ Partial Class fclsMain
     Friend WithEvents gbTimedAssertOutput As System.Windows.Forms.GroupBox
     Friend WithEvents gbShunt1 As System.Windows.Forms.GroupBox
     Friend WithEvents gbShunt2 As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_tabIoSchedule As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn2_tabSystem As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_tabIoBattery As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn2_tabAC_Source As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_TabShunts As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_tabInverter As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_tabIoControl As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_tabSystem As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_tabMultiPhaseData As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn2_TabShunts As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn2_tabIoControl As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn1_tabInverter As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_tabMultiPhaseData As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_tabIoBattery As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn3_tabAC_Source As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_tabIoControl As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_tabIoSchedule As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_tabSystem As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_tabAC_Source As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_tabAC_Source As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn2_tabIoBattery As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_tabInverter As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_tabIoControl As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn2_TabShunts As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_tabSystem As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn2_tabInverter As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_TabShunts As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_tabIoBattery As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_tabMultiPhaseData As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_tabIoSchedule As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_tabMultiPhaseData As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_tabSystem As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn2_tabSystem As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn3_tabIoBattery As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_tabSystem As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_tabIoBattery As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_tabInverter As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_tabMultiPhaseData As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_tabIoSchedule As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_tabIoSchedule As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_tabIoControl As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_tabIoControl As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_tabAC_Source As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn2_tabMultiPhaseData As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn1_TabShunts As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_tabIoControl As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_tabAC_Source As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_tabMultiPhaseData As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_TabShunts As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_TabShunts As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn2_tabIoSchedule As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_tabIoSchedule As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_tabSystem As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_tabInverter As System.Windows.Forms.GroupBox
     Friend WithEvents mnuFile As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuView As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuDownload As System.Windows.Forms.ToolStripMenuItem

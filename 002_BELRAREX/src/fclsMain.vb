@@ -21,26 +21,39 @@ Partial Public Class fclsMain
     Friend acismMultiPhaseACISM As New clsACISM_Display(64)
 
 #Region "Splash screen"
+    Private SplashHiddenForMessage As Form
+
+    ''' <summary>
+    ''' Hides the start-up splash while a message box is up, so the splash does not cover it.
+    ''' Safe to call when no splash shows.
+    ''' </summary>
     Friend Sub GetRidOfSplashScreen()
+        Dim Splash As Form = My.Application.SplashScreen
+        If Splash Is Nothing OrElse Splash.IsDisposed OrElse Not Splash.Visible Then Exit Sub
+        If Splash.InvokeRequired Then
+            Splash.Invoke(New MethodInvoker(AddressOf Splash.Hide))
+        Else
+            Splash.Hide()
+        End If
+        SplashHiddenForMessage = Splash
     End Sub
 
+    ''' <summary>
+    ''' Shows again only a splash that GetRidOfSplashScreen hid, and not on a minimised start.
+    ''' </summary>
     Friend Sub PutBackSplashScreen()
+        Dim Splash As Form = SplashHiddenForMessage
+        SplashHiddenForMessage = Nothing
+        If Splash Is Nothing OrElse Splash.IsDisposed OrElse FoundCLI_Minimise Then Exit Sub
+        If Splash.InvokeRequired Then
+            Splash.Invoke(New MethodInvoker(AddressOf Splash.Show))
+        Else
+            Splash.Show()
+        End If
     End Sub
 #End Region
 
 #Region "Connection"
-    Friend Sub subConnectToInverterFromFileMenu(ByVal Purpose As enConnectionPurpose)
-    End Sub
-
-    Friend Sub subDisConnect(ByVal Silent As Boolean, ByVal KeepStatus As Boolean)
-    End Sub
-
-    Friend Sub subCleanUpSerialDisconnect()
-    End Sub
-
-    Friend Sub subReleaseSerialComms()
-    End Sub
-
     ''' <summary>
     ''' Records the link state, shows it in the status bar and hands it to every tab's SetState.
     ''' </summary>
@@ -72,24 +85,7 @@ Partial Public Class fclsMain
     Friend Sub UpdateConnectionSettings()
     End Sub
 
-    Friend Sub AutoConnectToInverter()
-    End Sub
-
-    Friend Sub KeepAliveConnection(ByVal KeepAlive As Boolean)
-    End Sub
-
     Friend Sub KeepComputerAwake()
-    End Sub
-
-    Friend Function SerialPort_BytesToRead(ByVal Port As Integer) As Integer
-        Return 0
-    End Function
-
-    Friend Function SerialPort_ReadByte(ByVal Port As Integer) As Integer
-        Return -1
-    End Function
-
-    Friend Sub SerialPort_Write(ByVal Buffer() As Byte, ByVal Offset As Integer, ByVal Count As Integer)
     End Sub
 
     Friend Sub BuildNativeUSBList(ByVal cb As ComboBox)
@@ -106,10 +102,66 @@ Partial Public Class fclsMain
     Friend Sub UpdateUsbDeviceComboBoxFromUsbDeviceList(ByVal cb As ComboBox, ByVal SelectFirst As Boolean, ByVal ForFirmwareUpdate As Boolean)
     End Sub
 
+    ''' <summary>Last press word read back from a front-panel button register.</summary>
+    Friend ButtonPressAcknowledgment As UInt16
+    Private ButtonPressStarted As DateTime
+    Private Const LongPressInMs As Integer = 1500
+    Private Const ButtonAcknowledgmentTimeoutInMs As Integer = 3000
+
+    ''' <summary>
+    ''' Presses an emulated front-panel button: writes the press (short or long) to the button's
+    ''' register, then reads the register back until the unit has taken the press (it clears the
+    ''' word to Success) or refused it. No answer in time counts as ignored.
+    ''' </summary>
     Friend Sub CommunicateButtonPress(ByVal Address As UInt32, ByVal Press As mQuickView.enButtonPress, ByVal WriteFrom As enFrom, ByVal ReadFrom As enFrom, ByRef Result As mQuickView.enButtonPress)
+        Result = mQuickView.enButtonPress.PressWasIgnored
+        If ConnectionStatus <> enConnectionStatus.Connected Then Exit Sub
+        TXBuffer.AddWriteRequestToEnd(Address, CUShort(Press), WriteFrom)
+        Dim Started As DateTime = Now
+        Do While (Now - Started).TotalMilliseconds < ButtonAcknowledgmentTimeoutInMs
+            ButtonPressAcknowledgment = UnknownUShort
+            TXBuffer.AddReadRequestToEnd(Address, 0, ReadFrom)
+            Do While ButtonPressAcknowledgment = UnknownUShort AndAlso TXBuffer.IsInBuffer(ReadFrom)
+                Application.DoEvents()
+                Threading.Thread.Sleep(10)
+                If ConnectionStatus <> enConnectionStatus.Connected Then Exit Sub
+            Loop
+            If ButtonPressAcknowledgment = mQuickView.enButtonPress.Success Or ButtonPressAcknowledgment = mQuickView.enButtonPress.PressWasIgnored Then
+                Result = CType(ButtonPressAcknowledgment, mQuickView.enButtonPress)
+                Exit Sub
+            End If
+            WaitAWhile(200)
+        Loop
     End Sub
 
+    Private Sub picbBUTTON_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles picbBUTTON_Generator.MouseDown, picbBUTTON_OutputMode.MouseDown, picbBUTTON_AlarmSilence.MouseDown
+        If e.Button = MouseButtons.Left Then ButtonPressStarted = Now
+    End Sub
+
+    ''' <summary>
+    ''' A click on an emulated button: held for LongPressInMs or more it is a long press. The
+    ''' port this link emulates picks the register (port 2's are three words on).
+    ''' </summary>
+    Private Sub picbBUTTON_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles picbBUTTON_Generator.MouseUp, picbBUTTON_OutputMode.MouseUp, picbBUTTON_AlarmSilence.MouseUp
+        If e.Button <> MouseButtons.Left Then Exit Sub
+        Dim Press As mQuickView.enButtonPress = If((Now - ButtonPressStarted).TotalMilliseconds >= LongPressInMs, mQuickView.enButtonPress.LongPress, mQuickView.enButtonPress.ShortPress)
+        Dim PortOffset As UInt32 = If(SP_PROComportWeAreEmulating = PRO_FrontPanelButtonClick.Com2, 3UI, 0UI)
+        Dim Result As mQuickView.enButtonPress
+        If sender Is picbBUTTON_Generator Then
+            CommunicateButtonPress(AddGeneratorBtnPressPort1 + PortOffset, Press, enFrom.Write_QuickView_GeneratorBtnPushed, enFrom.Read_QuickView_GeneratorBtnAcknowledgment, Result)
+        ElseIf sender Is picbBUTTON_OutputMode Then
+            CommunicateButtonPress(AddOutputModeBtnPressPort1 + PortOffset, Press, enFrom.Write_QuickView_OutputModeBtnPushed, enFrom.Read_QuickView_OutputModeBtnAcknowledgment, Result)
+        Else
+            CommunicateButtonPress(AddAlarmSilenceBtnPressPort1 + PortOffset, Press, enFrom.Write_QuickView_AlarmSilenceBtnPushed, enFrom.Read_QuickView_AlarmSilenceBtnAcknowledgment, Result)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' An audible cue; the frequency and length of the Windows beep cannot be set here, so this
+    ''' is the system's default sound.
+    ''' </summary>
     Friend Sub Beep(ByVal Frequency As Integer, ByVal Duration As Integer)
+        System.Media.SystemSounds.Beep.Play()
     End Sub
 
     Friend Function fnAskForAndVerifyPasscode(ByVal Splash As splashShowProgress) As Boolean
@@ -141,7 +193,14 @@ Partial Public Class fclsMain
     Friend Sub DoChangeHighLighting(ByVal ChangedControl As Control, ByVal HighLight As Boolean)
     End Sub
 
+    ''' <summary>
+    ''' Lists every known model in the model combo, keeping the chosen one when asked to.
+    ''' </summary>
     Friend Sub LoadInverterModelsToInverterModelCombobox(ByVal KeepSelection As Boolean)
+        Dim SelectedModel As String = cbInverterModel.Text
+        cbInverterModel.Items.Clear()
+        cbInverterModel.Items.AddRange(SP_PRO_ModelNumbers)
+        If KeepSelection Then cbInverterModel.Text = SelectedModel
     End Sub
 
     Friend Function fnBatteryTypeIsManagedBMS() As Boolean

@@ -23,8 +23,8 @@ Module mFileAndFolderFunctions
     ''' <summary>
     ''' Only the last name is stripped: "DataLogging\SP0511\Charge_Volts_E1.csv" becomes
     ''' "DataLogging\SP0511". A trailing backslash counts as an empty last name, so "C:\A\" becomes
-    ''' "C:\A". Empty input returns empty. A non-empty path must contain a backslash, or the index
-    ''' runs below zero and throws.
+    ''' "C:\A". A forward slash separates names as a backslash does. Empty input returns empty. A
+    ''' non-empty path must contain a separator, or the index runs below zero and throws.
     ''' </summary>
     Public Function fnRemoveLastNameFromPath(ByVal FileOrFolderPath As String) As String
 
@@ -41,7 +41,7 @@ Module mFileAndFolderFunctions
 
             i = FileOrFolderPath.Length - 1
 
-            Do Until FileOrFolderPath(i) = "\"c
+            Do Until FileOrFolderPath(i) = "\"c OrElse FileOrFolderPath(i) = "/"c
 
                 FileOrFolderPath = FileOrFolderPath.Remove(i)
                 i -= 1
@@ -104,8 +104,9 @@ Module mFileAndFolderFunctions
 
     ''' <summary>
     ''' Characters are prepended while scanning back, so the name keeps its order:
-    ''' "DataLogging\SP0511\Charge_Volts_E1.csv" gives "Charge_Volts_E1.csv". A trailing backslash
-    ''' returns "", and a path without any backslash throws.
+    ''' "DataLogging\SP0511\Charge_Volts_E1.csv" gives "Charge_Volts_E1.csv". A forward slash
+    ''' separates names as a backslash does. A trailing separator returns "", and a path without
+    ''' any separator throws.
     ''' </summary>
     Friend Function fnLastNameOfPath(ByVal FileOrFolderPath As String) As String
 
@@ -115,7 +116,7 @@ Module mFileAndFolderFunctions
         If FileOrFolderPath <> "" Then
 
             Dim i2 As Integer = FileOrFolderPath.Length - 1
-            Do Until FileOrFolderPath(i2) = "\"c
+            Do Until FileOrFolderPath(i2) = "\"c OrElse FileOrFolderPath(i2) = "/"c
                 LastName = LastName.PadLeft(LastName.Length + 1, FileOrFolderPath(i2))
                 i2 -= 1
             Loop
