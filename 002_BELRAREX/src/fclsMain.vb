@@ -82,24 +82,7 @@ Partial Public Class fclsMain
         mServiceTab.SetState(NewStatus)
     End Sub
 
-    Friend Sub UpdateConnectionSettings()
-    End Sub
-
     Friend Sub KeepComputerAwake()
-    End Sub
-
-    Friend Sub BuildNativeUSBList(ByVal cb As ComboBox)
-    End Sub
-
-    Friend Function GetUsbDeviceIndex(ByVal cb As ComboBox) As Integer
-        Return -1
-    End Function
-
-    Friend Function USBShortModelFromFriendlyName(ByVal FriendlyName As String) As String
-        Return ""
-    End Function
-
-    Friend Sub UpdateUsbDeviceComboBoxFromUsbDeviceList(ByVal cb As ComboBox, ByVal SelectFirst As Boolean, ByVal ForFirmwareUpdate As Boolean)
     End Sub
 
     ''' <summary>Last press word read back from a front-panel button register.</summary>
@@ -186,13 +169,6 @@ Partial Public Class fclsMain
         Return DefaultName
     End Function
 
-    Friend Function CheckConfigurationIsOkBeforeSavingToArray() As Boolean
-        Return True
-    End Function
-
-    Friend Sub DoChangeHighLighting(ByVal ChangedControl As Control, ByVal HighLight As Boolean)
-    End Sub
-
     ''' <summary>
     ''' Lists every known model in the model combo, keeping the chosen one when asked to.
     ''' </summary>
@@ -203,103 +179,12 @@ Partial Public Class fclsMain
         If KeepSelection Then cbInverterModel.Text = SelectedModel
     End Sub
 
-    Friend Function fnBatteryTypeIsManagedBMS() As Boolean
-        Return False
-    End Function
-
-    Friend Sub AdjustBatteryTypeItemListForBatterylessMode()
-    End Sub
-
-    Friend Sub AdjustSocSettings()
-    End Sub
-
-    Friend Sub AllowAcCoupledInverterControlSettings()
-    End Sub
-
-    Friend Sub AllowGridBackupSettings()
-    End Sub
-
-    Friend Sub DisallowSystemSchedulesForNonSolarHybrid()
-    End Sub
-
-    Friend Sub EnableOrDisableConstantVarSettings()
-    End Sub
-
-    Friend Sub EnableOrDisableExternalCTRatio()
-    End Sub
-
-    Friend Sub EnableOrDisableFrequencyMode()
-    End Sub
-
-    Friend Sub EnableOrDisableInstallerOnlyServiceSettings()
-    End Sub
-
-    Friend Sub EnableOrDisableInverterDisconnect()
-    End Sub
-
-    Friend Sub EnableOrDisableModbus()
-    End Sub
-
-    Friend Sub EnableOrDisablePowerFactorSettings()
-    End Sub
-
-    Friend Sub EnableOrDisableSettingsAndReadingsByBatterylessMode()
-    End Sub
-
-    Friend Sub SetMaximumAssertPowerAndEnergy(ByVal InverterModel As String)
-    End Sub
-
-    Friend Sub TweakKacoPortOptions()
-    End Sub
-
-    Friend Sub UpdateUnitSuffixForAllControls()
-    End Sub
-
-    Friend Sub cbSystemSchedule1Enable_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-    End Sub
-
-    Friend Sub cbSystemSchedule2Enable_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-    End Sub
-
-    Friend Sub cbSystemSchedule3Enable_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-    End Sub
-
-    Friend Sub cbSystemSchedule4Enable_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-    End Sub
-
-    Friend Sub cbSystemSchedule5Enable_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-    End Sub
-
-    Friend Sub cbSystemSchedule6Enable_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-    End Sub
-
-    Friend Sub cbSystemSchedule7Enable_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-    End Sub
-
-    Friend Sub cbSystemSchedule8Enable_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-    End Sub
 #End Region
 
 #Region "Display"
     Friend Sub DisplayHelpDoc(ByVal NamedDestination As String)
     End Sub
 
-    Friend Sub ShowOrHideKacoDataviewGroupBoxes(ByVal DisplayControlNameForDebug As Boolean)
-    End Sub
-
-    Friend Sub ShowOrHideMultiPhaseSelector()
-    End Sub
-
-    Friend Sub ShowOrHideUnreleasedAMPFeatures()
-    End Sub
-
-    Friend Function getTextOfInputHeadingLabel(ByVal Page As TabPage, ByVal cb As ComboBox) As String
-        Return cb.Text
-    End Function
-
-    Friend Function GetTextOfOutputHeadingLabel(ByVal Page As TabPage, ByVal cb As ComboBox) As String
-        Return cb.Text
-    End Function
 #End Region
 
 End Class
