@@ -194,7 +194,7 @@ Public Class MRUManager
                 ' the new list of updated Mru entries.
                 ' Note that we start with 0 and update in ascending
                 ' numeric ascending order
-                For i = 0 To p - 1
+                For i = 0 To Math.Min(p, MaximumFileHistory + 1) - 1
                     ' For example, 0:A, 1:B, 2:C with B added gives idx = 1 and writes 0:B, 1:A,
                     ' 2:C.
                     RegKey.SetValue(i.ToString, MruEntries(i))

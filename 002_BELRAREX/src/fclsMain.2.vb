@@ -37,6 +37,7 @@ Partial Public Class fclsMain
 
         MyWelrivikEntry = New mMyWelrivik.MyWelrivik(Me)
         mruManager = New MRUManager(mnuSite, RegistryPathUser, AddressOf mnuRecentSite_Click)
+        mnuSiteImport.Visible = AllowSPLWImport
 
         mFactory.CheckRAndDModeRegKey()
         subExtractEmbeddedImagesFromResources()
@@ -141,9 +142,6 @@ Partial Public Class fclsMain
         Colour_LightBlue = Color.FromArgb(153, 204, 255)
         Colour_Orange = Color.FromArgb(255, 153, 51)
         Colour_SPPROGO_Blue = Color.FromArgb(0, 112, 192)
-    End Sub
-
-    Private Sub mnuRecentSite_Click(ByVal sender As Object, ByVal e As EventArgs)
     End Sub
 
 End Class

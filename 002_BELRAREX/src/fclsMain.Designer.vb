@@ -2235,39 +2235,46 @@ Partial Class fclsMain
         Me.gbTimedAssertOutput = New System.Windows.Forms.GroupBox()
         Me.gbShunt1 = New System.Windows.Forms.GroupBox()
         Me.gbShunt2 = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_tabIoBattery = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn2_tabAC_Source = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn2_tabIoControl = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_tabInverter = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_tabAC_Source = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn2_tabIoBattery = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_tabInverter = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_tabIoControl = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn2_TabShunts = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_tabSystem = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn2_tabInverter = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_tabIoSchedule = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn3_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_tabSystem = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn2_tabSystem = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_tabIoBattery = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn3_tabSystem = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_tabIoBattery = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_tabInverter = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn1_tabIoSchedule = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_tabIoSchedule = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_tabIoControl = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn2_tabSystem = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn3_tabIoControl = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_tabAC_Source = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn2_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_TabShunts = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_tabIoControl = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn2_tabIoBattery = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn2_tabIoSchedule = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_tabInverter = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_TabShunts = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_tabIoSchedule = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn1_tabAC_Source = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn4_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_tabIoBattery = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_tabSystem = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_TabShunts = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn2_tabInverter = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_tabAC_Source = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_tabInverter = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_tabIoControl = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn2_tabIoControl = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_tabIoBattery = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_tabInverter = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn2_tabAC_Source = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn2_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_tabIoSchedule = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_tabIoBattery = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_tabAC_Source = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn4_TabShunts = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_TabShunts = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn2_tabIoSchedule = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn2_TabShunts = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_tabSystem = New System.Windows.Forms.GroupBox()
+        Me.mnuConfigNew = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuConfigOpen = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuConfigSave = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuConfigSaveAs = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuExit = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuFileToolStripSeparator = New System.Windows.Forms.ToolStripSeparator()
         Me.mnuFile = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuConfig = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuView = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuDownload = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuHelp = New System.Windows.Forms.ToolStripMenuItem()
@@ -3726,38 +3733,38 @@ Partial Class fclsMain
         Me.gbTimedAssertOutput.SuspendLayout()
         Me.gbShunt1.SuspendLayout()
         Me.gbShunt2.SuspendLayout()
-        Me.gbPhaseColumn1_tabIoBattery.SuspendLayout()
-        Me.gbPhaseColumn2_tabAC_Source.SuspendLayout()
-        Me.gbPhaseColumn2_tabIoControl.SuspendLayout()
-        Me.gbPhaseColumn1_tabInverter.SuspendLayout()
-        Me.gbPhaseColumn3_tabAC_Source.SuspendLayout()
-        Me.gbPhaseColumn2_tabIoBattery.SuspendLayout()
-        Me.gbPhaseColumn4_tabInverter.SuspendLayout()
-        Me.gbPhaseColumn1_tabIoControl.SuspendLayout()
-        Me.gbPhaseColumn2_TabShunts.SuspendLayout()
-        Me.gbPhaseColumn4_tabSystem.SuspendLayout()
-        Me.gbPhaseColumn2_tabInverter.SuspendLayout()
-        Me.gbPhaseColumn3_tabIoSchedule.SuspendLayout()
         Me.gbPhaseColumn3_tabMultiPhaseData.SuspendLayout()
-        Me.gbPhaseColumn1_tabSystem.SuspendLayout()
-        Me.gbPhaseColumn2_tabSystem.SuspendLayout()
-        Me.gbPhaseColumn3_tabIoBattery.SuspendLayout()
         Me.gbPhaseColumn3_tabSystem.SuspendLayout()
-        Me.gbPhaseColumn4_tabIoBattery.SuspendLayout()
-        Me.gbPhaseColumn3_tabInverter.SuspendLayout()
-        Me.gbPhaseColumn1_tabMultiPhaseData.SuspendLayout()
         Me.gbPhaseColumn1_tabIoSchedule.SuspendLayout()
-        Me.gbPhaseColumn4_tabIoSchedule.SuspendLayout()
-        Me.gbPhaseColumn4_tabIoControl.SuspendLayout()
+        Me.gbPhaseColumn2_tabSystem.SuspendLayout()
         Me.gbPhaseColumn3_tabIoControl.SuspendLayout()
-        Me.gbPhaseColumn4_tabAC_Source.SuspendLayout()
-        Me.gbPhaseColumn2_tabMultiPhaseData.SuspendLayout()
-        Me.gbPhaseColumn1_TabShunts.SuspendLayout()
+        Me.gbPhaseColumn4_tabIoControl.SuspendLayout()
+        Me.gbPhaseColumn2_tabIoBattery.SuspendLayout()
+        Me.gbPhaseColumn2_tabIoSchedule.SuspendLayout()
+        Me.gbPhaseColumn1_tabInverter.SuspendLayout()
+        Me.gbPhaseColumn3_TabShunts.SuspendLayout()
+        Me.gbPhaseColumn3_tabIoSchedule.SuspendLayout()
         Me.gbPhaseColumn1_tabAC_Source.SuspendLayout()
         Me.gbPhaseColumn4_tabMultiPhaseData.SuspendLayout()
+        Me.gbPhaseColumn3_tabIoBattery.SuspendLayout()
+        Me.gbPhaseColumn4_tabSystem.SuspendLayout()
+        Me.gbPhaseColumn1_TabShunts.SuspendLayout()
+        Me.gbPhaseColumn2_tabInverter.SuspendLayout()
+        Me.gbPhaseColumn3_tabAC_Source.SuspendLayout()
+        Me.gbPhaseColumn3_tabInverter.SuspendLayout()
+        Me.gbPhaseColumn1_tabIoControl.SuspendLayout()
+        Me.gbPhaseColumn2_tabIoControl.SuspendLayout()
+        Me.gbPhaseColumn4_tabIoBattery.SuspendLayout()
+        Me.gbPhaseColumn4_tabInverter.SuspendLayout()
+        Me.gbPhaseColumn2_tabAC_Source.SuspendLayout()
+        Me.gbPhaseColumn2_tabMultiPhaseData.SuspendLayout()
+        Me.gbPhaseColumn4_tabIoSchedule.SuspendLayout()
+        Me.gbPhaseColumn1_tabIoBattery.SuspendLayout()
+        Me.gbPhaseColumn4_tabAC_Source.SuspendLayout()
+        Me.gbPhaseColumn1_tabMultiPhaseData.SuspendLayout()
         Me.gbPhaseColumn4_TabShunts.SuspendLayout()
-        Me.gbPhaseColumn3_TabShunts.SuspendLayout()
-        Me.gbPhaseColumn2_tabIoSchedule.SuspendLayout()
+        Me.gbPhaseColumn2_TabShunts.SuspendLayout()
+        Me.gbPhaseColumn1_tabSystem.SuspendLayout()
         Me.pnlFrontPanelEmulator.SuspendLayout()
         Me.pnlDisplayDataInQuickViewTab.SuspendLayout()
         CType(Me.picbACInputPreview, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -4150,7 +4157,7 @@ Partial Class fclsMain
         '
         'MenuStrip1
         '
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuFile, Me.mnuSite, Me.mnuView, Me.mnuDownload, Me.mnuHelp})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuFile, Me.mnuConfig, Me.mnuSite, Me.mnuView, Me.mnuDownload, Me.mnuHelp})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Size = New System.Drawing.Size(1184, 24)
@@ -4158,7 +4165,7 @@ Partial Class fclsMain
         '
         'mnuFile
         '
-        Me.mnuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuConnect, Me.GetConfigurationToolStripMenuItem, Me.SetConfigurationToolStripMenuItem})
+        Me.mnuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuConnect, Me.GetConfigurationToolStripMenuItem, Me.SetConfigurationToolStripMenuItem, Me.mnuFileToolStripSeparator, Me.mnuExit})
         Me.mnuFile.Name = "mnuFile"
         Me.mnuFile.Text = "&File"
         '
@@ -4176,6 +4183,41 @@ Partial Class fclsMain
         '
         Me.SetConfigurationToolStripMenuItem.Name = "SetConfigurationToolStripMenuItem"
         Me.SetConfigurationToolStripMenuItem.Text = "&Send Configuration"
+        '
+        'mnuFileToolStripSeparator
+        '
+        Me.mnuFileToolStripSeparator.Name = "mnuFileToolStripSeparator"
+        '
+        'mnuExit
+        '
+        Me.mnuExit.Name = "mnuExit"
+        Me.mnuExit.Text = "E&xit"
+        '
+        'mnuConfig
+        '
+        Me.mnuConfig.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuConfigNew, Me.mnuConfigOpen, Me.mnuConfigSave, Me.mnuConfigSaveAs})
+        Me.mnuConfig.Name = "mnuConfig"
+        Me.mnuConfig.Text = "&Configuration"
+        '
+        'mnuConfigNew
+        '
+        Me.mnuConfigNew.Name = "mnuConfigNew"
+        Me.mnuConfigNew.Text = "&New Configuration"
+        '
+        'mnuConfigOpen
+        '
+        Me.mnuConfigOpen.Name = "mnuConfigOpen"
+        Me.mnuConfigOpen.Text = "&Open Configuration..."
+        '
+        'mnuConfigSave
+        '
+        Me.mnuConfigSave.Name = "mnuConfigSave"
+        Me.mnuConfigSave.Text = "&Save Configuration"
+        '
+        'mnuConfigSaveAs
+        '
+        Me.mnuConfigSaveAs.Name = "mnuConfigSaveAs"
+        Me.mnuConfigSaveAs.Text = "Save Configuration &As..."
         '
         'mnuSite
         '
@@ -4699,10 +4741,10 @@ Partial Class fclsMain
         Me.tabInverter.Controls.Add(Me.lblEnableIOCS_PrimarySource)
         Me.tabInverter.Controls.Add(Me.lblMultiplePhase)
         Me.tabInverter.Controls.Add(Me.tbConfigFilePathInConfig)
-        Me.tabInverter.Controls.Add(Me.gbPhaseColumn3_tabInverter)
         Me.tabInverter.Controls.Add(Me.gbPhaseColumn1_tabInverter)
-        Me.tabInverter.Controls.Add(Me.gbPhaseColumn2_tabInverter)
         Me.tabInverter.Controls.Add(Me.gbPhaseColumn4_tabInverter)
+        Me.tabInverter.Controls.Add(Me.gbPhaseColumn2_tabInverter)
+        Me.tabInverter.Controls.Add(Me.gbPhaseColumn3_tabInverter)
         Me.tabInverter.Controls.Add(Me.Label163)
         Me.tabInverter.Controls.Add(Me.Label164)
         Me.tabInverter.Controls.Add(Me.Label165)
@@ -5326,10 +5368,10 @@ Partial Class fclsMain
         Me.tabSystem.Controls.Add(Me.lblAcCoupledFrequencyRampLimit)
         Me.tabSystem.Controls.Add(Me.lblAcCoupledFrequencyRampLimitRange)
         Me.tabSystem.Controls.Add(Me.lblEnableIOCS_VoltVar)
-        Me.tabSystem.Controls.Add(Me.gbPhaseColumn2_tabSystem)
-        Me.tabSystem.Controls.Add(Me.gbPhaseColumn3_tabSystem)
         Me.tabSystem.Controls.Add(Me.gbPhaseColumn4_tabSystem)
         Me.tabSystem.Controls.Add(Me.gbPhaseColumn1_tabSystem)
+        Me.tabSystem.Controls.Add(Me.gbPhaseColumn2_tabSystem)
+        Me.tabSystem.Controls.Add(Me.gbPhaseColumn3_tabSystem)
         Me.tabSystem.Controls.Add(Me.Label385)
         Me.tabSystem.Controls.Add(Me.Label386)
         Me.tabSystem.Controls.Add(Me.Label387)
@@ -5380,10 +5422,10 @@ Partial Class fclsMain
         '
         'TabShunts
         '
-        Me.TabShunts.Controls.Add(Me.gbPhaseColumn3_TabShunts)
         Me.TabShunts.Controls.Add(Me.gbPhaseColumn2_TabShunts)
-        Me.TabShunts.Controls.Add(Me.gbPhaseColumn4_TabShunts)
         Me.TabShunts.Controls.Add(Me.gbPhaseColumn1_TabShunts)
+        Me.TabShunts.Controls.Add(Me.gbPhaseColumn4_TabShunts)
+        Me.TabShunts.Controls.Add(Me.gbPhaseColumn3_TabShunts)
         Me.TabShunts.AutoScroll = True
         Me.TabShunts.Location = New System.Drawing.Point(4, 22)
         Me.TabShunts.Name = "TabShunts"
@@ -5465,10 +5507,10 @@ Partial Class fclsMain
         Me.tabIoControl.Controls.Add(Me.lblInverterLockoutInput)
         Me.tabIoControl.Controls.Add(Me.lblInverterLockoutInputEdge)
         Me.tabIoControl.Controls.Add(Me.pnlWiringDiagramPictureConfig)
-        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn4_tabIoControl)
         Me.tabIoControl.Controls.Add(Me.gbPhaseColumn2_tabIoControl)
-        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn3_tabIoControl)
         Me.tabIoControl.Controls.Add(Me.gbPhaseColumn1_tabIoControl)
+        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn4_tabIoControl)
+        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn3_tabIoControl)
         Me.tabIoControl.Controls.Add(Me.Label481)
         Me.tabIoControl.Controls.Add(Me.Label482)
         Me.tabIoControl.Controls.Add(Me.Label483)
@@ -5526,8 +5568,8 @@ Partial Class fclsMain
         Me.tabIoBattery.Controls.Add(Me.lblEqualiseInputEdge)
         Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn1_tabIoBattery)
         Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn2_tabIoBattery)
-        Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn4_tabIoBattery)
         Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn3_tabIoBattery)
+        Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn4_tabIoBattery)
         Me.tabIoBattery.Controls.Add(Me.Label548)
         Me.tabIoBattery.Controls.Add(Me.Label549)
         Me.tabIoBattery.Controls.Add(Me.Label550)
@@ -5561,10 +5603,10 @@ Partial Class fclsMain
         Me.tabIoSchedule.Controls.Add(Me.cbShutdownTimeSchedule4Day)
         Me.tabIoSchedule.Controls.Add(Me.dtpShutdownTimeSchedule4StartTime)
         Me.tabIoSchedule.Controls.Add(Me.dtpShutdownTimeSchedule4StopTime)
-        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn4_tabIoSchedule)
-        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn1_tabIoSchedule)
-        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn2_tabIoSchedule)
         Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn3_tabIoSchedule)
+        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn1_tabIoSchedule)
+        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn4_tabIoSchedule)
+        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn2_tabIoSchedule)
         Me.tabIoSchedule.Controls.Add(Me.Label622)
         Me.tabIoSchedule.Controls.Add(Me.Label623)
         Me.tabIoSchedule.Controls.Add(Me.Label624)
@@ -6507,9 +6549,9 @@ Partial Class fclsMain
         Me.tabMultiPhaseData.Controls.Add(Me.tbMultiInputAcHz)
         Me.tabMultiPhaseData.Controls.Add(Me.tbMultiInvFreq)
         Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn3_tabMultiPhaseData)
-        Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn4_tabMultiPhaseData)
         Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn1_tabMultiPhaseData)
         Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn2_tabMultiPhaseData)
+        Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn4_tabMultiPhaseData)
         Me.tabMultiPhaseData.Controls.Add(Me.Label1178)
         Me.tabMultiPhaseData.Controls.Add(Me.Label1179)
         Me.tabMultiPhaseData.Controls.Add(Me.Label1180)
@@ -26137,23 +26179,15 @@ Partial Class fclsMain
         Me.gbShunt2.Size = New System.Drawing.Size(442, 100)
         Me.gbShunt2.TabIndex = 1
         '
-        'gbPhaseColumn4_tabIoSchedule
+        'gbPhaseColumn1_tabIoBattery
         '
-        Me.gbPhaseColumn4_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L4)
-        Me.gbPhaseColumn4_tabIoSchedule.Text = "L4"
-        Me.gbPhaseColumn4_tabIoSchedule.Location = New System.Drawing.Point(1164, 154)
-        Me.gbPhaseColumn4_tabIoSchedule.Name = "gbPhaseColumn4_tabIoSchedule"
-        Me.gbPhaseColumn4_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
-        Me.gbPhaseColumn4_tabIoSchedule.TabIndex = 16
-        '
-        'gbPhaseColumn2_tabSystem
-        '
-        Me.gbPhaseColumn2_tabSystem.Controls.Add(Me.gbStringInverter_L2)
-        Me.gbPhaseColumn2_tabSystem.Text = "L2"
-        Me.gbPhaseColumn2_tabSystem.Location = New System.Drawing.Point(392, 1091)
-        Me.gbPhaseColumn2_tabSystem.Name = "gbPhaseColumn2_tabSystem"
-        Me.gbPhaseColumn2_tabSystem.Size = New System.Drawing.Size(378, 132)
-        Me.gbPhaseColumn2_tabSystem.TabIndex = 83
+        Me.gbPhaseColumn1_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs)
+        Me.gbPhaseColumn1_tabIoBattery.Controls.Add(Me.gbBatteryOutput)
+        Me.gbPhaseColumn1_tabIoBattery.Text = "L1"
+        Me.gbPhaseColumn1_tabIoBattery.Location = New System.Drawing.Point(6, 130)
+        Me.gbPhaseColumn1_tabIoBattery.Name = "gbPhaseColumn1_tabIoBattery"
+        Me.gbPhaseColumn1_tabIoBattery.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn1_tabIoBattery.TabIndex = 22
         '
         'gbPhaseColumn2_tabAC_Source
         '
@@ -26165,79 +26199,6 @@ Partial Class fclsMain
         Me.gbPhaseColumn2_tabAC_Source.Name = "gbPhaseColumn2_tabAC_Source"
         Me.gbPhaseColumn2_tabAC_Source.Size = New System.Drawing.Size(362, 52)
         Me.gbPhaseColumn2_tabAC_Source.TabIndex = 59
-        '
-        'gbPhaseColumn3_TabShunts
-        '
-        Me.gbPhaseColumn3_TabShunts.Controls.Add(Me.gbShunt1_L3)
-        Me.gbPhaseColumn3_TabShunts.Controls.Add(Me.gbShunt2_L3)
-        Me.gbPhaseColumn3_TabShunts.Text = "L3"
-        Me.gbPhaseColumn3_TabShunts.Location = New System.Drawing.Point(858, 6)
-        Me.gbPhaseColumn3_TabShunts.Name = "gbPhaseColumn3_TabShunts"
-        Me.gbPhaseColumn3_TabShunts.Size = New System.Drawing.Size(378, 236)
-        Me.gbPhaseColumn3_TabShunts.TabIndex = 0
-        '
-        'gbPhaseColumn3_tabInverter
-        '
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L3)
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbPort2Baudrate_L3)
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L3)
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label157)
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label158)
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label159)
-        Me.gbPhaseColumn3_tabInverter.Text = "L3"
-        Me.gbPhaseColumn3_tabInverter.Location = New System.Drawing.Point(746, 610)
-        Me.gbPhaseColumn3_tabInverter.Name = "gbPhaseColumn3_tabInverter"
-        Me.gbPhaseColumn3_tabInverter.Size = New System.Drawing.Size(362, 100)
-        Me.gbPhaseColumn3_tabInverter.TabIndex = 43
-        '
-        'gbPhaseColumn4_tabIoControl
-        '
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput_L4)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.cbBackupSelectOutput_L4)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput_L4)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.gbAnalogControl_L4)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.gbACLoadOutputs_L4)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.lblAcSourceInToleranceOutput_L4)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.lblBackupSelectOutput_L4)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.Label478)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.Label479)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.Label480)
-        Me.gbPhaseColumn4_tabIoControl.Text = "L4"
-        Me.gbPhaseColumn4_tabIoControl.Location = New System.Drawing.Point(1164, 250)
-        Me.gbPhaseColumn4_tabIoControl.Name = "gbPhaseColumn4_tabIoControl"
-        Me.gbPhaseColumn4_tabIoControl.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn4_tabIoControl.TabIndex = 37
-        '
-        'gbPhaseColumn3_tabSystem
-        '
-        Me.gbPhaseColumn3_tabSystem.Controls.Add(Me.gbStringInverter_L3)
-        Me.gbPhaseColumn3_tabSystem.Text = "L3"
-        Me.gbPhaseColumn3_tabSystem.Location = New System.Drawing.Point(778, 1091)
-        Me.gbPhaseColumn3_tabSystem.Name = "gbPhaseColumn3_tabSystem"
-        Me.gbPhaseColumn3_tabSystem.Size = New System.Drawing.Size(378, 132)
-        Me.gbPhaseColumn3_tabSystem.TabIndex = 84
-        '
-        'gbPhaseColumn3_tabMultiPhaseData
-        '
-        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L3)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L3)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.Label1174)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.Label1175)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Text = "L3"
-        Me.gbPhaseColumn3_tabMultiPhaseData.Location = New System.Drawing.Point(666, 463)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Name = "gbPhaseColumn3_tabMultiPhaseData"
-        Me.gbPhaseColumn3_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
-        Me.gbPhaseColumn3_tabMultiPhaseData.TabIndex = 56
-        '
-        'gbPhaseColumn2_TabShunts
-        '
-        Me.gbPhaseColumn2_TabShunts.Controls.Add(Me.gbShunt1_L2)
-        Me.gbPhaseColumn2_TabShunts.Controls.Add(Me.gbShunt2_L2)
-        Me.gbPhaseColumn2_TabShunts.Text = "L2"
-        Me.gbPhaseColumn2_TabShunts.Location = New System.Drawing.Point(472, 6)
-        Me.gbPhaseColumn2_TabShunts.Name = "gbPhaseColumn2_TabShunts"
-        Me.gbPhaseColumn2_TabShunts.Size = New System.Drawing.Size(378, 236)
-        Me.gbPhaseColumn2_TabShunts.TabIndex = 1
         '
         'gbPhaseColumn2_tabIoControl
         '
@@ -26255,7 +26216,7 @@ Partial Class fclsMain
         Me.gbPhaseColumn2_tabIoControl.Location = New System.Drawing.Point(392, 250)
         Me.gbPhaseColumn2_tabIoControl.Name = "gbPhaseColumn2_tabIoControl"
         Me.gbPhaseColumn2_tabIoControl.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn2_tabIoControl.TabIndex = 38
+        Me.gbPhaseColumn2_tabIoControl.TabIndex = 37
         '
         'gbPhaseColumn1_tabInverter
         '
@@ -26269,29 +26230,7 @@ Partial Class fclsMain
         Me.gbPhaseColumn1_tabInverter.Location = New System.Drawing.Point(6, 610)
         Me.gbPhaseColumn1_tabInverter.Name = "gbPhaseColumn1_tabInverter"
         Me.gbPhaseColumn1_tabInverter.Size = New System.Drawing.Size(362, 100)
-        Me.gbPhaseColumn1_tabInverter.TabIndex = 44
-        '
-        'gbPhaseColumn4_tabMultiPhaseData
-        '
-        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L4)
-        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L4)
-        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.Label1176)
-        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.Label1177)
-        Me.gbPhaseColumn4_tabMultiPhaseData.Text = "L4"
-        Me.gbPhaseColumn4_tabMultiPhaseData.Location = New System.Drawing.Point(996, 463)
-        Me.gbPhaseColumn4_tabMultiPhaseData.Name = "gbPhaseColumn4_tabMultiPhaseData"
-        Me.gbPhaseColumn4_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
-        Me.gbPhaseColumn4_tabMultiPhaseData.TabIndex = 57
-        '
-        'gbPhaseColumn1_tabIoBattery
-        '
-        Me.gbPhaseColumn1_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs)
-        Me.gbPhaseColumn1_tabIoBattery.Controls.Add(Me.gbBatteryOutput)
-        Me.gbPhaseColumn1_tabIoBattery.Text = "L1"
-        Me.gbPhaseColumn1_tabIoBattery.Location = New System.Drawing.Point(6, 130)
-        Me.gbPhaseColumn1_tabIoBattery.Name = "gbPhaseColumn1_tabIoBattery"
-        Me.gbPhaseColumn1_tabIoBattery.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn1_tabIoBattery.TabIndex = 22
+        Me.gbPhaseColumn1_tabInverter.TabIndex = 43
         '
         'gbPhaseColumn3_tabAC_Source
         '
@@ -26303,6 +26242,209 @@ Partial Class fclsMain
         Me.gbPhaseColumn3_tabAC_Source.Name = "gbPhaseColumn3_tabAC_Source"
         Me.gbPhaseColumn3_tabAC_Source.Size = New System.Drawing.Size(362, 52)
         Me.gbPhaseColumn3_tabAC_Source.TabIndex = 60
+        '
+        'gbPhaseColumn2_tabIoBattery
+        '
+        Me.gbPhaseColumn2_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L2)
+        Me.gbPhaseColumn2_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L2)
+        Me.gbPhaseColumn2_tabIoBattery.Text = "L2"
+        Me.gbPhaseColumn2_tabIoBattery.Location = New System.Drawing.Point(392, 130)
+        Me.gbPhaseColumn2_tabIoBattery.Name = "gbPhaseColumn2_tabIoBattery"
+        Me.gbPhaseColumn2_tabIoBattery.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn2_tabIoBattery.TabIndex = 23
+        '
+        'gbPhaseColumn4_tabInverter
+        '
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L4)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbPort2Baudrate_L4)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L4)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label160)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label161)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label162)
+        Me.gbPhaseColumn4_tabInverter.Text = "L4"
+        Me.gbPhaseColumn4_tabInverter.Location = New System.Drawing.Point(1116, 610)
+        Me.gbPhaseColumn4_tabInverter.Name = "gbPhaseColumn4_tabInverter"
+        Me.gbPhaseColumn4_tabInverter.Size = New System.Drawing.Size(362, 100)
+        Me.gbPhaseColumn4_tabInverter.TabIndex = 44
+        '
+        'gbPhaseColumn1_tabIoControl
+        '
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbBackupSelectOutput)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.lblAcCoupledAlarmOutput)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.gbAnalogControl)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.gbACLoadOutputs)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.Label443)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.Label444)
+        Me.gbPhaseColumn1_tabIoControl.Text = "L1"
+        Me.gbPhaseColumn1_tabIoControl.Location = New System.Drawing.Point(6, 250)
+        Me.gbPhaseColumn1_tabIoControl.Name = "gbPhaseColumn1_tabIoControl"
+        Me.gbPhaseColumn1_tabIoControl.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn1_tabIoControl.TabIndex = 38
+        '
+        'gbPhaseColumn2_TabShunts
+        '
+        Me.gbPhaseColumn2_TabShunts.Controls.Add(Me.gbShunt1_L2)
+        Me.gbPhaseColumn2_TabShunts.Controls.Add(Me.gbShunt2_L2)
+        Me.gbPhaseColumn2_TabShunts.Text = "L2"
+        Me.gbPhaseColumn2_TabShunts.Location = New System.Drawing.Point(472, 6)
+        Me.gbPhaseColumn2_TabShunts.Name = "gbPhaseColumn2_TabShunts"
+        Me.gbPhaseColumn2_TabShunts.Size = New System.Drawing.Size(378, 236)
+        Me.gbPhaseColumn2_TabShunts.TabIndex = 0
+        '
+        'gbPhaseColumn4_tabSystem
+        '
+        Me.gbPhaseColumn4_tabSystem.Controls.Add(Me.gbStringInverter_L4)
+        Me.gbPhaseColumn4_tabSystem.Text = "L4"
+        Me.gbPhaseColumn4_tabSystem.Location = New System.Drawing.Point(1164, 1091)
+        Me.gbPhaseColumn4_tabSystem.Name = "gbPhaseColumn4_tabSystem"
+        Me.gbPhaseColumn4_tabSystem.Size = New System.Drawing.Size(378, 132)
+        Me.gbPhaseColumn4_tabSystem.TabIndex = 83
+        '
+        'gbPhaseColumn2_tabInverter
+        '
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L2)
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbPort2Baudrate_L2)
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L2)
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label154)
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label155)
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label156)
+        Me.gbPhaseColumn2_tabInverter.Text = "L2"
+        Me.gbPhaseColumn2_tabInverter.Location = New System.Drawing.Point(376, 610)
+        Me.gbPhaseColumn2_tabInverter.Name = "gbPhaseColumn2_tabInverter"
+        Me.gbPhaseColumn2_tabInverter.Size = New System.Drawing.Size(362, 100)
+        Me.gbPhaseColumn2_tabInverter.TabIndex = 45
+        '
+        'gbPhaseColumn3_tabIoSchedule
+        '
+        Me.gbPhaseColumn3_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L3)
+        Me.gbPhaseColumn3_tabIoSchedule.Text = "L3"
+        Me.gbPhaseColumn3_tabIoSchedule.Location = New System.Drawing.Point(778, 154)
+        Me.gbPhaseColumn3_tabIoSchedule.Name = "gbPhaseColumn3_tabIoSchedule"
+        Me.gbPhaseColumn3_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
+        Me.gbPhaseColumn3_tabIoSchedule.TabIndex = 16
+        '
+        'gbPhaseColumn3_tabMultiPhaseData
+        '
+        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L3)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L3)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.Label1174)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.Label1175)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Text = "L3"
+        Me.gbPhaseColumn3_tabMultiPhaseData.Location = New System.Drawing.Point(666, 463)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Name = "gbPhaseColumn3_tabMultiPhaseData"
+        Me.gbPhaseColumn3_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
+        Me.gbPhaseColumn3_tabMultiPhaseData.TabIndex = 56
+        '
+        'gbPhaseColumn1_tabSystem
+        '
+        Me.gbPhaseColumn1_tabSystem.Controls.Add(Me.gbStringInverter)
+        Me.gbPhaseColumn1_tabSystem.Text = "L1"
+        Me.gbPhaseColumn1_tabSystem.Location = New System.Drawing.Point(6, 1091)
+        Me.gbPhaseColumn1_tabSystem.Name = "gbPhaseColumn1_tabSystem"
+        Me.gbPhaseColumn1_tabSystem.Size = New System.Drawing.Size(378, 132)
+        Me.gbPhaseColumn1_tabSystem.TabIndex = 84
+        '
+        'gbPhaseColumn2_tabSystem
+        '
+        Me.gbPhaseColumn2_tabSystem.Controls.Add(Me.gbStringInverter_L2)
+        Me.gbPhaseColumn2_tabSystem.Text = "L2"
+        Me.gbPhaseColumn2_tabSystem.Location = New System.Drawing.Point(392, 1091)
+        Me.gbPhaseColumn2_tabSystem.Name = "gbPhaseColumn2_tabSystem"
+        Me.gbPhaseColumn2_tabSystem.Size = New System.Drawing.Size(378, 132)
+        Me.gbPhaseColumn2_tabSystem.TabIndex = 85
+        '
+        'gbPhaseColumn3_tabIoBattery
+        '
+        Me.gbPhaseColumn3_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L3)
+        Me.gbPhaseColumn3_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L3)
+        Me.gbPhaseColumn3_tabIoBattery.Text = "L3"
+        Me.gbPhaseColumn3_tabIoBattery.Location = New System.Drawing.Point(778, 130)
+        Me.gbPhaseColumn3_tabIoBattery.Name = "gbPhaseColumn3_tabIoBattery"
+        Me.gbPhaseColumn3_tabIoBattery.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn3_tabIoBattery.TabIndex = 24
+        '
+        'gbPhaseColumn3_tabSystem
+        '
+        Me.gbPhaseColumn3_tabSystem.Controls.Add(Me.gbStringInverter_L3)
+        Me.gbPhaseColumn3_tabSystem.Text = "L3"
+        Me.gbPhaseColumn3_tabSystem.Location = New System.Drawing.Point(778, 1091)
+        Me.gbPhaseColumn3_tabSystem.Name = "gbPhaseColumn3_tabSystem"
+        Me.gbPhaseColumn3_tabSystem.Size = New System.Drawing.Size(378, 132)
+        Me.gbPhaseColumn3_tabSystem.TabIndex = 86
+        '
+        'gbPhaseColumn4_tabIoBattery
+        '
+        Me.gbPhaseColumn4_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L4)
+        Me.gbPhaseColumn4_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L4)
+        Me.gbPhaseColumn4_tabIoBattery.Text = "L4"
+        Me.gbPhaseColumn4_tabIoBattery.Location = New System.Drawing.Point(1164, 130)
+        Me.gbPhaseColumn4_tabIoBattery.Name = "gbPhaseColumn4_tabIoBattery"
+        Me.gbPhaseColumn4_tabIoBattery.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn4_tabIoBattery.TabIndex = 25
+        '
+        'gbPhaseColumn3_tabInverter
+        '
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L3)
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbPort2Baudrate_L3)
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L3)
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label157)
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label158)
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label159)
+        Me.gbPhaseColumn3_tabInverter.Text = "L3"
+        Me.gbPhaseColumn3_tabInverter.Location = New System.Drawing.Point(746, 610)
+        Me.gbPhaseColumn3_tabInverter.Name = "gbPhaseColumn3_tabInverter"
+        Me.gbPhaseColumn3_tabInverter.Size = New System.Drawing.Size(362, 100)
+        Me.gbPhaseColumn3_tabInverter.TabIndex = 46
+        '
+        'gbPhaseColumn1_tabMultiPhaseData
+        '
+        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L1)
+        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L1)
+        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.Label1170)
+        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.Label1171)
+        Me.gbPhaseColumn1_tabMultiPhaseData.Text = "L1"
+        Me.gbPhaseColumn1_tabMultiPhaseData.Location = New System.Drawing.Point(6, 463)
+        Me.gbPhaseColumn1_tabMultiPhaseData.Name = "gbPhaseColumn1_tabMultiPhaseData"
+        Me.gbPhaseColumn1_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
+        Me.gbPhaseColumn1_tabMultiPhaseData.TabIndex = 57
+        '
+        'gbPhaseColumn1_tabIoSchedule
+        '
+        Me.gbPhaseColumn1_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput)
+        Me.gbPhaseColumn1_tabIoSchedule.Text = "L1"
+        Me.gbPhaseColumn1_tabIoSchedule.Location = New System.Drawing.Point(6, 154)
+        Me.gbPhaseColumn1_tabIoSchedule.Name = "gbPhaseColumn1_tabIoSchedule"
+        Me.gbPhaseColumn1_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
+        Me.gbPhaseColumn1_tabIoSchedule.TabIndex = 17
+        '
+        'gbPhaseColumn4_tabIoSchedule
+        '
+        Me.gbPhaseColumn4_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L4)
+        Me.gbPhaseColumn4_tabIoSchedule.Text = "L4"
+        Me.gbPhaseColumn4_tabIoSchedule.Location = New System.Drawing.Point(1164, 154)
+        Me.gbPhaseColumn4_tabIoSchedule.Name = "gbPhaseColumn4_tabIoSchedule"
+        Me.gbPhaseColumn4_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
+        Me.gbPhaseColumn4_tabIoSchedule.TabIndex = 18
+        '
+        'gbPhaseColumn4_tabIoControl
+        '
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput_L4)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.cbBackupSelectOutput_L4)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput_L4)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.gbAnalogControl_L4)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.gbACLoadOutputs_L4)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.lblAcSourceInToleranceOutput_L4)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.lblBackupSelectOutput_L4)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.Label478)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.Label479)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.Label480)
+        Me.gbPhaseColumn4_tabIoControl.Text = "L4"
+        Me.gbPhaseColumn4_tabIoControl.Location = New System.Drawing.Point(1164, 250)
+        Me.gbPhaseColumn4_tabIoControl.Name = "gbPhaseColumn4_tabIoControl"
+        Me.gbPhaseColumn4_tabIoControl.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn4_tabIoControl.TabIndex = 39
         '
         'gbPhaseColumn3_tabIoControl
         '
@@ -26320,25 +26462,7 @@ Partial Class fclsMain
         Me.gbPhaseColumn3_tabIoControl.Location = New System.Drawing.Point(778, 250)
         Me.gbPhaseColumn3_tabIoControl.Name = "gbPhaseColumn3_tabIoControl"
         Me.gbPhaseColumn3_tabIoControl.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn3_tabIoControl.TabIndex = 39
-        '
-        'gbPhaseColumn1_tabIoSchedule
-        '
-        Me.gbPhaseColumn1_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput)
-        Me.gbPhaseColumn1_tabIoSchedule.Text = "L1"
-        Me.gbPhaseColumn1_tabIoSchedule.Location = New System.Drawing.Point(6, 154)
-        Me.gbPhaseColumn1_tabIoSchedule.Name = "gbPhaseColumn1_tabIoSchedule"
-        Me.gbPhaseColumn1_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
-        Me.gbPhaseColumn1_tabIoSchedule.TabIndex = 17
-        '
-        'gbPhaseColumn4_tabSystem
-        '
-        Me.gbPhaseColumn4_tabSystem.Controls.Add(Me.gbStringInverter_L4)
-        Me.gbPhaseColumn4_tabSystem.Text = "L4"
-        Me.gbPhaseColumn4_tabSystem.Location = New System.Drawing.Point(1164, 1091)
-        Me.gbPhaseColumn4_tabSystem.Name = "gbPhaseColumn4_tabSystem"
-        Me.gbPhaseColumn4_tabSystem.Size = New System.Drawing.Size(378, 132)
-        Me.gbPhaseColumn4_tabSystem.TabIndex = 85
+        Me.gbPhaseColumn3_tabIoControl.TabIndex = 40
         '
         'gbPhaseColumn4_tabAC_Source
         '
@@ -26351,6 +26475,28 @@ Partial Class fclsMain
         Me.gbPhaseColumn4_tabAC_Source.Size = New System.Drawing.Size(362, 52)
         Me.gbPhaseColumn4_tabAC_Source.TabIndex = 61
         '
+        'gbPhaseColumn2_tabMultiPhaseData
+        '
+        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L2)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L2)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.Label1172)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.Label1173)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Text = "L2"
+        Me.gbPhaseColumn2_tabMultiPhaseData.Location = New System.Drawing.Point(336, 463)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Name = "gbPhaseColumn2_tabMultiPhaseData"
+        Me.gbPhaseColumn2_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
+        Me.gbPhaseColumn2_tabMultiPhaseData.TabIndex = 58
+        '
+        'gbPhaseColumn1_TabShunts
+        '
+        Me.gbPhaseColumn1_TabShunts.Controls.Add(Me.gbShunt1)
+        Me.gbPhaseColumn1_TabShunts.Controls.Add(Me.gbShunt2)
+        Me.gbPhaseColumn1_TabShunts.Text = "L1"
+        Me.gbPhaseColumn1_TabShunts.Location = New System.Drawing.Point(6, 6)
+        Me.gbPhaseColumn1_TabShunts.Name = "gbPhaseColumn1_TabShunts"
+        Me.gbPhaseColumn1_TabShunts.Size = New System.Drawing.Size(458, 236)
+        Me.gbPhaseColumn1_TabShunts.TabIndex = 1
+        '
         'gbPhaseColumn1_tabAC_Source
         '
         Me.gbPhaseColumn1_tabAC_Source.Controls.Add(Me.cbRemoteAcInputContactor)
@@ -26361,29 +26507,17 @@ Partial Class fclsMain
         Me.gbPhaseColumn1_tabAC_Source.Size = New System.Drawing.Size(362, 52)
         Me.gbPhaseColumn1_tabAC_Source.TabIndex = 62
         '
-        'gbPhaseColumn2_tabIoBattery
+        'gbPhaseColumn4_tabMultiPhaseData
         '
-        Me.gbPhaseColumn2_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L2)
-        Me.gbPhaseColumn2_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L2)
-        Me.gbPhaseColumn2_tabIoBattery.Text = "L2"
-        Me.gbPhaseColumn2_tabIoBattery.Location = New System.Drawing.Point(392, 130)
-        Me.gbPhaseColumn2_tabIoBattery.Name = "gbPhaseColumn2_tabIoBattery"
-        Me.gbPhaseColumn2_tabIoBattery.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn2_tabIoBattery.TabIndex = 23
-        '
-        'gbPhaseColumn2_tabInverter
-        '
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L2)
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbPort2Baudrate_L2)
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L2)
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label154)
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label155)
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label156)
-        Me.gbPhaseColumn2_tabInverter.Text = "L2"
-        Me.gbPhaseColumn2_tabInverter.Location = New System.Drawing.Point(376, 610)
-        Me.gbPhaseColumn2_tabInverter.Name = "gbPhaseColumn2_tabInverter"
-        Me.gbPhaseColumn2_tabInverter.Size = New System.Drawing.Size(362, 100)
-        Me.gbPhaseColumn2_tabInverter.TabIndex = 45
+        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L4)
+        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L4)
+        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.Label1176)
+        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.Label1177)
+        Me.gbPhaseColumn4_tabMultiPhaseData.Text = "L4"
+        Me.gbPhaseColumn4_tabMultiPhaseData.Location = New System.Drawing.Point(996, 463)
+        Me.gbPhaseColumn4_tabMultiPhaseData.Name = "gbPhaseColumn4_tabMultiPhaseData"
+        Me.gbPhaseColumn4_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
+        Me.gbPhaseColumn4_tabMultiPhaseData.TabIndex = 59
         '
         'gbPhaseColumn4_TabShunts
         '
@@ -26395,75 +26529,15 @@ Partial Class fclsMain
         Me.gbPhaseColumn4_TabShunts.Size = New System.Drawing.Size(378, 236)
         Me.gbPhaseColumn4_TabShunts.TabIndex = 2
         '
-        'gbPhaseColumn4_tabIoBattery
+        'gbPhaseColumn3_TabShunts
         '
-        Me.gbPhaseColumn4_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L4)
-        Me.gbPhaseColumn4_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L4)
-        Me.gbPhaseColumn4_tabIoBattery.Text = "L4"
-        Me.gbPhaseColumn4_tabIoBattery.Location = New System.Drawing.Point(1164, 130)
-        Me.gbPhaseColumn4_tabIoBattery.Name = "gbPhaseColumn4_tabIoBattery"
-        Me.gbPhaseColumn4_tabIoBattery.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn4_tabIoBattery.TabIndex = 24
-        '
-        'gbPhaseColumn1_tabMultiPhaseData
-        '
-        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L1)
-        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L1)
-        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.Label1170)
-        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.Label1171)
-        Me.gbPhaseColumn1_tabMultiPhaseData.Text = "L1"
-        Me.gbPhaseColumn1_tabMultiPhaseData.Location = New System.Drawing.Point(6, 463)
-        Me.gbPhaseColumn1_tabMultiPhaseData.Name = "gbPhaseColumn1_tabMultiPhaseData"
-        Me.gbPhaseColumn1_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
-        Me.gbPhaseColumn1_tabMultiPhaseData.TabIndex = 58
-        '
-        'gbPhaseColumn3_tabIoBattery
-        '
-        Me.gbPhaseColumn3_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L3)
-        Me.gbPhaseColumn3_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L3)
-        Me.gbPhaseColumn3_tabIoBattery.Text = "L3"
-        Me.gbPhaseColumn3_tabIoBattery.Location = New System.Drawing.Point(778, 130)
-        Me.gbPhaseColumn3_tabIoBattery.Name = "gbPhaseColumn3_tabIoBattery"
-        Me.gbPhaseColumn3_tabIoBattery.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn3_tabIoBattery.TabIndex = 25
-        '
-        'gbPhaseColumn2_tabMultiPhaseData
-        '
-        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L2)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L2)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.Label1172)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.Label1173)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Text = "L2"
-        Me.gbPhaseColumn2_tabMultiPhaseData.Location = New System.Drawing.Point(336, 463)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Name = "gbPhaseColumn2_tabMultiPhaseData"
-        Me.gbPhaseColumn2_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
-        Me.gbPhaseColumn2_tabMultiPhaseData.TabIndex = 59
-        '
-        'gbPhaseColumn1_TabShunts
-        '
-        Me.gbPhaseColumn1_TabShunts.Controls.Add(Me.gbShunt1)
-        Me.gbPhaseColumn1_TabShunts.Controls.Add(Me.gbShunt2)
-        Me.gbPhaseColumn1_TabShunts.Text = "L1"
-        Me.gbPhaseColumn1_TabShunts.Location = New System.Drawing.Point(6, 6)
-        Me.gbPhaseColumn1_TabShunts.Name = "gbPhaseColumn1_TabShunts"
-        Me.gbPhaseColumn1_TabShunts.Size = New System.Drawing.Size(458, 236)
-        Me.gbPhaseColumn1_TabShunts.TabIndex = 3
-        '
-        'gbPhaseColumn1_tabIoControl
-        '
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbBackupSelectOutput)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.lblAcCoupledAlarmOutput)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.gbAnalogControl)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.gbACLoadOutputs)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.Label443)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.Label444)
-        Me.gbPhaseColumn1_tabIoControl.Text = "L1"
-        Me.gbPhaseColumn1_tabIoControl.Location = New System.Drawing.Point(6, 250)
-        Me.gbPhaseColumn1_tabIoControl.Name = "gbPhaseColumn1_tabIoControl"
-        Me.gbPhaseColumn1_tabIoControl.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn1_tabIoControl.TabIndex = 40
+        Me.gbPhaseColumn3_TabShunts.Controls.Add(Me.gbShunt1_L3)
+        Me.gbPhaseColumn3_TabShunts.Controls.Add(Me.gbShunt2_L3)
+        Me.gbPhaseColumn3_TabShunts.Text = "L3"
+        Me.gbPhaseColumn3_TabShunts.Location = New System.Drawing.Point(858, 6)
+        Me.gbPhaseColumn3_TabShunts.Name = "gbPhaseColumn3_TabShunts"
+        Me.gbPhaseColumn3_TabShunts.Size = New System.Drawing.Size(378, 236)
+        Me.gbPhaseColumn3_TabShunts.TabIndex = 3
         '
         'gbPhaseColumn2_tabIoSchedule
         '
@@ -26472,39 +26546,7 @@ Partial Class fclsMain
         Me.gbPhaseColumn2_tabIoSchedule.Location = New System.Drawing.Point(392, 154)
         Me.gbPhaseColumn2_tabIoSchedule.Name = "gbPhaseColumn2_tabIoSchedule"
         Me.gbPhaseColumn2_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
-        Me.gbPhaseColumn2_tabIoSchedule.TabIndex = 18
-        '
-        'gbPhaseColumn3_tabIoSchedule
-        '
-        Me.gbPhaseColumn3_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L3)
-        Me.gbPhaseColumn3_tabIoSchedule.Text = "L3"
-        Me.gbPhaseColumn3_tabIoSchedule.Location = New System.Drawing.Point(778, 154)
-        Me.gbPhaseColumn3_tabIoSchedule.Name = "gbPhaseColumn3_tabIoSchedule"
-        Me.gbPhaseColumn3_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
-        Me.gbPhaseColumn3_tabIoSchedule.TabIndex = 19
-        '
-        'gbPhaseColumn1_tabSystem
-        '
-        Me.gbPhaseColumn1_tabSystem.Controls.Add(Me.gbStringInverter)
-        Me.gbPhaseColumn1_tabSystem.Text = "L1"
-        Me.gbPhaseColumn1_tabSystem.Location = New System.Drawing.Point(6, 1091)
-        Me.gbPhaseColumn1_tabSystem.Name = "gbPhaseColumn1_tabSystem"
-        Me.gbPhaseColumn1_tabSystem.Size = New System.Drawing.Size(378, 132)
-        Me.gbPhaseColumn1_tabSystem.TabIndex = 86
-        '
-        'gbPhaseColumn4_tabInverter
-        '
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L4)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbPort2Baudrate_L4)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L4)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label160)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label161)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label162)
-        Me.gbPhaseColumn4_tabInverter.Text = "L4"
-        Me.gbPhaseColumn4_tabInverter.Location = New System.Drawing.Point(1116, 610)
-        Me.gbPhaseColumn4_tabInverter.Name = "gbPhaseColumn4_tabInverter"
-        Me.gbPhaseColumn4_tabInverter.Size = New System.Drawing.Size(362, 100)
-        Me.gbPhaseColumn4_tabInverter.TabIndex = 46
+        Me.gbPhaseColumn2_tabIoSchedule.TabIndex = 19
         '
         'Label1
         '
@@ -35694,70 +35736,70 @@ Partial Class fclsMain
         CType(Me.picbACInputPreview, System.ComponentModel.ISupportInitialize).EndInit()
         Me.pnlDisplayDataInQuickViewTab.ResumeLayout(False)
         Me.pnlFrontPanelEmulator.ResumeLayout(False)
-        Me.gbPhaseColumn2_tabIoSchedule.ResumeLayout(False)
-        Me.gbPhaseColumn2_tabIoSchedule.PerformLayout()
-        Me.gbPhaseColumn3_TabShunts.ResumeLayout(False)
-        Me.gbPhaseColumn3_TabShunts.PerformLayout()
+        Me.gbPhaseColumn1_tabSystem.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabSystem.PerformLayout()
+        Me.gbPhaseColumn2_TabShunts.ResumeLayout(False)
+        Me.gbPhaseColumn2_TabShunts.PerformLayout()
         Me.gbPhaseColumn4_TabShunts.ResumeLayout(False)
         Me.gbPhaseColumn4_TabShunts.PerformLayout()
+        Me.gbPhaseColumn1_tabMultiPhaseData.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabMultiPhaseData.PerformLayout()
+        Me.gbPhaseColumn4_tabAC_Source.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabAC_Source.PerformLayout()
+        Me.gbPhaseColumn1_tabIoBattery.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabIoBattery.PerformLayout()
+        Me.gbPhaseColumn4_tabIoSchedule.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabIoSchedule.PerformLayout()
+        Me.gbPhaseColumn2_tabMultiPhaseData.ResumeLayout(False)
+        Me.gbPhaseColumn2_tabMultiPhaseData.PerformLayout()
+        Me.gbPhaseColumn2_tabAC_Source.ResumeLayout(False)
+        Me.gbPhaseColumn2_tabAC_Source.PerformLayout()
+        Me.gbPhaseColumn4_tabInverter.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabInverter.PerformLayout()
+        Me.gbPhaseColumn4_tabIoBattery.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabIoBattery.PerformLayout()
+        Me.gbPhaseColumn2_tabIoControl.ResumeLayout(False)
+        Me.gbPhaseColumn2_tabIoControl.PerformLayout()
+        Me.gbPhaseColumn1_tabIoControl.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabIoControl.PerformLayout()
+        Me.gbPhaseColumn3_tabInverter.ResumeLayout(False)
+        Me.gbPhaseColumn3_tabInverter.PerformLayout()
+        Me.gbPhaseColumn3_tabAC_Source.ResumeLayout(False)
+        Me.gbPhaseColumn3_tabAC_Source.PerformLayout()
+        Me.gbPhaseColumn2_tabInverter.ResumeLayout(False)
+        Me.gbPhaseColumn2_tabInverter.PerformLayout()
+        Me.gbPhaseColumn1_TabShunts.ResumeLayout(False)
+        Me.gbPhaseColumn1_TabShunts.PerformLayout()
+        Me.gbPhaseColumn4_tabSystem.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabSystem.PerformLayout()
+        Me.gbPhaseColumn3_tabIoBattery.ResumeLayout(False)
+        Me.gbPhaseColumn3_tabIoBattery.PerformLayout()
         Me.gbPhaseColumn4_tabMultiPhaseData.ResumeLayout(False)
         Me.gbPhaseColumn4_tabMultiPhaseData.PerformLayout()
         Me.gbPhaseColumn1_tabAC_Source.ResumeLayout(False)
         Me.gbPhaseColumn1_tabAC_Source.PerformLayout()
-        Me.gbPhaseColumn1_TabShunts.ResumeLayout(False)
-        Me.gbPhaseColumn1_TabShunts.PerformLayout()
-        Me.gbPhaseColumn2_tabMultiPhaseData.ResumeLayout(False)
-        Me.gbPhaseColumn2_tabMultiPhaseData.PerformLayout()
-        Me.gbPhaseColumn4_tabAC_Source.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabAC_Source.PerformLayout()
-        Me.gbPhaseColumn3_tabIoControl.ResumeLayout(False)
-        Me.gbPhaseColumn3_tabIoControl.PerformLayout()
-        Me.gbPhaseColumn4_tabIoControl.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabIoControl.PerformLayout()
-        Me.gbPhaseColumn4_tabIoSchedule.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabIoSchedule.PerformLayout()
-        Me.gbPhaseColumn1_tabIoSchedule.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabIoSchedule.PerformLayout()
-        Me.gbPhaseColumn1_tabMultiPhaseData.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabMultiPhaseData.PerformLayout()
-        Me.gbPhaseColumn3_tabInverter.ResumeLayout(False)
-        Me.gbPhaseColumn3_tabInverter.PerformLayout()
-        Me.gbPhaseColumn4_tabIoBattery.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabIoBattery.PerformLayout()
-        Me.gbPhaseColumn3_tabSystem.ResumeLayout(False)
-        Me.gbPhaseColumn3_tabSystem.PerformLayout()
-        Me.gbPhaseColumn3_tabIoBattery.ResumeLayout(False)
-        Me.gbPhaseColumn3_tabIoBattery.PerformLayout()
-        Me.gbPhaseColumn2_tabSystem.ResumeLayout(False)
-        Me.gbPhaseColumn2_tabSystem.PerformLayout()
-        Me.gbPhaseColumn1_tabSystem.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabSystem.PerformLayout()
-        Me.gbPhaseColumn3_tabMultiPhaseData.ResumeLayout(False)
-        Me.gbPhaseColumn3_tabMultiPhaseData.PerformLayout()
         Me.gbPhaseColumn3_tabIoSchedule.ResumeLayout(False)
         Me.gbPhaseColumn3_tabIoSchedule.PerformLayout()
-        Me.gbPhaseColumn2_tabInverter.ResumeLayout(False)
-        Me.gbPhaseColumn2_tabInverter.PerformLayout()
-        Me.gbPhaseColumn4_tabSystem.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabSystem.PerformLayout()
-        Me.gbPhaseColumn2_TabShunts.ResumeLayout(False)
-        Me.gbPhaseColumn2_TabShunts.PerformLayout()
-        Me.gbPhaseColumn1_tabIoControl.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabIoControl.PerformLayout()
-        Me.gbPhaseColumn4_tabInverter.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabInverter.PerformLayout()
-        Me.gbPhaseColumn2_tabIoBattery.ResumeLayout(False)
-        Me.gbPhaseColumn2_tabIoBattery.PerformLayout()
-        Me.gbPhaseColumn3_tabAC_Source.ResumeLayout(False)
-        Me.gbPhaseColumn3_tabAC_Source.PerformLayout()
+        Me.gbPhaseColumn3_TabShunts.ResumeLayout(False)
+        Me.gbPhaseColumn3_TabShunts.PerformLayout()
         Me.gbPhaseColumn1_tabInverter.ResumeLayout(False)
         Me.gbPhaseColumn1_tabInverter.PerformLayout()
-        Me.gbPhaseColumn2_tabIoControl.ResumeLayout(False)
-        Me.gbPhaseColumn2_tabIoControl.PerformLayout()
-        Me.gbPhaseColumn2_tabAC_Source.ResumeLayout(False)
-        Me.gbPhaseColumn2_tabAC_Source.PerformLayout()
-        Me.gbPhaseColumn1_tabIoBattery.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabIoBattery.PerformLayout()
+        Me.gbPhaseColumn2_tabIoSchedule.ResumeLayout(False)
+        Me.gbPhaseColumn2_tabIoSchedule.PerformLayout()
+        Me.gbPhaseColumn2_tabIoBattery.ResumeLayout(False)
+        Me.gbPhaseColumn2_tabIoBattery.PerformLayout()
+        Me.gbPhaseColumn4_tabIoControl.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabIoControl.PerformLayout()
+        Me.gbPhaseColumn3_tabIoControl.ResumeLayout(False)
+        Me.gbPhaseColumn3_tabIoControl.PerformLayout()
+        Me.gbPhaseColumn2_tabSystem.ResumeLayout(False)
+        Me.gbPhaseColumn2_tabSystem.PerformLayout()
+        Me.gbPhaseColumn1_tabIoSchedule.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabIoSchedule.PerformLayout()
+        Me.gbPhaseColumn3_tabSystem.ResumeLayout(False)
+        Me.gbPhaseColumn3_tabSystem.PerformLayout()
+        Me.gbPhaseColumn3_tabMultiPhaseData.ResumeLayout(False)
+        Me.gbPhaseColumn3_tabMultiPhaseData.PerformLayout()
         Me.gbShunt2.ResumeLayout(False)
         Me.gbShunt2.PerformLayout()
         Me.gbShunt1.ResumeLayout(False)
@@ -38366,39 +38408,46 @@ Partial Class fclsMain
     Friend WithEvents gbTimedAssertOutput As System.Windows.Forms.GroupBox
     Friend WithEvents gbShunt1 As System.Windows.Forms.GroupBox
     Friend WithEvents gbShunt2 As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_tabIoBattery As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn2_tabAC_Source As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn2_tabIoControl As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_tabInverter As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_tabAC_Source As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn2_tabIoBattery As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_tabInverter As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_tabIoControl As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn2_TabShunts As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_tabSystem As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn2_tabInverter As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_tabIoSchedule As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn3_tabMultiPhaseData As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_tabSystem As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn2_tabSystem As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_tabIoBattery As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn3_tabSystem As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_tabIoBattery As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_tabInverter As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_tabMultiPhaseData As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn1_tabIoSchedule As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_tabIoSchedule As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_tabIoControl As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn2_tabSystem As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn3_tabIoControl As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_tabAC_Source As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn2_tabMultiPhaseData As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_TabShunts As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_tabIoControl As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn2_tabIoBattery As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn2_tabIoSchedule As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_tabInverter As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_TabShunts As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_tabIoSchedule As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn1_tabAC_Source As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn4_tabMultiPhaseData As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_tabIoBattery As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_tabSystem As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_TabShunts As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn2_tabInverter As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_tabAC_Source As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_tabInverter As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_tabIoControl As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn2_tabIoControl As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_tabIoBattery As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_tabInverter As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn2_tabAC_Source As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn2_tabMultiPhaseData As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_tabIoSchedule As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_tabIoBattery As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_tabAC_Source As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_tabMultiPhaseData As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn4_TabShunts As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_TabShunts As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn2_tabIoSchedule As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn2_TabShunts As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_tabSystem As System.Windows.Forms.GroupBox
+    Friend WithEvents mnuConfigNew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuConfigOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuConfigSave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuConfigSaveAs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileToolStripSeparator As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents mnuFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuConfig As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuView As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuDownload As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuHelp As System.Windows.Forms.ToolStripMenuItem

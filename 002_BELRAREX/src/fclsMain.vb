@@ -156,19 +156,6 @@ Partial Public Class fclsMain
 #End Region
 
 #Region "Site and configuration"
-    Friend Sub mnuSiteOpen_Click(ByVal sender As Object, ByVal e As EventArgs)
-    End Sub
-
-    Friend Sub CreateNewEmaxxSite()
-    End Sub
-
-    Friend Sub AssociateAndSaveThisConfig()
-    End Sub
-
-    Friend Function GenerateUsableConfigName(ByVal Folder As String, ByVal DefaultName As String) As String
-        Return DefaultName
-    End Function
-
     ''' <summary>
     ''' Lists every known model in the model combo, keeping the chosen one when asked to.
     ''' </summary>

@@ -547,8 +547,10 @@ Partial Module mConfig
             'THE BATTERY TYPE IS DETERMINED IN THE APPLICATION SETTINGS:
             Dim BatteryType As UShort = CUShort(Val(TempDataFromFile(5, 1)))
             'LOAD SETTINGS WITH DEFAULTS
+            ' The defaults table holds Flooded in column 1 and Sealed in column 2, while the codes are
+            ' Sealed 0 and Flooded 1; from code 2 on the column is the code plus 1.
             For Row As Integer = 0 To DefaultSettingsTemplate.BatterySettingDefaults.GetLength(0) - 1
-                TempcColumn(358 + Row) = CDbl(Val(DefaultSettingsTemplate.BatterySettingDefaults(Row, 1 + BatteryType))).ToString
+                TempcColumn(358 + Row) = CDbl(Val(DefaultSettingsTemplate.BatterySettingDefaults(Row, If(BatteryType < 2, 2 - BatteryType, 1 + BatteryType)))).ToString
             Next
             'Insert defaults into Common Confi Settings
             Insert1DimFileArrayTo2DimColumn(TempcDefault, 1, TempcColumn)

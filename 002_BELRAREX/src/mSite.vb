@@ -1141,9 +1141,12 @@ Module mSite
 
 #Region "Save Site Settings Array to File and then Import File Data to Registry "
 
-            ' If this write throws, CurrentSiteFileNameAndLoc and SiteSettingHasChanged keep their
+            ' If this write fails, CurrentSiteFileNameAndLoc and SiteSettingHasChanged keep their
             ' old values.
-            subCreateAndWriteToCSVFile(FilenameAndLocToSaveTo, SiteSettings)
+            If Not subCreateAndWriteToCSVFile(FilenameAndLocToSaveTo, SiteSettings) Then
+                MessageBox.Show("The site could not be saved to " & FilenameAndLocToSaveTo, "BELRAREX", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Exit Sub
+            End If
 
             fclsMain.Text = fclsMain.tbSiteName.Text & " - " & SoftwareTitle
             fclsCommunicationsSystemPerformance.Text = "Communications System Performance - " & fclsMain.tbSiteName.Text

@@ -9,12 +9,16 @@ Imports BELRAREX
 ''' </summary>
 Friend Module MainWindow
 
+    ''' <summary>What the window showed right after its start: connection type, application type, status.</summary>
+    Friend ShownAtStart() As String
+
     Friend Function Started() As fclsMain
         Dim Main As fclsMain = Global.BELRAREX.My.MyProject.Forms.fclsMain
         If Not Main.Visible Then
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\" & mGLOBALS.RegistryTitle).DeleteValue("CurrentSite", False)
             Main.Show()
             Application.DoEvents()
+            ShownAtStart = New String() {Main.cbConnectionType.Text, Main.cbApplicationType.Text, Main.tsslConnectionStatus.Text}
         End If
         Return Main
     End Function

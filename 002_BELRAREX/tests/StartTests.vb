@@ -4,11 +4,8 @@ Public Class StartTests
 
     <Fact>
     Public Sub StartShowsTheDefaultSiteAndConfig()
-        Dim Main As fclsMain = MainWindow.Started()
-        Assert.Equal(DefaultSettingsTemplate.DefaultSiteFileTemplate(14, 1), Main.cbConnectionType.Text)
-        Assert.Equal("Off Grid", Main.cbApplicationType.Text)
-        Assert.Equal(mGLOBALS.enConnectionStatus.Disconnected, mGLOBALS.ConnectionStatus)
-        Assert.Equal("Disconnected", Main.tsslConnectionStatus.Text)
+        MainWindow.Started()
+        Assert.Equal({DefaultSettingsTemplate.DefaultSiteFileTemplate(14, 1), "Off Grid", "Disconnected"}, MainWindow.ShownAtStart)
     End Sub
 
     <Fact>

@@ -1,0 +1,72 @@
+Imports System.IO
+Imports BELRAREX
+
+''' <summary>Site and configuration files through mSite and mConfig as the main window joins them.</summary>
+Public Class SiteConfigFileTests
+
+    Private ReadOnly Main As fclsMain = MainWindow.Started()
+    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "belrarex-" & Guid.NewGuid.ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(Path.Combine(Folder, "Farm"))
+    End Sub
+
+    <Fact>
+    Public Sub SiteSavedAndOpenedAgainKeepsItsFieldsAndIsRecent()
+        mSite.LoadDefaultSite()
+        Main.tbSiteName.Text = "Farm"
+        Main.tbSiteContact.Text = "A. Grower"
+        Main.tbAddress.Text = "1 Creek Road"
+        Main.cbConnectionType.Text = "Network"
+        Main.tbSelectLivePassword.Text = "s3cret"
+        Dim SiteFile As String = Path.Combine(Folder, "Farm", "Farm.SPLS")
+        mSite.SaveSiteToFile(SiteFile)
+        Assert.True(File.Exists(SiteFile), "site file")
+        Assert.False(mSite.SiteSettingHasChanged, "changed")
+        Assert.True(File.Exists(Main.tbConfigFileWhichIsAssociatedToCurrentSite.Text), "config: " & Main.tbConfigFileWhichIsAssociatedToCurrentSite.Text)
+
+        mSite.LoadDefaultSite()
+        Assert.True(mSite.LoadUserDefinedSite(SiteFile), "load")
+        Assert.Equal("A. Grower", Main.tbSiteContact.Text)
+        Assert.Equal("1 Creek Road", Main.tbAddress.Text)
+        Assert.Equal("Network", Main.cbConnectionType.Text)
+        Assert.Equal("s3cret", Main.tbSelectLivePassword.Text)
+        Assert.Equal(SiteFile, Main.mruManager.fnGetFileNameAndPathFromRegistry("&0: Farm"))
+    End Sub
+
+    <Fact>
+    Public Sub ConfigSavedAndOpenedAgainKeepsItsValues()
+        mConfig.LoadDefaultConfigSettings()
+        Dim Saved As Decimal = Main.nudBatterySize.Minimum + 100
+        Main.nudBatterySize.Value = Saved
+        Dim ConfigFile As String = Path.Combine(Folder, "Farm.SPLC")
+        Assert.True(mConfig.subSaveConfigSettingsToFile(ConfigFile))
+        Main.nudBatterySize.Value = Saved + 50
+        Assert.True(mConfig.LoadUserDefinedConfigSettings(ConfigFile, False))
+        Assert.Equal(Saved, Main.nudBatterySize.Value)
+    End Sub
+
+    <Fact>
+    Public Sub OlderSiteRevisionTakesTheCurrentLayout()
+        Dim Template(,) As String = DefaultSettingsTemplate.DefaultSiteFileTemplate
+        Dim Old(29, 1) As String
+        For Row As Integer = 0 To 29
+            Old(Row, 0) = Template(Row, 0)
+            Old(Row, 1) = ""
+        Next
+        Old(1, 1) = "6"
+        Old(2, 1) = "Old Farm"
+        Dim Merged(,) As String = mSite.subMergeDefaultSiteSettingsFromFileToArray(Template, Old)
+        Assert.Equal(Template.GetLength(0), Merged.GetLength(0))
+        Assert.Equal(Template(1, 1), Merged(1, 1))
+        Assert.Equal("Old Farm", Merged(2, 1))
+        Assert.Equal(Template(33, 1), Merged(33, 1))
+    End Sub
+
+    <Fact>
+    Public Sub UsableConfigNameSkipsNamesThatAreTaken()
+        File.WriteAllText(Path.Combine(Folder, "New Config1.SPLC"), "")
+        Assert.Equal("New Config2.SPLC", Main.GenerateUsableConfigName(Folder, "New Config1.SPLC"))
+    End Sub
+
+End Class
