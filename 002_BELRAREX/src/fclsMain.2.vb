@@ -141,6 +141,8 @@ Partial Public Class fclsMain
         Colour_LightBlue = Color.FromArgb(153, 204, 255)
         Colour_Orange = Color.FromArgb(255, 153, 51)
         Colour_SPPROGO_Blue = Color.FromArgb(0, 112, 192)
+        Colour_ConfigHighlight = Color.Yellow
+        Colour_ConfigHighlightFeatureDropped = Color.LightSalmon
     End Sub
 
     Private Sub mnuRecentSite_Click(ByVal sender As Object, ByVal e As EventArgs)

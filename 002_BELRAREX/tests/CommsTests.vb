@@ -10,9 +10,11 @@ Public Class CommsTests
 
     Private ReadOnly Unit As New DeviceServer(0)
     Private ReadOnly Main As fclsMain
+    Private ReadOnly ConnectionTypeBefore As String
 
     Public Sub New()
         Main = MainWindow.Started()
+        ConnectionTypeBefore = Main.cbConnectionType.Text
         Unit.SetWord(DefaultSettingsTemplate.AddBatteryVolts, 16384)
         Unit.Start()
         Main.cbConnectionType.Text = "Network"
@@ -23,6 +25,7 @@ Public Class CommsTests
     Public Sub Dispose() Implements IDisposable.Dispose
         If mGLOBALS.ConnectionStatus <> mGLOBALS.enConnectionStatus.Disconnected Then Main.subDisConnect(True, False)
         Unit.Stop()
+        Main.cbConnectionType.Text = ConnectionTypeBefore
     End Sub
 
     Private Sub Connect()
