@@ -45,6 +45,7 @@ Partial Public Class fclsMain
         mSite.InitSite()
         mConfig.InitConfig()
         mDataDisplay.subMakeDataDispTextBoxesDisplayTheirName()
+        ShowOrHideUnreleasedAMPFeatures()
         ChangeConnectionStatus(enConnectionStatus.Disconnected)
 
         If FoundCLI_QuickView Then MainTabControl.SelectTab(tabQuickView)
