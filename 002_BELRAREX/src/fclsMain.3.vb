@@ -120,10 +120,6 @@ Partial Public Class fclsMain
         End If
     End Sub
 
-    Private Sub chkAutoConnect_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkAutoConnect.CheckedChanged
-        mSite.SiteSettingHasChanged = True
-    End Sub
-
     ''' <summary>
     ''' Reads what the program must know about the unit before the tabs may use it. The replies
     ''' fill the globals through the dispatcher. Returns "" or why the unit is not usable.

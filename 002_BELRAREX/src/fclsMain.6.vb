@@ -57,9 +57,12 @@ Partial Public Class fclsMain
         mnuSiteNew_Click(Nothing, Nothing)
     End Sub
 
-    ''' <summary>Any edit of a site field marks the site as changed, so it is offered for saving.</summary>
-    Private Sub SiteField_Changed(ByVal sender As Object, ByVal e As EventArgs) Handles tbSiteName.TextChanged, tbSiteContact.TextChanged, tbSitePhone.TextChanged, tbAddress.TextChanged, tbSystemIntegrator.TextChanged, tbDalsalioAcreditationNo.TextChanged, tbSerialNumber.TextChanged, dtpInstallationDate.ValueChanged, tbBatteryInfo.TextChanged, tbShunt1Info.TextChanged, tbShunt2Info.TextChanged, tbACInputInfo.TextChanged, tbUserAccessPassword.TextChanged, cbExpansionCardType.SelectedIndexChanged, cbConnectionType.SelectedIndexChanged, cbComPort.TextChanged, cbComRate.TextChanged, tbModemNumber.TextChanged, tbModemInit.TextChanged, tbIPAddress.TextChanged, tbIPPort.TextChanged, tbSelectLiveUsername.TextChanged, tbSelectLivePassword.TextChanged
-        mSite.SiteSettingHasChanged = True
+    ''' <summary>
+    ''' A user's edit of a site field (the field has the focus, unlike when a site is being
+    ''' loaded) marks the site as changed, so it is offered for saving.
+    ''' </summary>
+    Private Sub SiteField_Changed(ByVal sender As Object, ByVal e As EventArgs) Handles tbSiteName.TextChanged, tbSiteContact.TextChanged, tbSitePhone.TextChanged, tbAddress.TextChanged, tbSystemIntegrator.TextChanged, tbDalsalioAcreditationNo.TextChanged, tbSerialNumber.TextChanged, dtpInstallationDate.ValueChanged, tbBatteryInfo.TextChanged, tbShunt1Info.TextChanged, tbShunt2Info.TextChanged, tbACInputInfo.TextChanged, tbUserAccessPassword.TextChanged, cbExpansionCardType.SelectedIndexChanged, cbConnectionType.SelectedIndexChanged, cbComPort.TextChanged, cbComRate.TextChanged, tbModemNumber.TextChanged, tbModemInit.TextChanged, tbIPAddress.TextChanged, tbIPPort.TextChanged, tbSelectLiveUsername.TextChanged, tbSelectLivePassword.TextChanged, cbUsbDevices.SelectedIndexChanged, chkAutoConnect.CheckedChanged
+        If CType(sender, Control).Focused Then mSite.SiteSettingHasChanged = True
     End Sub
 
     Private Sub SiteImage_Click(ByVal sender As Object, ByVal e As EventArgs) Handles picbSiteImagePreview.Click, picbBatteryPreview.Click, picbShunt1Preview.Click, picbShunt2Preview.Click, picbACInputPreview.Click

@@ -63,18 +63,15 @@ Partial Public Class fclsMain
     Private Sub cbConnectionType_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbConnectionType.SelectedIndexChanged
         subSelectCorrectCommPortSettingsForConnectionType(cbConnectionType.Text)
         UpdateConnectionSettings()
-        mSite.SiteSettingHasChanged = True
     End Sub
 
     ''' <summary>The site keeps the chosen port and rate per connection type.</summary>
     Private Sub cbComPort_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbComPort.SelectedIndexChanged
         subUpdateSiteWithCommPortSettingsForConnectionType(cbConnectionType.Text, cbComPort.Text)
-        mSite.SiteSettingHasChanged = True
     End Sub
 
     Private Sub cbComRate_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbComRate.SelectedIndexChanged
         subUpdateSiteWithCommRateSettingsForConnectionType(cbConnectionType.Text, cbComRate.Text)
-        mSite.SiteSettingHasChanged = True
     End Sub
 
     ''' <summary>
@@ -86,7 +83,6 @@ Partial Public Class fclsMain
         Dim Row As Integer = fnUsbPortDetailsRow(cbUsbDevices.Text)
         If Row >= 0 AndAlso UsbPortDetails(Row, UsbColumnPort) <> "" Then cbComPort.Text = UsbPortDetails(Row, UsbColumnPort)
         subSelectCorrectCommPortSettingsForConnectionType(cbConnectionType.Text)
-        mSite.SiteSettingHasChanged = True
     End Sub
 #End Region
 
