@@ -40,6 +40,8 @@ Partial Public Class fclsMain
         mnuSiteImport.Visible = AllowSPLWImport
 
         mFactory.CheckRAndDModeRegKey()
+        If RAndDModeEnabled Then mFactory.EnableFactoryExtraFeatures()
+        mFactory.ToggleFactoryModeGraphics(RAndDModeEnabled)
         subExtractEmbeddedImagesFromResources()
         mServiceTab.subInitServiceTab()
         mQuickView.subInitFrontPanelLeds()
@@ -145,6 +147,11 @@ Partial Public Class fclsMain
         Colour_SPPROGO_Blue = Color.FromArgb(0, 112, 192)
         Colour_ConfigHighlight = Color.Yellow
         Colour_ConfigHighlightFeatureDropped = Color.LightSalmon
+    End Sub
+
+    ''' <summary>R&amp;D mode only: shows or hides the factory tabs and controls.</summary>
+    Private Sub mnuHelpToggleFactoryModeTabs_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuHelpToggleFactoryModeTabs.Click
+        mFactory.ToggleFactoryModeGraphics(Not RAndDModeEnabled)
     End Sub
 
 End Class

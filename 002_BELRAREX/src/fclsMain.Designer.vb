@@ -48,6 +48,8 @@ Partial Class fclsMain
         Me.TabShunts = New System.Windows.Forms.TabPage()
         Me.tabSystemSchedule = New System.Windows.Forms.TabPage()
         Me.tabUnExposedSettings = New System.Windows.Forms.TabPage()
+        Me.tabcontACSource = New System.Windows.Forms.TabControl()
+        Me.tabACSourceMain = New System.Windows.Forms.TabPage()
         Me.tabcontIO = New System.Windows.Forms.TabControl()
         Me.tabIoControl = New System.Windows.Forms.TabPage()
         Me.tabIoBattery = New System.Windows.Forms.TabPage()
@@ -2235,38 +2237,38 @@ Partial Class fclsMain
         Me.gbTimedAssertOutput = New System.Windows.Forms.GroupBox()
         Me.gbShunt1 = New System.Windows.Forms.GroupBox()
         Me.gbShunt2 = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_tabSystem = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn1_tabIoSchedule = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn2_tabSystem = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_tabIoControl = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_tabIoControl = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn2_tabIoBattery = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn2_tabIoSchedule = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_tabInverter = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_TabShunts = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_tabIoSchedule = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_tabAC_Source = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_tabIoBattery = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_tabSystem = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_TabShunts = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn2_tabInverter = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_tabAC_Source = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn3_tabInverter = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_tabIoControl = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn2_tabIoControl = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_tabACSourceMain = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn4_tabIoBattery = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn2_tabSystem = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn2_TabShunts = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn2_tabACSourceMain = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_tabIoBattery = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_tabIoControl = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_tabSystem = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_tabInverter = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn2_tabIoControl = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_tabSystem = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_tabACSourceMain = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_tabACSourceMain = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_tabSystem = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn2_tabInverter = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_TabShunts = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_tabIoControl = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_tabIoSchedule = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_tabInverter = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn4_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn4_tabInverter = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn2_tabAC_Source = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn2_tabIoBattery = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_tabIoControl = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn2_tabIoSchedule = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_tabIoBattery = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn1_TabShunts = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn2_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
         Me.gbPhaseColumn4_tabIoSchedule = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_tabIoBattery = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_tabAC_Source = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn4_TabShunts = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn2_TabShunts = New System.Windows.Forms.GroupBox()
-        Me.gbPhaseColumn1_tabSystem = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_tabMultiPhaseData = New System.Windows.Forms.GroupBox()
+        Me.gbPhaseColumn3_TabShunts = New System.Windows.Forms.GroupBox()
         Me.mnuConfigNew = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuConfigOpen = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuConfigSave = New System.Windows.Forms.ToolStripMenuItem()
@@ -3538,6 +3540,7 @@ Partial Class fclsMain
         Me.MainTabControl.SuspendLayout()
         Me.SiteTabControl.SuspendLayout()
         Me.tabcontSettings.SuspendLayout()
+        Me.tabcontACSource.SuspendLayout()
         Me.tabcontIO.SuspendLayout()
         Me.tabcontrolSystemSchedule.SuspendLayout()
         Me.DataViewTabControl.SuspendLayout()
@@ -3563,6 +3566,7 @@ Partial Class fclsMain
         Me.TabShunts.SuspendLayout()
         Me.tabSystemSchedule.SuspendLayout()
         Me.tabUnExposedSettings.SuspendLayout()
+        Me.tabACSourceMain.SuspendLayout()
         Me.tabIoControl.SuspendLayout()
         Me.tabIoBattery.SuspendLayout()
         Me.tabIoSchedule.SuspendLayout()
@@ -3733,38 +3737,38 @@ Partial Class fclsMain
         Me.gbTimedAssertOutput.SuspendLayout()
         Me.gbShunt1.SuspendLayout()
         Me.gbShunt2.SuspendLayout()
-        Me.gbPhaseColumn3_tabMultiPhaseData.SuspendLayout()
-        Me.gbPhaseColumn3_tabSystem.SuspendLayout()
         Me.gbPhaseColumn1_tabIoSchedule.SuspendLayout()
-        Me.gbPhaseColumn2_tabSystem.SuspendLayout()
-        Me.gbPhaseColumn3_tabIoControl.SuspendLayout()
-        Me.gbPhaseColumn4_tabIoControl.SuspendLayout()
-        Me.gbPhaseColumn2_tabIoBattery.SuspendLayout()
-        Me.gbPhaseColumn2_tabIoSchedule.SuspendLayout()
-        Me.gbPhaseColumn1_tabInverter.SuspendLayout()
-        Me.gbPhaseColumn3_TabShunts.SuspendLayout()
-        Me.gbPhaseColumn3_tabIoSchedule.SuspendLayout()
-        Me.gbPhaseColumn1_tabAC_Source.SuspendLayout()
-        Me.gbPhaseColumn4_tabMultiPhaseData.SuspendLayout()
-        Me.gbPhaseColumn3_tabIoBattery.SuspendLayout()
-        Me.gbPhaseColumn4_tabSystem.SuspendLayout()
-        Me.gbPhaseColumn1_TabShunts.SuspendLayout()
-        Me.gbPhaseColumn2_tabInverter.SuspendLayout()
-        Me.gbPhaseColumn3_tabAC_Source.SuspendLayout()
-        Me.gbPhaseColumn3_tabInverter.SuspendLayout()
-        Me.gbPhaseColumn1_tabIoControl.SuspendLayout()
-        Me.gbPhaseColumn2_tabIoControl.SuspendLayout()
+        Me.gbPhaseColumn3_tabACSourceMain.SuspendLayout()
         Me.gbPhaseColumn4_tabIoBattery.SuspendLayout()
+        Me.gbPhaseColumn2_tabSystem.SuspendLayout()
+        Me.gbPhaseColumn2_TabShunts.SuspendLayout()
+        Me.gbPhaseColumn2_tabACSourceMain.SuspendLayout()
+        Me.gbPhaseColumn3_tabIoBattery.SuspendLayout()
+        Me.gbPhaseColumn4_tabIoControl.SuspendLayout()
+        Me.gbPhaseColumn4_tabSystem.SuspendLayout()
+        Me.gbPhaseColumn3_tabInverter.SuspendLayout()
+        Me.gbPhaseColumn2_tabIoControl.SuspendLayout()
+        Me.gbPhaseColumn1_tabSystem.SuspendLayout()
+        Me.gbPhaseColumn1_tabACSourceMain.SuspendLayout()
+        Me.gbPhaseColumn4_tabACSourceMain.SuspendLayout()
+        Me.gbPhaseColumn3_tabSystem.SuspendLayout()
+        Me.gbPhaseColumn2_tabInverter.SuspendLayout()
+        Me.gbPhaseColumn4_TabShunts.SuspendLayout()
+        Me.gbPhaseColumn1_tabIoControl.SuspendLayout()
+        Me.gbPhaseColumn3_tabIoSchedule.SuspendLayout()
+        Me.gbPhaseColumn1_tabMultiPhaseData.SuspendLayout()
+        Me.gbPhaseColumn1_tabInverter.SuspendLayout()
+        Me.gbPhaseColumn4_tabMultiPhaseData.SuspendLayout()
         Me.gbPhaseColumn4_tabInverter.SuspendLayout()
-        Me.gbPhaseColumn2_tabAC_Source.SuspendLayout()
+        Me.gbPhaseColumn2_tabIoBattery.SuspendLayout()
+        Me.gbPhaseColumn3_tabIoControl.SuspendLayout()
+        Me.gbPhaseColumn2_tabIoSchedule.SuspendLayout()
+        Me.gbPhaseColumn1_tabIoBattery.SuspendLayout()
+        Me.gbPhaseColumn1_TabShunts.SuspendLayout()
         Me.gbPhaseColumn2_tabMultiPhaseData.SuspendLayout()
         Me.gbPhaseColumn4_tabIoSchedule.SuspendLayout()
-        Me.gbPhaseColumn1_tabIoBattery.SuspendLayout()
-        Me.gbPhaseColumn4_tabAC_Source.SuspendLayout()
-        Me.gbPhaseColumn1_tabMultiPhaseData.SuspendLayout()
-        Me.gbPhaseColumn4_TabShunts.SuspendLayout()
-        Me.gbPhaseColumn2_TabShunts.SuspendLayout()
-        Me.gbPhaseColumn1_tabSystem.SuspendLayout()
+        Me.gbPhaseColumn3_tabMultiPhaseData.SuspendLayout()
+        Me.gbPhaseColumn3_TabShunts.SuspendLayout()
         Me.pnlFrontPanelEmulator.SuspendLayout()
         Me.pnlDisplayDataInQuickViewTab.SuspendLayout()
         CType(Me.picbACInputPreview, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -4683,7 +4687,6 @@ Partial Class fclsMain
         Me.tabcontSettings.Controls.Add(Me.tabACInput)
         Me.tabcontSettings.Controls.Add(Me.tabGenControllerSettings)
         Me.tabcontSettings.Controls.Add(Me.tabGenAutoStart)
-        Me.tabcontSettings.Controls.Add(Me.tabGenScheduleStart)
         Me.tabcontSettings.Controls.Add(Me.tabSystem)
         Me.tabcontSettings.Controls.Add(Me.tabIO)
         Me.tabcontSettings.Controls.Add(Me.TabShunts)
@@ -4741,10 +4744,10 @@ Partial Class fclsMain
         Me.tabInverter.Controls.Add(Me.lblEnableIOCS_PrimarySource)
         Me.tabInverter.Controls.Add(Me.lblMultiplePhase)
         Me.tabInverter.Controls.Add(Me.tbConfigFilePathInConfig)
-        Me.tabInverter.Controls.Add(Me.gbPhaseColumn1_tabInverter)
-        Me.tabInverter.Controls.Add(Me.gbPhaseColumn4_tabInverter)
         Me.tabInverter.Controls.Add(Me.gbPhaseColumn2_tabInverter)
         Me.tabInverter.Controls.Add(Me.gbPhaseColumn3_tabInverter)
+        Me.tabInverter.Controls.Add(Me.gbPhaseColumn4_tabInverter)
+        Me.tabInverter.Controls.Add(Me.gbPhaseColumn1_tabInverter)
         Me.tabInverter.Controls.Add(Me.Label163)
         Me.tabInverter.Controls.Add(Me.Label164)
         Me.tabInverter.Controls.Add(Me.Label165)
@@ -4988,84 +4991,7 @@ Partial Class fclsMain
         '
         'tabAC_Source
         '
-        Me.tabAC_Source.Controls.Add(Me.cbExternalContactorCT)
-        Me.tabAC_Source.Controls.Add(Me.nudExternalCTRatio)
-        Me.tabAC_Source.Controls.Add(Me.nudExternalContactorPullInTime)
-        Me.tabAC_Source.Controls.Add(Me.nudExternalContactorReleaseTime)
-        Me.tabAC_Source.Controls.Add(Me.nudACVMin)
-        Me.tabAC_Source.Controls.Add(Me.nudACVMax)
-        Me.tabAC_Source.Controls.Add(Me.nudACFreqMin)
-        Me.tabAC_Source.Controls.Add(Me.nudACFreqMax)
-        Me.tabAC_Source.Controls.Add(Me.cbGridFailBackupEnable)
-        Me.tabAC_Source.Controls.Add(Me.nudAlternativeACVMin)
-        Me.tabAC_Source.Controls.Add(Me.nudAlternativeACVMax)
-        Me.tabAC_Source.Controls.Add(Me.nudAlternativeACFreqMin)
-        Me.tabAC_Source.Controls.Add(Me.nudAlternativeACFreqMax)
-        Me.tabAC_Source.Controls.Add(Me.cbGridFailBeeper)
-        Me.tabAC_Source.Controls.Add(Me.nudSourceRmsVoltage10MinDisconnectTrip)
-        Me.tabAC_Source.Controls.Add(Me.nudResyncDelay)
-        Me.tabAC_Source.Controls.Add(Me.nudAcCoupledPowerReductionFromAcSource)
-        Me.tabAC_Source.Controls.Add(Me.nudACVMinConnect)
-        Me.tabAC_Source.Controls.Add(Me.nudACVMaxConnect)
-        Me.tabAC_Source.Controls.Add(Me.nudACFreqMinConnect)
-        Me.tabAC_Source.Controls.Add(Me.nudACFreqMaxConnect)
-        Me.tabAC_Source.Controls.Add(Me.lblExternalContactorPullInTime)
-        Me.tabAC_Source.Controls.Add(Me.lblExternalContactorPullInTimeRange)
-        Me.tabAC_Source.Controls.Add(Me.lblExternalContactorReleaseTime)
-        Me.tabAC_Source.Controls.Add(Me.lblExternalContactorReleaseTimeRange)
-        Me.tabAC_Source.Controls.Add(Me.lblExternalCTRatioRange)
-        Me.tabAC_Source.Controls.Add(Me.lblAlternativeACVMin)
-        Me.tabAC_Source.Controls.Add(Me.lblAlternativeACVMinRange)
-        Me.tabAC_Source.Controls.Add(Me.tbAlternativeACVMin)
-        Me.tabAC_Source.Controls.Add(Me.lblAlternativeACVMax)
-        Me.tabAC_Source.Controls.Add(Me.lblAlternativeACVMaxRange)
-        Me.tabAC_Source.Controls.Add(Me.tbAlternativeACVMax)
-        Me.tabAC_Source.Controls.Add(Me.lblAlternativeACFreqMin)
-        Me.tabAC_Source.Controls.Add(Me.lblAlternativeACFreqMinRange)
-        Me.tabAC_Source.Controls.Add(Me.tbAlternativeACFreqMin)
-        Me.tabAC_Source.Controls.Add(Me.lblAlternativeACFreqMax)
-        Me.tabAC_Source.Controls.Add(Me.lblAlternativeACFreqMaxRange)
-        Me.tabAC_Source.Controls.Add(Me.tbAlternativeACFreqMax)
-        Me.tabAC_Source.Controls.Add(Me.lblGridFailBeeper)
-        Me.tabAC_Source.Controls.Add(Me.lblACVMinRange)
-        Me.tabAC_Source.Controls.Add(Me.gbDisableSourcePretrip)
-        Me.tabAC_Source.Controls.Add(Me.lblSourceRmsVoltage10MinDisconnectTrip)
-        Me.tabAC_Source.Controls.Add(Me.lblSourceRmsVoltage10MinDisconnectTripRange)
-        Me.tabAC_Source.Controls.Add(Me.lblResyncDelay)
-        Me.tabAC_Source.Controls.Add(Me.lblResyncDelayRange)
-        Me.tabAC_Source.Controls.Add(Me.lblACVMinConnect)
-        Me.tabAC_Source.Controls.Add(Me.lblACVMinConnectRange)
-        Me.tabAC_Source.Controls.Add(Me.tbACVMinConnect)
-        Me.tabAC_Source.Controls.Add(Me.lblACVMaxConnect)
-        Me.tabAC_Source.Controls.Add(Me.lblACVMaxConnectRange)
-        Me.tabAC_Source.Controls.Add(Me.tbACVMaxConnect)
-        Me.tabAC_Source.Controls.Add(Me.lblACFreqMinConnect)
-        Me.tabAC_Source.Controls.Add(Me.lblACFreqMinConnectRange)
-        Me.tabAC_Source.Controls.Add(Me.tbACFreqMinConnect)
-        Me.tabAC_Source.Controls.Add(Me.lblACFreqMaxConnect)
-        Me.tabAC_Source.Controls.Add(Me.lblACFreqMaxConnectRange)
-        Me.tabAC_Source.Controls.Add(Me.tbACFreqMaxConnect)
-        Me.tabAC_Source.Controls.Add(Me.lblAcCoupledPowerReductionFromAcSource)
-        Me.tabAC_Source.Controls.Add(Me.lblAcCoupledPowerReductionFromAcSourceRange)
-        Me.tabAC_Source.Controls.Add(Me.gbPhaseColumn2_tabAC_Source)
-        Me.tabAC_Source.Controls.Add(Me.gbPhaseColumn3_tabAC_Source)
-        Me.tabAC_Source.Controls.Add(Me.gbPhaseColumn4_tabAC_Source)
-        Me.tabAC_Source.Controls.Add(Me.gbPhaseColumn1_tabAC_Source)
-        Me.tabAC_Source.Controls.Add(Me.Label263)
-        Me.tabAC_Source.Controls.Add(Me.Label264)
-        Me.tabAC_Source.Controls.Add(Me.Label265)
-        Me.tabAC_Source.Controls.Add(Me.Label266)
-        Me.tabAC_Source.Controls.Add(Me.Label267)
-        Me.tabAC_Source.Controls.Add(Me.Label268)
-        Me.tabAC_Source.Controls.Add(Me.Label269)
-        Me.tabAC_Source.Controls.Add(Me.Label270)
-        Me.tabAC_Source.Controls.Add(Me.Label271)
-        Me.tabAC_Source.Controls.Add(Me.Label272)
-        Me.tabAC_Source.Controls.Add(Me.Label273)
-        Me.tabAC_Source.Controls.Add(Me.Label274)
-        Me.tabAC_Source.Controls.Add(Me.Label275)
-        Me.tabAC_Source.Controls.Add(Me.Label276)
-        Me.tabAC_Source.Controls.Add(Me.Label277)
+        Me.tabAC_Source.Controls.Add(Me.tabcontACSource)
         Me.tabAC_Source.AutoScroll = True
         Me.tabAC_Source.Location = New System.Drawing.Point(4, 22)
         Me.tabAC_Source.Name = "tabAC_Source"
@@ -5106,6 +5032,26 @@ Partial Class fclsMain
         Me.tabACInput.Controls.Add(Me.dtpAcInputSchedule4StartTime)
         Me.tabACInput.Controls.Add(Me.dtpAcInputSchedule4StopTime)
         Me.tabACInput.Controls.Add(Me.gbAcChargerLockoutSchedule)
+        Me.tabACInput.Controls.Add(Me.Label274)
+        Me.tabACInput.Controls.Add(Me.Label275)
+        Me.tabACInput.Controls.Add(Me.Label276)
+        Me.tabACInput.Controls.Add(Me.Label277)
+        Me.tabACInput.Controls.Add(Me.Label278)
+        Me.tabACInput.Controls.Add(Me.Label279)
+        Me.tabACInput.Controls.Add(Me.Label280)
+        Me.tabACInput.Controls.Add(Me.Label281)
+        Me.tabACInput.Controls.Add(Me.Label282)
+        Me.tabACInput.Controls.Add(Me.Label283)
+        Me.tabACInput.Controls.Add(Me.Label284)
+        Me.tabACInput.Controls.Add(Me.Label285)
+        Me.tabACInput.Controls.Add(Me.Label286)
+        Me.tabACInput.Controls.Add(Me.Label287)
+        Me.tabACInput.Controls.Add(Me.Label288)
+        Me.tabACInput.Controls.Add(Me.Label289)
+        Me.tabACInput.Controls.Add(Me.Label290)
+        Me.tabACInput.Controls.Add(Me.Label291)
+        Me.tabACInput.Controls.Add(Me.Label292)
+        Me.tabACInput.Controls.Add(Me.Label293)
         Me.tabACInput.Controls.Add(Me.Label294)
         Me.tabACInput.Controls.Add(Me.Label295)
         Me.tabACInput.Controls.Add(Me.Label296)
@@ -5114,26 +5060,6 @@ Partial Class fclsMain
         Me.tabACInput.Controls.Add(Me.Label299)
         Me.tabACInput.Controls.Add(Me.Label300)
         Me.tabACInput.Controls.Add(Me.Label301)
-        Me.tabACInput.Controls.Add(Me.Label302)
-        Me.tabACInput.Controls.Add(Me.Label303)
-        Me.tabACInput.Controls.Add(Me.Label304)
-        Me.tabACInput.Controls.Add(Me.Label305)
-        Me.tabACInput.Controls.Add(Me.Label306)
-        Me.tabACInput.Controls.Add(Me.Label307)
-        Me.tabACInput.Controls.Add(Me.Label308)
-        Me.tabACInput.Controls.Add(Me.Label309)
-        Me.tabACInput.Controls.Add(Me.Label310)
-        Me.tabACInput.Controls.Add(Me.Label311)
-        Me.tabACInput.Controls.Add(Me.Label312)
-        Me.tabACInput.Controls.Add(Me.Label313)
-        Me.tabACInput.Controls.Add(Me.Label314)
-        Me.tabACInput.Controls.Add(Me.Label315)
-        Me.tabACInput.Controls.Add(Me.Label316)
-        Me.tabACInput.Controls.Add(Me.Label317)
-        Me.tabACInput.Controls.Add(Me.Label318)
-        Me.tabACInput.Controls.Add(Me.Label319)
-        Me.tabACInput.Controls.Add(Me.Label320)
-        Me.tabACInput.Controls.Add(Me.Label321)
         Me.tabACInput.AutoScroll = True
         Me.tabACInput.Location = New System.Drawing.Point(4, 22)
         Me.tabACInput.Name = "tabACInput"
@@ -5166,18 +5092,18 @@ Partial Class fclsMain
         Me.tabGenControllerSettings.Controls.Add(Me.lblGenerationManagementRampUpRange)
         Me.tabGenControllerSettings.Controls.Add(Me.lblGenerationManagementRampDown)
         Me.tabGenControllerSettings.Controls.Add(Me.lblGenerationManagementRampDownRange)
-        Me.tabGenControllerSettings.Controls.Add(Me.Label322)
-        Me.tabGenControllerSettings.Controls.Add(Me.Label323)
-        Me.tabGenControllerSettings.Controls.Add(Me.Label324)
-        Me.tabGenControllerSettings.Controls.Add(Me.Label325)
-        Me.tabGenControllerSettings.Controls.Add(Me.Label326)
-        Me.tabGenControllerSettings.Controls.Add(Me.Label327)
-        Me.tabGenControllerSettings.Controls.Add(Me.Label328)
-        Me.tabGenControllerSettings.Controls.Add(Me.Label329)
-        Me.tabGenControllerSettings.Controls.Add(Me.Label330)
-        Me.tabGenControllerSettings.Controls.Add(Me.Label331)
-        Me.tabGenControllerSettings.Controls.Add(Me.Label332)
-        Me.tabGenControllerSettings.Controls.Add(Me.Label333)
+        Me.tabGenControllerSettings.Controls.Add(Me.Label302)
+        Me.tabGenControllerSettings.Controls.Add(Me.Label303)
+        Me.tabGenControllerSettings.Controls.Add(Me.Label304)
+        Me.tabGenControllerSettings.Controls.Add(Me.Label305)
+        Me.tabGenControllerSettings.Controls.Add(Me.Label306)
+        Me.tabGenControllerSettings.Controls.Add(Me.Label307)
+        Me.tabGenControllerSettings.Controls.Add(Me.Label308)
+        Me.tabGenControllerSettings.Controls.Add(Me.Label309)
+        Me.tabGenControllerSettings.Controls.Add(Me.Label310)
+        Me.tabGenControllerSettings.Controls.Add(Me.Label311)
+        Me.tabGenControllerSettings.Controls.Add(Me.Label312)
+        Me.tabGenControllerSettings.Controls.Add(Me.Label313)
         Me.tabGenControllerSettings.AutoScroll = True
         Me.tabGenControllerSettings.Location = New System.Drawing.Point(4, 22)
         Me.tabGenControllerSettings.Name = "tabGenControllerSettings"
@@ -5204,19 +5130,19 @@ Partial Class fclsMain
         Me.tabGenAutoStart.Controls.Add(Me.nudLowBatteryToStartGenFullLoad)
         Me.tabGenAutoStart.Controls.Add(Me.lbl5MinuteAverageBatteryToStartGeneratorRange)
         Me.tabGenAutoStart.Controls.Add(Me.lbl15MinuteAverageBatteryToStartGeneratorRange)
-        Me.tabGenAutoStart.Controls.Add(Me.Label334)
-        Me.tabGenAutoStart.Controls.Add(Me.Label335)
-        Me.tabGenAutoStart.Controls.Add(Me.Label336)
-        Me.tabGenAutoStart.Controls.Add(Me.Label337)
-        Me.tabGenAutoStart.Controls.Add(Me.Label338)
-        Me.tabGenAutoStart.Controls.Add(Me.Label339)
-        Me.tabGenAutoStart.Controls.Add(Me.Label340)
-        Me.tabGenAutoStart.Controls.Add(Me.Label341)
-        Me.tabGenAutoStart.Controls.Add(Me.Label342)
-        Me.tabGenAutoStart.Controls.Add(Me.Label343)
-        Me.tabGenAutoStart.Controls.Add(Me.Label344)
-        Me.tabGenAutoStart.Controls.Add(Me.Label345)
-        Me.tabGenAutoStart.Controls.Add(Me.Label346)
+        Me.tabGenAutoStart.Controls.Add(Me.Label314)
+        Me.tabGenAutoStart.Controls.Add(Me.Label315)
+        Me.tabGenAutoStart.Controls.Add(Me.Label316)
+        Me.tabGenAutoStart.Controls.Add(Me.Label317)
+        Me.tabGenAutoStart.Controls.Add(Me.Label318)
+        Me.tabGenAutoStart.Controls.Add(Me.Label319)
+        Me.tabGenAutoStart.Controls.Add(Me.Label320)
+        Me.tabGenAutoStart.Controls.Add(Me.Label321)
+        Me.tabGenAutoStart.Controls.Add(Me.Label322)
+        Me.tabGenAutoStart.Controls.Add(Me.Label323)
+        Me.tabGenAutoStart.Controls.Add(Me.Label324)
+        Me.tabGenAutoStart.Controls.Add(Me.Label325)
+        Me.tabGenAutoStart.Controls.Add(Me.Label326)
         Me.tabGenAutoStart.AutoScroll = True
         Me.tabGenAutoStart.Location = New System.Drawing.Point(4, 22)
         Me.tabGenAutoStart.Name = "tabGenAutoStart"
@@ -5251,6 +5177,11 @@ Partial Class fclsMain
         Me.tabGenScheduleStart.Controls.Add(Me.nudGeneratorMaxDaysExercise)
         Me.tabGenScheduleStart.Controls.Add(Me.dtpGeneratorStartTimeExercise)
         Me.tabGenScheduleStart.Controls.Add(Me.cbGeneratorExercise)
+        Me.tabGenScheduleStart.Controls.Add(Me.gbFallBackSchedule)
+        Me.tabGenScheduleStart.Controls.Add(Me.Label343)
+        Me.tabGenScheduleStart.Controls.Add(Me.Label344)
+        Me.tabGenScheduleStart.Controls.Add(Me.Label345)
+        Me.tabGenScheduleStart.Controls.Add(Me.Label346)
         Me.tabGenScheduleStart.Controls.Add(Me.Label347)
         Me.tabGenScheduleStart.Controls.Add(Me.Label348)
         Me.tabGenScheduleStart.Controls.Add(Me.Label349)
@@ -5270,16 +5201,12 @@ Partial Class fclsMain
         Me.tabGenScheduleStart.Controls.Add(Me.Label363)
         Me.tabGenScheduleStart.Controls.Add(Me.Label364)
         Me.tabGenScheduleStart.Controls.Add(Me.Label365)
-        Me.tabGenScheduleStart.Controls.Add(Me.Label366)
-        Me.tabGenScheduleStart.Controls.Add(Me.Label367)
-        Me.tabGenScheduleStart.Controls.Add(Me.Label368)
-        Me.tabGenScheduleStart.Controls.Add(Me.Label369)
         Me.tabGenScheduleStart.AutoScroll = True
         Me.tabGenScheduleStart.Location = New System.Drawing.Point(4, 22)
         Me.tabGenScheduleStart.Name = "tabGenScheduleStart"
         Me.tabGenScheduleStart.Padding = New System.Windows.Forms.Padding(3)
         Me.tabGenScheduleStart.Size = New System.Drawing.Size(1168, 688)
-        Me.tabGenScheduleStart.TabIndex = 7
+        Me.tabGenScheduleStart.TabIndex = 0
         Me.tabGenScheduleStart.Text = "Generator Schedule"
         Me.tabGenScheduleStart.UseVisualStyleBackColor = True
         '
@@ -5325,7 +5252,6 @@ Partial Class fclsMain
         Me.tabSystem.Controls.Add(Me.cbConstantVarPercent)
         Me.tabSystem.Controls.Add(Me.nudChargeLowFrequencyRampEnd)
         Me.tabSystem.Controls.Add(Me.tbChargePowerEndPercent)
-        Me.tabSystem.Controls.Add(Me.gbFallBackSchedule)
         Me.tabSystem.Controls.Add(Me.gbGridCapacitySchedule)
         Me.tabSystem.Controls.Add(Me.gbKacoMode)
         Me.tabSystem.Controls.Add(Me.gbMultipleChargers)
@@ -5368,10 +5294,14 @@ Partial Class fclsMain
         Me.tabSystem.Controls.Add(Me.lblAcCoupledFrequencyRampLimit)
         Me.tabSystem.Controls.Add(Me.lblAcCoupledFrequencyRampLimitRange)
         Me.tabSystem.Controls.Add(Me.lblEnableIOCS_VoltVar)
-        Me.tabSystem.Controls.Add(Me.gbPhaseColumn4_tabSystem)
+        Me.tabSystem.Controls.Add(Me.gbPhaseColumn3_tabSystem)
         Me.tabSystem.Controls.Add(Me.gbPhaseColumn1_tabSystem)
         Me.tabSystem.Controls.Add(Me.gbPhaseColumn2_tabSystem)
-        Me.tabSystem.Controls.Add(Me.gbPhaseColumn3_tabSystem)
+        Me.tabSystem.Controls.Add(Me.gbPhaseColumn4_tabSystem)
+        Me.tabSystem.Controls.Add(Me.Label381)
+        Me.tabSystem.Controls.Add(Me.Label382)
+        Me.tabSystem.Controls.Add(Me.Label383)
+        Me.tabSystem.Controls.Add(Me.Label384)
         Me.tabSystem.Controls.Add(Me.Label385)
         Me.tabSystem.Controls.Add(Me.Label386)
         Me.tabSystem.Controls.Add(Me.Label387)
@@ -5395,16 +5325,12 @@ Partial Class fclsMain
         Me.tabSystem.Controls.Add(Me.Label405)
         Me.tabSystem.Controls.Add(Me.Label406)
         Me.tabSystem.Controls.Add(Me.Label407)
-        Me.tabSystem.Controls.Add(Me.Label408)
-        Me.tabSystem.Controls.Add(Me.Label409)
-        Me.tabSystem.Controls.Add(Me.Label410)
-        Me.tabSystem.Controls.Add(Me.Label411)
         Me.tabSystem.AutoScroll = True
         Me.tabSystem.Location = New System.Drawing.Point(4, 22)
         Me.tabSystem.Name = "tabSystem"
         Me.tabSystem.Padding = New System.Windows.Forms.Padding(3)
         Me.tabSystem.Size = New System.Drawing.Size(1168, 688)
-        Me.tabSystem.TabIndex = 8
+        Me.tabSystem.TabIndex = 7
         Me.tabSystem.Text = "System"
         Me.tabSystem.UseVisualStyleBackColor = True
         '
@@ -5416,22 +5342,22 @@ Partial Class fclsMain
         Me.tabIO.Name = "tabIO"
         Me.tabIO.Padding = New System.Windows.Forms.Padding(3)
         Me.tabIO.Size = New System.Drawing.Size(1168, 688)
-        Me.tabIO.TabIndex = 9
+        Me.tabIO.TabIndex = 8
         Me.tabIO.Text = "Inputs and Outputs"
         Me.tabIO.UseVisualStyleBackColor = True
         '
         'TabShunts
         '
-        Me.TabShunts.Controls.Add(Me.gbPhaseColumn2_TabShunts)
         Me.TabShunts.Controls.Add(Me.gbPhaseColumn1_TabShunts)
         Me.TabShunts.Controls.Add(Me.gbPhaseColumn4_TabShunts)
         Me.TabShunts.Controls.Add(Me.gbPhaseColumn3_TabShunts)
+        Me.TabShunts.Controls.Add(Me.gbPhaseColumn2_TabShunts)
         Me.TabShunts.AutoScroll = True
         Me.TabShunts.Location = New System.Drawing.Point(4, 22)
         Me.TabShunts.Name = "TabShunts"
         Me.TabShunts.Padding = New System.Windows.Forms.Padding(3)
         Me.TabShunts.Size = New System.Drawing.Size(1168, 688)
-        Me.TabShunts.TabIndex = 10
+        Me.TabShunts.TabIndex = 9
         Me.TabShunts.Text = "Shunts"
         Me.TabShunts.UseVisualStyleBackColor = True
         '
@@ -5443,7 +5369,7 @@ Partial Class fclsMain
         Me.tabSystemSchedule.Name = "tabSystemSchedule"
         Me.tabSystemSchedule.Padding = New System.Windows.Forms.Padding(3)
         Me.tabSystemSchedule.Size = New System.Drawing.Size(1168, 688)
-        Me.tabSystemSchedule.TabIndex = 11
+        Me.tabSystemSchedule.TabIndex = 10
         Me.tabSystemSchedule.Text = "System Schedule"
         Me.tabSystemSchedule.UseVisualStyleBackColor = True
         '
@@ -5454,9 +5380,107 @@ Partial Class fclsMain
         Me.tabUnExposedSettings.Name = "tabUnExposedSettings"
         Me.tabUnExposedSettings.Padding = New System.Windows.Forms.Padding(3)
         Me.tabUnExposedSettings.Size = New System.Drawing.Size(1168, 688)
-        Me.tabUnExposedSettings.TabIndex = 12
+        Me.tabUnExposedSettings.TabIndex = 11
         Me.tabUnExposedSettings.Text = "Unexposed Settings"
         Me.tabUnExposedSettings.UseVisualStyleBackColor = True
+        '
+        'tabcontACSource
+        '
+        Me.tabcontACSource.Controls.Add(Me.tabGenScheduleStart)
+        Me.tabcontACSource.Controls.Add(Me.tabACSourceMain)
+        Me.tabcontACSource.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.tabcontACSource.Name = "tabcontACSource"
+        Me.tabcontACSource.SelectedIndex = 0
+        Me.tabcontACSource.TabIndex = 0
+        '
+        'tabACSourceMain
+        '
+        Me.tabACSourceMain.Controls.Add(Me.cbExternalContactorCT)
+        Me.tabACSourceMain.Controls.Add(Me.nudExternalCTRatio)
+        Me.tabACSourceMain.Controls.Add(Me.nudExternalContactorPullInTime)
+        Me.tabACSourceMain.Controls.Add(Me.nudExternalContactorReleaseTime)
+        Me.tabACSourceMain.Controls.Add(Me.nudACVMin)
+        Me.tabACSourceMain.Controls.Add(Me.nudACVMax)
+        Me.tabACSourceMain.Controls.Add(Me.nudACFreqMin)
+        Me.tabACSourceMain.Controls.Add(Me.nudACFreqMax)
+        Me.tabACSourceMain.Controls.Add(Me.cbGridFailBackupEnable)
+        Me.tabACSourceMain.Controls.Add(Me.nudAlternativeACVMin)
+        Me.tabACSourceMain.Controls.Add(Me.nudAlternativeACVMax)
+        Me.tabACSourceMain.Controls.Add(Me.nudAlternativeACFreqMin)
+        Me.tabACSourceMain.Controls.Add(Me.nudAlternativeACFreqMax)
+        Me.tabACSourceMain.Controls.Add(Me.cbGridFailBeeper)
+        Me.tabACSourceMain.Controls.Add(Me.nudSourceRmsVoltage10MinDisconnectTrip)
+        Me.tabACSourceMain.Controls.Add(Me.nudResyncDelay)
+        Me.tabACSourceMain.Controls.Add(Me.nudAcCoupledPowerReductionFromAcSource)
+        Me.tabACSourceMain.Controls.Add(Me.nudACVMinConnect)
+        Me.tabACSourceMain.Controls.Add(Me.nudACVMaxConnect)
+        Me.tabACSourceMain.Controls.Add(Me.nudACFreqMinConnect)
+        Me.tabACSourceMain.Controls.Add(Me.nudACFreqMaxConnect)
+        Me.tabACSourceMain.Controls.Add(Me.lblExternalContactorPullInTime)
+        Me.tabACSourceMain.Controls.Add(Me.lblExternalContactorPullInTimeRange)
+        Me.tabACSourceMain.Controls.Add(Me.lblExternalContactorReleaseTime)
+        Me.tabACSourceMain.Controls.Add(Me.lblExternalContactorReleaseTimeRange)
+        Me.tabACSourceMain.Controls.Add(Me.lblExternalCTRatioRange)
+        Me.tabACSourceMain.Controls.Add(Me.lblAlternativeACVMin)
+        Me.tabACSourceMain.Controls.Add(Me.lblAlternativeACVMinRange)
+        Me.tabACSourceMain.Controls.Add(Me.tbAlternativeACVMin)
+        Me.tabACSourceMain.Controls.Add(Me.lblAlternativeACVMax)
+        Me.tabACSourceMain.Controls.Add(Me.lblAlternativeACVMaxRange)
+        Me.tabACSourceMain.Controls.Add(Me.tbAlternativeACVMax)
+        Me.tabACSourceMain.Controls.Add(Me.lblAlternativeACFreqMin)
+        Me.tabACSourceMain.Controls.Add(Me.lblAlternativeACFreqMinRange)
+        Me.tabACSourceMain.Controls.Add(Me.tbAlternativeACFreqMin)
+        Me.tabACSourceMain.Controls.Add(Me.lblAlternativeACFreqMax)
+        Me.tabACSourceMain.Controls.Add(Me.lblAlternativeACFreqMaxRange)
+        Me.tabACSourceMain.Controls.Add(Me.tbAlternativeACFreqMax)
+        Me.tabACSourceMain.Controls.Add(Me.lblGridFailBeeper)
+        Me.tabACSourceMain.Controls.Add(Me.lblACVMinRange)
+        Me.tabACSourceMain.Controls.Add(Me.gbDisableSourcePretrip)
+        Me.tabACSourceMain.Controls.Add(Me.lblSourceRmsVoltage10MinDisconnectTrip)
+        Me.tabACSourceMain.Controls.Add(Me.lblSourceRmsVoltage10MinDisconnectTripRange)
+        Me.tabACSourceMain.Controls.Add(Me.lblResyncDelay)
+        Me.tabACSourceMain.Controls.Add(Me.lblResyncDelayRange)
+        Me.tabACSourceMain.Controls.Add(Me.lblACVMinConnect)
+        Me.tabACSourceMain.Controls.Add(Me.lblACVMinConnectRange)
+        Me.tabACSourceMain.Controls.Add(Me.tbACVMinConnect)
+        Me.tabACSourceMain.Controls.Add(Me.lblACVMaxConnect)
+        Me.tabACSourceMain.Controls.Add(Me.lblACVMaxConnectRange)
+        Me.tabACSourceMain.Controls.Add(Me.tbACVMaxConnect)
+        Me.tabACSourceMain.Controls.Add(Me.lblACFreqMinConnect)
+        Me.tabACSourceMain.Controls.Add(Me.lblACFreqMinConnectRange)
+        Me.tabACSourceMain.Controls.Add(Me.tbACFreqMinConnect)
+        Me.tabACSourceMain.Controls.Add(Me.lblACFreqMaxConnect)
+        Me.tabACSourceMain.Controls.Add(Me.lblACFreqMaxConnectRange)
+        Me.tabACSourceMain.Controls.Add(Me.tbACFreqMaxConnect)
+        Me.tabACSourceMain.Controls.Add(Me.lblAcCoupledPowerReductionFromAcSource)
+        Me.tabACSourceMain.Controls.Add(Me.lblAcCoupledPowerReductionFromAcSourceRange)
+        Me.tabACSourceMain.Controls.Add(Me.gbPhaseColumn1_tabACSourceMain)
+        Me.tabACSourceMain.Controls.Add(Me.gbPhaseColumn2_tabACSourceMain)
+        Me.tabACSourceMain.Controls.Add(Me.gbPhaseColumn3_tabACSourceMain)
+        Me.tabACSourceMain.Controls.Add(Me.gbPhaseColumn4_tabACSourceMain)
+        Me.tabACSourceMain.Controls.Add(Me.Label435)
+        Me.tabACSourceMain.Controls.Add(Me.Label436)
+        Me.tabACSourceMain.Controls.Add(Me.Label437)
+        Me.tabACSourceMain.Controls.Add(Me.Label438)
+        Me.tabACSourceMain.Controls.Add(Me.Label439)
+        Me.tabACSourceMain.Controls.Add(Me.Label440)
+        Me.tabACSourceMain.Controls.Add(Me.Label441)
+        Me.tabACSourceMain.Controls.Add(Me.Label442)
+        Me.tabACSourceMain.Controls.Add(Me.Label443)
+        Me.tabACSourceMain.Controls.Add(Me.Label444)
+        Me.tabACSourceMain.Controls.Add(Me.Label445)
+        Me.tabACSourceMain.Controls.Add(Me.Label446)
+        Me.tabACSourceMain.Controls.Add(Me.Label447)
+        Me.tabACSourceMain.Controls.Add(Me.Label448)
+        Me.tabACSourceMain.Controls.Add(Me.Label449)
+        Me.tabACSourceMain.AutoScroll = True
+        Me.tabACSourceMain.Location = New System.Drawing.Point(4, 22)
+        Me.tabACSourceMain.Name = "tabACSourceMain"
+        Me.tabACSourceMain.Padding = New System.Windows.Forms.Padding(3)
+        Me.tabACSourceMain.Size = New System.Drawing.Size(1168, 688)
+        Me.tabACSourceMain.TabIndex = 1
+        Me.tabACSourceMain.Text = "AC Source"
+        Me.tabACSourceMain.UseVisualStyleBackColor = True
         '
         'tabcontIO
         '
@@ -5508,31 +5532,31 @@ Partial Class fclsMain
         Me.tabIoControl.Controls.Add(Me.lblInverterLockoutInputEdge)
         Me.tabIoControl.Controls.Add(Me.pnlWiringDiagramPictureConfig)
         Me.tabIoControl.Controls.Add(Me.gbPhaseColumn2_tabIoControl)
+        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn3_tabIoControl)
         Me.tabIoControl.Controls.Add(Me.gbPhaseColumn1_tabIoControl)
         Me.tabIoControl.Controls.Add(Me.gbPhaseColumn4_tabIoControl)
-        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn3_tabIoControl)
-        Me.tabIoControl.Controls.Add(Me.Label481)
-        Me.tabIoControl.Controls.Add(Me.Label482)
-        Me.tabIoControl.Controls.Add(Me.Label483)
-        Me.tabIoControl.Controls.Add(Me.Label484)
-        Me.tabIoControl.Controls.Add(Me.Label485)
-        Me.tabIoControl.Controls.Add(Me.Label486)
-        Me.tabIoControl.Controls.Add(Me.Label487)
-        Me.tabIoControl.Controls.Add(Me.Label488)
-        Me.tabIoControl.Controls.Add(Me.Label489)
-        Me.tabIoControl.Controls.Add(Me.Label490)
-        Me.tabIoControl.Controls.Add(Me.Label491)
-        Me.tabIoControl.Controls.Add(Me.Label492)
-        Me.tabIoControl.Controls.Add(Me.Label493)
-        Me.tabIoControl.Controls.Add(Me.Label494)
-        Me.tabIoControl.Controls.Add(Me.Label495)
-        Me.tabIoControl.Controls.Add(Me.Label496)
         Me.tabIoControl.Controls.Add(Me.Label497)
         Me.tabIoControl.Controls.Add(Me.Label498)
         Me.tabIoControl.Controls.Add(Me.Label499)
         Me.tabIoControl.Controls.Add(Me.Label500)
         Me.tabIoControl.Controls.Add(Me.Label501)
         Me.tabIoControl.Controls.Add(Me.Label502)
+        Me.tabIoControl.Controls.Add(Me.Label503)
+        Me.tabIoControl.Controls.Add(Me.Label504)
+        Me.tabIoControl.Controls.Add(Me.Label505)
+        Me.tabIoControl.Controls.Add(Me.Label506)
+        Me.tabIoControl.Controls.Add(Me.Label507)
+        Me.tabIoControl.Controls.Add(Me.Label508)
+        Me.tabIoControl.Controls.Add(Me.Label509)
+        Me.tabIoControl.Controls.Add(Me.Label510)
+        Me.tabIoControl.Controls.Add(Me.Label511)
+        Me.tabIoControl.Controls.Add(Me.Label512)
+        Me.tabIoControl.Controls.Add(Me.Label513)
+        Me.tabIoControl.Controls.Add(Me.Label514)
+        Me.tabIoControl.Controls.Add(Me.Label515)
+        Me.tabIoControl.Controls.Add(Me.Label516)
+        Me.tabIoControl.Controls.Add(Me.Label517)
+        Me.tabIoControl.Controls.Add(Me.Label518)
         Me.tabIoControl.AutoScroll = True
         Me.tabIoControl.Location = New System.Drawing.Point(4, 22)
         Me.tabIoControl.Name = "tabIoControl"
@@ -5567,15 +5591,15 @@ Partial Class fclsMain
         Me.tabIoBattery.Controls.Add(Me.lblAbsorbInputEdge)
         Me.tabIoBattery.Controls.Add(Me.lblEqualiseInputEdge)
         Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn1_tabIoBattery)
-        Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn2_tabIoBattery)
         Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn3_tabIoBattery)
         Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn4_tabIoBattery)
-        Me.tabIoBattery.Controls.Add(Me.Label548)
-        Me.tabIoBattery.Controls.Add(Me.Label549)
-        Me.tabIoBattery.Controls.Add(Me.Label550)
-        Me.tabIoBattery.Controls.Add(Me.Label551)
-        Me.tabIoBattery.Controls.Add(Me.Label552)
-        Me.tabIoBattery.Controls.Add(Me.Label553)
+        Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn2_tabIoBattery)
+        Me.tabIoBattery.Controls.Add(Me.Label564)
+        Me.tabIoBattery.Controls.Add(Me.Label565)
+        Me.tabIoBattery.Controls.Add(Me.Label566)
+        Me.tabIoBattery.Controls.Add(Me.Label567)
+        Me.tabIoBattery.Controls.Add(Me.Label568)
+        Me.tabIoBattery.Controls.Add(Me.Label569)
         Me.tabIoBattery.AutoScroll = True
         Me.tabIoBattery.Location = New System.Drawing.Point(4, 22)
         Me.tabIoBattery.Name = "tabIoBattery"
@@ -5587,42 +5611,10 @@ Partial Class fclsMain
         '
         'tabIoSchedule
         '
-        Me.tabIoSchedule.Controls.Add(Me.cbShutdownTimeSchedule1)
-        Me.tabIoSchedule.Controls.Add(Me.cbShutdownTimeSchedule1Day)
-        Me.tabIoSchedule.Controls.Add(Me.dtpShutdownTimeSchedule1StartTime)
-        Me.tabIoSchedule.Controls.Add(Me.dtpShutdownTimeSchedule1StopTime)
-        Me.tabIoSchedule.Controls.Add(Me.cbShutdownTimeSchedule2)
-        Me.tabIoSchedule.Controls.Add(Me.cbShutdownTimeSchedule2Day)
-        Me.tabIoSchedule.Controls.Add(Me.dtpShutdownTimeSchedule2StartTime)
-        Me.tabIoSchedule.Controls.Add(Me.dtpShutdownTimeSchedule2StopTime)
-        Me.tabIoSchedule.Controls.Add(Me.cbShutdownTimeSchedule3)
-        Me.tabIoSchedule.Controls.Add(Me.cbShutdownTimeSchedule3Day)
-        Me.tabIoSchedule.Controls.Add(Me.dtpShutdownTimeSchedule3StartTime)
-        Me.tabIoSchedule.Controls.Add(Me.dtpShutdownTimeSchedule3StopTime)
-        Me.tabIoSchedule.Controls.Add(Me.cbShutdownTimeSchedule4)
-        Me.tabIoSchedule.Controls.Add(Me.cbShutdownTimeSchedule4Day)
-        Me.tabIoSchedule.Controls.Add(Me.dtpShutdownTimeSchedule4StartTime)
-        Me.tabIoSchedule.Controls.Add(Me.dtpShutdownTimeSchedule4StopTime)
         Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn3_tabIoSchedule)
-        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn1_tabIoSchedule)
         Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn4_tabIoSchedule)
         Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn2_tabIoSchedule)
-        Me.tabIoSchedule.Controls.Add(Me.Label622)
-        Me.tabIoSchedule.Controls.Add(Me.Label623)
-        Me.tabIoSchedule.Controls.Add(Me.Label624)
-        Me.tabIoSchedule.Controls.Add(Me.Label625)
-        Me.tabIoSchedule.Controls.Add(Me.Label626)
-        Me.tabIoSchedule.Controls.Add(Me.Label627)
-        Me.tabIoSchedule.Controls.Add(Me.Label628)
-        Me.tabIoSchedule.Controls.Add(Me.Label629)
-        Me.tabIoSchedule.Controls.Add(Me.Label630)
-        Me.tabIoSchedule.Controls.Add(Me.Label631)
-        Me.tabIoSchedule.Controls.Add(Me.Label632)
-        Me.tabIoSchedule.Controls.Add(Me.Label633)
-        Me.tabIoSchedule.Controls.Add(Me.Label634)
-        Me.tabIoSchedule.Controls.Add(Me.Label635)
-        Me.tabIoSchedule.Controls.Add(Me.Label636)
-        Me.tabIoSchedule.Controls.Add(Me.Label637)
+        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn1_tabIoSchedule)
         Me.tabIoSchedule.AutoScroll = True
         Me.tabIoSchedule.Location = New System.Drawing.Point(4, 22)
         Me.tabIoSchedule.Name = "tabIoSchedule"
@@ -6550,8 +6542,8 @@ Partial Class fclsMain
         Me.tabMultiPhaseData.Controls.Add(Me.tbMultiInvFreq)
         Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn3_tabMultiPhaseData)
         Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn1_tabMultiPhaseData)
-        Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn2_tabMultiPhaseData)
         Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn4_tabMultiPhaseData)
+        Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn2_tabMultiPhaseData)
         Me.tabMultiPhaseData.Controls.Add(Me.Label1178)
         Me.tabMultiPhaseData.Controls.Add(Me.Label1179)
         Me.tabMultiPhaseData.Controls.Add(Me.Label1180)
@@ -7343,7 +7335,7 @@ Partial Class fclsMain
         '
         Me.cbShutdownTimeSchedule1.FormattingEnabled = True
         Me.cbShutdownTimeSchedule1.Items.AddRange(New Object() {"Disabled", "Enabled"})
-        Me.cbShutdownTimeSchedule1.Location = New System.Drawing.Point(196, 6)
+        Me.cbShutdownTimeSchedule1.Location = New System.Drawing.Point(198, 20)
         Me.cbShutdownTimeSchedule1.Name = "cbShutdownTimeSchedule1"
         Me.cbShutdownTimeSchedule1.Size = New System.Drawing.Size(150, 21)
         Me.cbShutdownTimeSchedule1.TabIndex = 0
@@ -7352,7 +7344,7 @@ Partial Class fclsMain
         '
         Me.cbShutdownTimeSchedule1Day.FormattingEnabled = True
         Me.cbShutdownTimeSchedule1Day.Items.AddRange(New Object() {"All", "Monday", "Tuesday", "Wednesday", "Thursday", "Friday", "Saturday", "Sunday", "Monday to Friday", "Saturday to Sunday"})
-        Me.cbShutdownTimeSchedule1Day.Location = New System.Drawing.Point(196, 30)
+        Me.cbShutdownTimeSchedule1Day.Location = New System.Drawing.Point(198, 44)
         Me.cbShutdownTimeSchedule1Day.Name = "cbShutdownTimeSchedule1Day"
         Me.cbShutdownTimeSchedule1Day.Size = New System.Drawing.Size(150, 21)
         Me.cbShutdownTimeSchedule1Day.TabIndex = 1
@@ -7362,7 +7354,7 @@ Partial Class fclsMain
         Me.dtpShutdownTimeSchedule1StartTime.CustomFormat = "HH:mm"
         Me.dtpShutdownTimeSchedule1StartTime.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.dtpShutdownTimeSchedule1StartTime.ShowUpDown = True
-        Me.dtpShutdownTimeSchedule1StartTime.Location = New System.Drawing.Point(196, 54)
+        Me.dtpShutdownTimeSchedule1StartTime.Location = New System.Drawing.Point(198, 68)
         Me.dtpShutdownTimeSchedule1StartTime.Name = "dtpShutdownTimeSchedule1StartTime"
         Me.dtpShutdownTimeSchedule1StartTime.Size = New System.Drawing.Size(110, 21)
         Me.dtpShutdownTimeSchedule1StartTime.TabIndex = 2
@@ -7372,7 +7364,7 @@ Partial Class fclsMain
         Me.dtpShutdownTimeSchedule1StopTime.CustomFormat = "HH:mm"
         Me.dtpShutdownTimeSchedule1StopTime.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.dtpShutdownTimeSchedule1StopTime.ShowUpDown = True
-        Me.dtpShutdownTimeSchedule1StopTime.Location = New System.Drawing.Point(196, 78)
+        Me.dtpShutdownTimeSchedule1StopTime.Location = New System.Drawing.Point(198, 92)
         Me.dtpShutdownTimeSchedule1StopTime.Name = "dtpShutdownTimeSchedule1StopTime"
         Me.dtpShutdownTimeSchedule1StopTime.Size = New System.Drawing.Size(110, 21)
         Me.dtpShutdownTimeSchedule1StopTime.TabIndex = 3
@@ -7381,7 +7373,7 @@ Partial Class fclsMain
         '
         Me.cbShutdownTimeSchedule2.FormattingEnabled = True
         Me.cbShutdownTimeSchedule2.Items.AddRange(New Object() {"Disabled", "Enabled"})
-        Me.cbShutdownTimeSchedule2.Location = New System.Drawing.Point(196, 102)
+        Me.cbShutdownTimeSchedule2.Location = New System.Drawing.Point(198, 116)
         Me.cbShutdownTimeSchedule2.Name = "cbShutdownTimeSchedule2"
         Me.cbShutdownTimeSchedule2.Size = New System.Drawing.Size(150, 21)
         Me.cbShutdownTimeSchedule2.TabIndex = 4
@@ -7390,7 +7382,7 @@ Partial Class fclsMain
         '
         Me.cbShutdownTimeSchedule2Day.FormattingEnabled = True
         Me.cbShutdownTimeSchedule2Day.Items.AddRange(New Object() {"All", "Monday", "Tuesday", "Wednesday", "Thursday", "Friday", "Saturday", "Sunday", "Monday to Friday", "Saturday to Sunday"})
-        Me.cbShutdownTimeSchedule2Day.Location = New System.Drawing.Point(554, 6)
+        Me.cbShutdownTimeSchedule2Day.Location = New System.Drawing.Point(556, 20)
         Me.cbShutdownTimeSchedule2Day.Name = "cbShutdownTimeSchedule2Day"
         Me.cbShutdownTimeSchedule2Day.Size = New System.Drawing.Size(150, 21)
         Me.cbShutdownTimeSchedule2Day.TabIndex = 5
@@ -7400,7 +7392,7 @@ Partial Class fclsMain
         Me.dtpShutdownTimeSchedule2StartTime.CustomFormat = "HH:mm"
         Me.dtpShutdownTimeSchedule2StartTime.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.dtpShutdownTimeSchedule2StartTime.ShowUpDown = True
-        Me.dtpShutdownTimeSchedule2StartTime.Location = New System.Drawing.Point(554, 30)
+        Me.dtpShutdownTimeSchedule2StartTime.Location = New System.Drawing.Point(556, 44)
         Me.dtpShutdownTimeSchedule2StartTime.Name = "dtpShutdownTimeSchedule2StartTime"
         Me.dtpShutdownTimeSchedule2StartTime.Size = New System.Drawing.Size(110, 21)
         Me.dtpShutdownTimeSchedule2StartTime.TabIndex = 6
@@ -7410,7 +7402,7 @@ Partial Class fclsMain
         Me.dtpShutdownTimeSchedule2StopTime.CustomFormat = "HH:mm"
         Me.dtpShutdownTimeSchedule2StopTime.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.dtpShutdownTimeSchedule2StopTime.ShowUpDown = True
-        Me.dtpShutdownTimeSchedule2StopTime.Location = New System.Drawing.Point(554, 54)
+        Me.dtpShutdownTimeSchedule2StopTime.Location = New System.Drawing.Point(556, 68)
         Me.dtpShutdownTimeSchedule2StopTime.Name = "dtpShutdownTimeSchedule2StopTime"
         Me.dtpShutdownTimeSchedule2StopTime.Size = New System.Drawing.Size(110, 21)
         Me.dtpShutdownTimeSchedule2StopTime.TabIndex = 7
@@ -7419,7 +7411,7 @@ Partial Class fclsMain
         '
         Me.cbShutdownTimeSchedule3.FormattingEnabled = True
         Me.cbShutdownTimeSchedule3.Items.AddRange(New Object() {"Disabled", "Enabled"})
-        Me.cbShutdownTimeSchedule3.Location = New System.Drawing.Point(554, 78)
+        Me.cbShutdownTimeSchedule3.Location = New System.Drawing.Point(556, 92)
         Me.cbShutdownTimeSchedule3.Name = "cbShutdownTimeSchedule3"
         Me.cbShutdownTimeSchedule3.Size = New System.Drawing.Size(150, 21)
         Me.cbShutdownTimeSchedule3.TabIndex = 8
@@ -7428,7 +7420,7 @@ Partial Class fclsMain
         '
         Me.cbShutdownTimeSchedule3Day.FormattingEnabled = True
         Me.cbShutdownTimeSchedule3Day.Items.AddRange(New Object() {"All", "Monday", "Tuesday", "Wednesday", "Thursday", "Friday", "Saturday", "Sunday", "Monday to Friday", "Saturday to Sunday"})
-        Me.cbShutdownTimeSchedule3Day.Location = New System.Drawing.Point(554, 102)
+        Me.cbShutdownTimeSchedule3Day.Location = New System.Drawing.Point(556, 116)
         Me.cbShutdownTimeSchedule3Day.Name = "cbShutdownTimeSchedule3Day"
         Me.cbShutdownTimeSchedule3Day.Size = New System.Drawing.Size(150, 21)
         Me.cbShutdownTimeSchedule3Day.TabIndex = 9
@@ -7438,7 +7430,7 @@ Partial Class fclsMain
         Me.dtpShutdownTimeSchedule3StartTime.CustomFormat = "HH:mm"
         Me.dtpShutdownTimeSchedule3StartTime.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.dtpShutdownTimeSchedule3StartTime.ShowUpDown = True
-        Me.dtpShutdownTimeSchedule3StartTime.Location = New System.Drawing.Point(912, 6)
+        Me.dtpShutdownTimeSchedule3StartTime.Location = New System.Drawing.Point(914, 20)
         Me.dtpShutdownTimeSchedule3StartTime.Name = "dtpShutdownTimeSchedule3StartTime"
         Me.dtpShutdownTimeSchedule3StartTime.Size = New System.Drawing.Size(110, 21)
         Me.dtpShutdownTimeSchedule3StartTime.TabIndex = 10
@@ -7448,7 +7440,7 @@ Partial Class fclsMain
         Me.dtpShutdownTimeSchedule3StopTime.CustomFormat = "HH:mm"
         Me.dtpShutdownTimeSchedule3StopTime.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.dtpShutdownTimeSchedule3StopTime.ShowUpDown = True
-        Me.dtpShutdownTimeSchedule3StopTime.Location = New System.Drawing.Point(912, 30)
+        Me.dtpShutdownTimeSchedule3StopTime.Location = New System.Drawing.Point(914, 44)
         Me.dtpShutdownTimeSchedule3StopTime.Name = "dtpShutdownTimeSchedule3StopTime"
         Me.dtpShutdownTimeSchedule3StopTime.Size = New System.Drawing.Size(110, 21)
         Me.dtpShutdownTimeSchedule3StopTime.TabIndex = 11
@@ -7457,7 +7449,7 @@ Partial Class fclsMain
         '
         Me.cbShutdownTimeSchedule4.FormattingEnabled = True
         Me.cbShutdownTimeSchedule4.Items.AddRange(New Object() {"Disabled", "Enabled"})
-        Me.cbShutdownTimeSchedule4.Location = New System.Drawing.Point(912, 54)
+        Me.cbShutdownTimeSchedule4.Location = New System.Drawing.Point(914, 68)
         Me.cbShutdownTimeSchedule4.Name = "cbShutdownTimeSchedule4"
         Me.cbShutdownTimeSchedule4.Size = New System.Drawing.Size(150, 21)
         Me.cbShutdownTimeSchedule4.TabIndex = 12
@@ -7466,7 +7458,7 @@ Partial Class fclsMain
         '
         Me.cbShutdownTimeSchedule4Day.FormattingEnabled = True
         Me.cbShutdownTimeSchedule4Day.Items.AddRange(New Object() {"All", "Monday", "Tuesday", "Wednesday", "Thursday", "Friday", "Saturday", "Sunday", "Monday to Friday", "Saturday to Sunday"})
-        Me.cbShutdownTimeSchedule4Day.Location = New System.Drawing.Point(912, 78)
+        Me.cbShutdownTimeSchedule4Day.Location = New System.Drawing.Point(914, 92)
         Me.cbShutdownTimeSchedule4Day.Name = "cbShutdownTimeSchedule4Day"
         Me.cbShutdownTimeSchedule4Day.Size = New System.Drawing.Size(150, 21)
         Me.cbShutdownTimeSchedule4Day.TabIndex = 13
@@ -7476,7 +7468,7 @@ Partial Class fclsMain
         Me.dtpShutdownTimeSchedule4StartTime.CustomFormat = "HH:mm"
         Me.dtpShutdownTimeSchedule4StartTime.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.dtpShutdownTimeSchedule4StartTime.ShowUpDown = True
-        Me.dtpShutdownTimeSchedule4StartTime.Location = New System.Drawing.Point(912, 102)
+        Me.dtpShutdownTimeSchedule4StartTime.Location = New System.Drawing.Point(914, 116)
         Me.dtpShutdownTimeSchedule4StartTime.Name = "dtpShutdownTimeSchedule4StartTime"
         Me.dtpShutdownTimeSchedule4StartTime.Size = New System.Drawing.Size(110, 21)
         Me.dtpShutdownTimeSchedule4StartTime.TabIndex = 14
@@ -7486,7 +7478,7 @@ Partial Class fclsMain
         Me.dtpShutdownTimeSchedule4StopTime.CustomFormat = "HH:mm"
         Me.dtpShutdownTimeSchedule4StopTime.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.dtpShutdownTimeSchedule4StopTime.ShowUpDown = True
-        Me.dtpShutdownTimeSchedule4StopTime.Location = New System.Drawing.Point(912, 126)
+        Me.dtpShutdownTimeSchedule4StopTime.Location = New System.Drawing.Point(914, 140)
         Me.dtpShutdownTimeSchedule4StopTime.Name = "dtpShutdownTimeSchedule4StopTime"
         Me.dtpShutdownTimeSchedule4StopTime.Size = New System.Drawing.Size(110, 21)
         Me.dtpShutdownTimeSchedule4StopTime.TabIndex = 15
@@ -21797,11 +21789,43 @@ Partial Class fclsMain
         '
         'gbFallBackSchedule
         '
+        Me.gbFallBackSchedule.Controls.Add(Me.cbShutdownTimeSchedule1)
+        Me.gbFallBackSchedule.Controls.Add(Me.cbShutdownTimeSchedule1Day)
+        Me.gbFallBackSchedule.Controls.Add(Me.dtpShutdownTimeSchedule1StartTime)
+        Me.gbFallBackSchedule.Controls.Add(Me.dtpShutdownTimeSchedule1StopTime)
+        Me.gbFallBackSchedule.Controls.Add(Me.cbShutdownTimeSchedule2)
+        Me.gbFallBackSchedule.Controls.Add(Me.cbShutdownTimeSchedule2Day)
+        Me.gbFallBackSchedule.Controls.Add(Me.dtpShutdownTimeSchedule2StartTime)
+        Me.gbFallBackSchedule.Controls.Add(Me.dtpShutdownTimeSchedule2StopTime)
+        Me.gbFallBackSchedule.Controls.Add(Me.cbShutdownTimeSchedule3)
+        Me.gbFallBackSchedule.Controls.Add(Me.cbShutdownTimeSchedule3Day)
+        Me.gbFallBackSchedule.Controls.Add(Me.dtpShutdownTimeSchedule3StartTime)
+        Me.gbFallBackSchedule.Controls.Add(Me.dtpShutdownTimeSchedule3StopTime)
+        Me.gbFallBackSchedule.Controls.Add(Me.cbShutdownTimeSchedule4)
+        Me.gbFallBackSchedule.Controls.Add(Me.cbShutdownTimeSchedule4Day)
+        Me.gbFallBackSchedule.Controls.Add(Me.dtpShutdownTimeSchedule4StartTime)
+        Me.gbFallBackSchedule.Controls.Add(Me.dtpShutdownTimeSchedule4StopTime)
+        Me.gbFallBackSchedule.Controls.Add(Me.Label327)
+        Me.gbFallBackSchedule.Controls.Add(Me.Label328)
+        Me.gbFallBackSchedule.Controls.Add(Me.Label329)
+        Me.gbFallBackSchedule.Controls.Add(Me.Label330)
+        Me.gbFallBackSchedule.Controls.Add(Me.Label331)
+        Me.gbFallBackSchedule.Controls.Add(Me.Label332)
+        Me.gbFallBackSchedule.Controls.Add(Me.Label333)
+        Me.gbFallBackSchedule.Controls.Add(Me.Label334)
+        Me.gbFallBackSchedule.Controls.Add(Me.Label335)
+        Me.gbFallBackSchedule.Controls.Add(Me.Label336)
+        Me.gbFallBackSchedule.Controls.Add(Me.Label337)
+        Me.gbFallBackSchedule.Controls.Add(Me.Label338)
+        Me.gbFallBackSchedule.Controls.Add(Me.Label339)
+        Me.gbFallBackSchedule.Controls.Add(Me.Label340)
+        Me.gbFallBackSchedule.Controls.Add(Me.Label341)
+        Me.gbFallBackSchedule.Controls.Add(Me.Label342)
         Me.gbFallBackSchedule.Text = "Fall Back Schedule"
-        Me.gbFallBackSchedule.Location = New System.Drawing.Point(6, 965)
+        Me.gbFallBackSchedule.Location = New System.Drawing.Point(6, 202)
         Me.gbFallBackSchedule.Name = "gbFallBackSchedule"
-        Me.gbFallBackSchedule.Size = New System.Drawing.Size(160, 50)
-        Me.gbFallBackSchedule.TabIndex = 40
+        Me.gbFallBackSchedule.Size = New System.Drawing.Size(1078, 176)
+        Me.gbFallBackSchedule.TabIndex = 23
         '
         'lblExternalContactorPullInTime
         '
@@ -22072,10 +22096,10 @@ Partial Class fclsMain
         'gbGridCapacitySchedule
         '
         Me.gbGridCapacitySchedule.Text = "Grid Capacity Schedule"
-        Me.gbGridCapacitySchedule.Location = New System.Drawing.Point(444, 6)
+        Me.gbGridCapacitySchedule.Location = New System.Drawing.Point(6, 965)
         Me.gbGridCapacitySchedule.Name = "gbGridCapacitySchedule"
         Me.gbGridCapacitySchedule.Size = New System.Drawing.Size(160, 50)
-        Me.gbGridCapacitySchedule.TabIndex = 41
+        Me.gbGridCapacitySchedule.TabIndex = 40
         '
         'gbAcChargerLockoutSchedule
         '
@@ -22097,22 +22121,22 @@ Partial Class fclsMain
         Me.gbAcChargerLockoutSchedule.Controls.Add(Me.dtpAcChargerLockoutSchedule4StopTime)
         Me.gbAcChargerLockoutSchedule.Controls.Add(Me.cbAcChargerLockoutScheduleMode)
         Me.gbAcChargerLockoutSchedule.Controls.Add(Me.lblAcChargerLockoutScheduleMode)
-        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label278)
-        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label279)
-        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label280)
-        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label281)
-        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label282)
-        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label283)
-        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label284)
-        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label285)
-        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label286)
-        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label287)
-        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label288)
-        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label289)
-        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label290)
-        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label291)
-        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label292)
-        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label293)
+        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label258)
+        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label259)
+        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label260)
+        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label261)
+        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label262)
+        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label263)
+        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label264)
+        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label265)
+        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label266)
+        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label267)
+        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label268)
+        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label269)
+        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label270)
+        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label271)
+        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label272)
+        Me.gbAcChargerLockoutSchedule.Controls.Add(Me.Label273)
         Me.gbAcChargerLockoutSchedule.Text = "AC Charger Lockout Schedule"
         Me.gbAcChargerLockoutSchedule.Location = New System.Drawing.Point(6, 250)
         Me.gbAcChargerLockoutSchedule.Name = "gbAcChargerLockoutSchedule"
@@ -22309,28 +22333,28 @@ Partial Class fclsMain
         Me.gbKacoMode.Controls.Add(Me.lblTechDataKacoModel4)
         Me.gbKacoMode.Controls.Add(Me.lblTechDataKacoModel5)
         Me.gbKacoMode.Text = "AC Coupled Mode"
-        Me.gbKacoMode.Location = New System.Drawing.Point(444, 60)
+        Me.gbKacoMode.Location = New System.Drawing.Point(444, 6)
         Me.gbKacoMode.Name = "gbKacoMode"
         Me.gbKacoMode.Size = New System.Drawing.Size(276, 143)
-        Me.gbKacoMode.TabIndex = 42
+        Me.gbKacoMode.TabIndex = 41
         '
         'gbMultipleChargers
         '
         Me.gbMultipleChargers.Controls.Add(Me.cbMultipleChargers)
-        Me.gbMultipleChargers.Controls.Add(Me.Label370)
+        Me.gbMultipleChargers.Controls.Add(Me.Label366)
         Me.gbMultipleChargers.Text = "Multiple Chargers"
-        Me.gbMultipleChargers.Location = New System.Drawing.Point(444, 207)
+        Me.gbMultipleChargers.Location = New System.Drawing.Point(444, 153)
         Me.gbMultipleChargers.Name = "gbMultipleChargers"
         Me.gbMultipleChargers.Size = New System.Drawing.Size(362, 52)
-        Me.gbMultipleChargers.TabIndex = 43
+        Me.gbMultipleChargers.TabIndex = 42
         '
         'gbACExportPowerLimit
         '
         Me.gbACExportPowerLimit.Text = "AC Export Power Limit"
-        Me.gbACExportPowerLimit.Location = New System.Drawing.Point(444, 263)
+        Me.gbACExportPowerLimit.Location = New System.Drawing.Point(444, 209)
         Me.gbACExportPowerLimit.Name = "gbACExportPowerLimit"
         Me.gbACExportPowerLimit.Size = New System.Drawing.Size(160, 50)
-        Me.gbACExportPowerLimit.TabIndex = 44
+        Me.gbACExportPowerLimit.TabIndex = 43
         '
         'lblNumberOfKacosConnected
         '
@@ -22345,10 +22369,10 @@ Partial Class fclsMain
         '
         Me.lblNumberOfKacocsConnectedRange.Text = "Number Of Kacocs Connected Range"
         Me.lblNumberOfKacocsConnectedRange.AutoEllipsis = True
-        Me.lblNumberOfKacocsConnectedRange.Location = New System.Drawing.Point(444, 317)
+        Me.lblNumberOfKacocsConnectedRange.Location = New System.Drawing.Point(444, 263)
         Me.lblNumberOfKacocsConnectedRange.Name = "lblNumberOfKacocsConnectedRange"
         Me.lblNumberOfKacocsConnectedRange.Size = New System.Drawing.Size(260, 20)
-        Me.lblNumberOfKacocsConnectedRange.TabIndex = 45
+        Me.lblNumberOfKacocsConnectedRange.TabIndex = 44
         '
         'lblPowerOverrideInput
         '
@@ -22371,10 +22395,10 @@ Partial Class fclsMain
         'gbGenericAcCoupling
         '
         Me.gbGenericAcCoupling.Text = "Generic AC Coupling"
-        Me.gbGenericAcCoupling.Location = New System.Drawing.Point(444, 340)
+        Me.gbGenericAcCoupling.Location = New System.Drawing.Point(444, 286)
         Me.gbGenericAcCoupling.Name = "gbGenericAcCoupling"
         Me.gbGenericAcCoupling.Size = New System.Drawing.Size(160, 50)
-        Me.gbGenericAcCoupling.TabIndex = 46
+        Me.gbGenericAcCoupling.TabIndex = 45
         '
         'gbNow_SystemRegulationStatus
         '
@@ -22396,12 +22420,12 @@ Partial Class fclsMain
         'gbParallelConnectMode
         '
         Me.gbParallelConnectMode.Controls.Add(Me.cbParallelConnectMode)
-        Me.gbParallelConnectMode.Controls.Add(Me.Label371)
+        Me.gbParallelConnectMode.Controls.Add(Me.Label367)
         Me.gbParallelConnectMode.Text = "Parallel Connect Mode"
-        Me.gbParallelConnectMode.Location = New System.Drawing.Point(444, 394)
+        Me.gbParallelConnectMode.Location = New System.Drawing.Point(444, 340)
         Me.gbParallelConnectMode.Name = "gbParallelConnectMode"
         Me.gbParallelConnectMode.Size = New System.Drawing.Size(362, 52)
-        Me.gbParallelConnectMode.TabIndex = 47
+        Me.gbParallelConnectMode.TabIndex = 46
         '
         'gbKacoLinkTest
         '
@@ -22423,7 +22447,7 @@ Partial Class fclsMain
         'gbDisableSourcePretrip
         '
         Me.gbDisableSourcePretrip.Controls.Add(Me.cbDisableSourcePreTrip)
-        Me.gbDisableSourcePretrip.Controls.Add(Me.Label258)
+        Me.gbDisableSourcePretrip.Controls.Add(Me.Label430)
         Me.gbDisableSourcePretrip.Text = "Disable Source Pretrip"
         Me.gbDisableSourcePretrip.Location = New System.Drawing.Point(444, 242)
         Me.gbDisableSourcePretrip.Name = "gbDisableSourcePretrip"
@@ -22510,14 +22534,14 @@ Partial Class fclsMain
         Me.gbKacoExportPreTrip.Controls.Add(Me.cbKacoExportPreTripDirection)
         Me.gbKacoExportPreTrip.Controls.Add(Me.lblKacoExportPreTripPowerLimitRange)
         Me.gbKacoExportPreTrip.Controls.Add(Me.lblKacoExportPreTripDirection)
-        Me.gbKacoExportPreTrip.Controls.Add(Me.Label372)
-        Me.gbKacoExportPreTrip.Controls.Add(Me.Label373)
-        Me.gbKacoExportPreTrip.Controls.Add(Me.Label374)
+        Me.gbKacoExportPreTrip.Controls.Add(Me.Label368)
+        Me.gbKacoExportPreTrip.Controls.Add(Me.Label369)
+        Me.gbKacoExportPreTrip.Controls.Add(Me.Label370)
         Me.gbKacoExportPreTrip.Text = "AC Coupled Export Pre Trip"
-        Me.gbKacoExportPreTrip.Location = New System.Drawing.Point(444, 450)
+        Me.gbKacoExportPreTrip.Location = New System.Drawing.Point(444, 396)
         Me.gbKacoExportPreTrip.Name = "gbKacoExportPreTrip"
         Me.gbKacoExportPreTrip.Size = New System.Drawing.Size(442, 124)
-        Me.gbKacoExportPreTrip.TabIndex = 48
+        Me.gbKacoExportPreTrip.TabIndex = 47
         '
         'lblPowerFactorCorrectionMode
         '
@@ -22526,7 +22550,7 @@ Partial Class fclsMain
         Me.lblPowerFactorCorrectionMode.Location = New System.Drawing.Point(6, 201)
         Me.lblPowerFactorCorrectionMode.Name = "lblPowerFactorCorrectionMode"
         Me.lblPowerFactorCorrectionMode.Size = New System.Drawing.Size(186, 17)
-        Me.lblPowerFactorCorrectionMode.TabIndex = 49
+        Me.lblPowerFactorCorrectionMode.TabIndex = 48
         '
         'lblExportRampTimeRange
         '
@@ -22535,31 +22559,31 @@ Partial Class fclsMain
         Me.lblExportRampTimeRange.Location = New System.Drawing.Point(282, 249)
         Me.lblExportRampTimeRange.Name = "lblExportRampTimeRange"
         Me.lblExportRampTimeRange.Size = New System.Drawing.Size(146, 17)
-        Me.lblExportRampTimeRange.TabIndex = 50
+        Me.lblExportRampTimeRange.TabIndex = 49
         '
         'gbPowerQualityFrequency
         '
         Me.gbPowerQualityFrequency.Text = "Power Quality Frequency"
-        Me.gbPowerQualityFrequency.Location = New System.Drawing.Point(444, 578)
+        Me.gbPowerQualityFrequency.Location = New System.Drawing.Point(444, 524)
         Me.gbPowerQualityFrequency.Name = "gbPowerQualityFrequency"
         Me.gbPowerQualityFrequency.Size = New System.Drawing.Size(160, 50)
-        Me.gbPowerQualityFrequency.TabIndex = 51
+        Me.gbPowerQualityFrequency.TabIndex = 50
         '
         'gbPowerQualityRampRate
         '
         Me.gbPowerQualityRampRate.Text = "Power Quality Ramp Rate"
-        Me.gbPowerQualityRampRate.Location = New System.Drawing.Point(444, 632)
+        Me.gbPowerQualityRampRate.Location = New System.Drawing.Point(444, 578)
         Me.gbPowerQualityRampRate.Name = "gbPowerQualityRampRate"
         Me.gbPowerQualityRampRate.Size = New System.Drawing.Size(160, 50)
-        Me.gbPowerQualityRampRate.TabIndex = 52
+        Me.gbPowerQualityRampRate.TabIndex = 51
         '
         'gbPowerQualityMinChargeV
         '
         Me.gbPowerQualityMinChargeV.Text = "Power Quality Min Charge Volts"
-        Me.gbPowerQualityMinChargeV.Location = New System.Drawing.Point(444, 686)
+        Me.gbPowerQualityMinChargeV.Location = New System.Drawing.Point(444, 632)
         Me.gbPowerQualityMinChargeV.Name = "gbPowerQualityMinChargeV"
         Me.gbPowerQualityMinChargeV.Size = New System.Drawing.Size(160, 50)
-        Me.gbPowerQualityMinChargeV.TabIndex = 53
+        Me.gbPowerQualityMinChargeV.TabIndex = 52
         '
         'lblResyncDelay
         '
@@ -22604,7 +22628,7 @@ Partial Class fclsMain
         Me.lblVoltWattVoltageStartRange.Location = New System.Drawing.Point(282, 369)
         Me.lblVoltWattVoltageStartRange.Name = "lblVoltWattVoltageStartRange"
         Me.lblVoltWattVoltageStartRange.Size = New System.Drawing.Size(146, 17)
-        Me.lblVoltWattVoltageStartRange.TabIndex = 54
+        Me.lblVoltWattVoltageStartRange.TabIndex = 53
         '
         'lblVoltWattVoltageStopRange
         '
@@ -22613,7 +22637,7 @@ Partial Class fclsMain
         Me.lblVoltWattVoltageStopRange.Location = New System.Drawing.Point(282, 393)
         Me.lblVoltWattVoltageStopRange.Name = "lblVoltWattVoltageStopRange"
         Me.lblVoltWattVoltageStopRange.Size = New System.Drawing.Size(146, 17)
-        Me.lblVoltWattVoltageStopRange.TabIndex = 55
+        Me.lblVoltWattVoltageStopRange.TabIndex = 54
         '
         'lblVoltageReductionMode
         '
@@ -22622,7 +22646,7 @@ Partial Class fclsMain
         Me.lblVoltageReductionMode.Location = New System.Drawing.Point(6, 801)
         Me.lblVoltageReductionMode.Name = "lblVoltageReductionMode"
         Me.lblVoltageReductionMode.Size = New System.Drawing.Size(186, 17)
-        Me.lblVoltageReductionMode.TabIndex = 56
+        Me.lblVoltageReductionMode.TabIndex = 55
         '
         'lblVoltWattMode
         '
@@ -22631,7 +22655,7 @@ Partial Class fclsMain
         Me.lblVoltWattMode.Location = New System.Drawing.Point(6, 609)
         Me.lblVoltWattMode.Name = "lblVoltWattMode"
         Me.lblVoltWattMode.Size = New System.Drawing.Size(186, 17)
-        Me.lblVoltWattMode.TabIndex = 57
+        Me.lblVoltWattMode.TabIndex = 56
         '
         'lblExportReductionMode
         '
@@ -22640,7 +22664,7 @@ Partial Class fclsMain
         Me.lblExportReductionMode.Location = New System.Drawing.Point(6, 777)
         Me.lblExportReductionMode.Name = "lblExportReductionMode"
         Me.lblExportReductionMode.Size = New System.Drawing.Size(186, 17)
-        Me.lblExportReductionMode.TabIndex = 58
+        Me.lblExportReductionMode.TabIndex = 57
         '
         'lblVacBatteryCharging0Percent
         '
@@ -22667,7 +22691,7 @@ Partial Class fclsMain
         Me.lblChargePowerEndPercent.Location = New System.Drawing.Point(6, 945)
         Me.lblChargePowerEndPercent.Name = "lblChargePowerEndPercent"
         Me.lblChargePowerEndPercent.Size = New System.Drawing.Size(186, 17)
-        Me.lblChargePowerEndPercent.TabIndex = 59
+        Me.lblChargePowerEndPercent.TabIndex = 58
         '
         'lblVoltWattVoltageStart
         '
@@ -22676,7 +22700,7 @@ Partial Class fclsMain
         Me.lblVoltWattVoltageStart.Location = New System.Drawing.Point(6, 369)
         Me.lblVoltWattVoltageStart.Name = "lblVoltWattVoltageStart"
         Me.lblVoltWattVoltageStart.Size = New System.Drawing.Size(186, 17)
-        Me.lblVoltWattVoltageStart.TabIndex = 60
+        Me.lblVoltWattVoltageStart.TabIndex = 59
         '
         'lblVoltWattVoltageStop
         '
@@ -22685,7 +22709,7 @@ Partial Class fclsMain
         Me.lblVoltWattVoltageStop.Location = New System.Drawing.Point(6, 393)
         Me.lblVoltWattVoltageStop.Name = "lblVoltWattVoltageStop"
         Me.lblVoltWattVoltageStop.Size = New System.Drawing.Size(186, 17)
-        Me.lblVoltWattVoltageStop.TabIndex = 61
+        Me.lblVoltWattVoltageStop.TabIndex = 60
         '
         'lblExportHighFrequencyRampEnd
         '
@@ -22694,7 +22718,7 @@ Partial Class fclsMain
         Me.lblExportHighFrequencyRampEnd.Location = New System.Drawing.Point(6, 273)
         Me.lblExportHighFrequencyRampEnd.Name = "lblExportHighFrequencyRampEnd"
         Me.lblExportHighFrequencyRampEnd.Size = New System.Drawing.Size(186, 17)
-        Me.lblExportHighFrequencyRampEnd.TabIndex = 62
+        Me.lblExportHighFrequencyRampEnd.TabIndex = 61
         '
         'lblExportHighFrequencyRampEndRange
         '
@@ -22703,7 +22727,7 @@ Partial Class fclsMain
         Me.lblExportHighFrequencyRampEndRange.Location = New System.Drawing.Point(282, 273)
         Me.lblExportHighFrequencyRampEndRange.Name = "lblExportHighFrequencyRampEndRange"
         Me.lblExportHighFrequencyRampEndRange.Size = New System.Drawing.Size(146, 17)
-        Me.lblExportHighFrequencyRampEndRange.TabIndex = 63
+        Me.lblExportHighFrequencyRampEndRange.TabIndex = 62
         '
         'lblExportRampTime
         '
@@ -22712,7 +22736,7 @@ Partial Class fclsMain
         Me.lblExportRampTime.Location = New System.Drawing.Point(6, 249)
         Me.lblExportRampTime.Name = "lblExportRampTime"
         Me.lblExportRampTime.Size = New System.Drawing.Size(186, 17)
-        Me.lblExportRampTime.TabIndex = 64
+        Me.lblExportRampTime.TabIndex = 63
         '
         'lblBatterySizeRange
         '
@@ -22848,7 +22872,7 @@ Partial Class fclsMain
         Me.lblVoltVarLowVoltageStartRange.Location = New System.Drawing.Point(282, 417)
         Me.lblVoltVarLowVoltageStartRange.Name = "lblVoltVarLowVoltageStartRange"
         Me.lblVoltVarLowVoltageStartRange.Size = New System.Drawing.Size(146, 17)
-        Me.lblVoltVarLowVoltageStartRange.TabIndex = 65
+        Me.lblVoltVarLowVoltageStartRange.TabIndex = 64
         '
         'lblVoltVarLowVoltageStopRange
         '
@@ -22857,7 +22881,7 @@ Partial Class fclsMain
         Me.lblVoltVarLowVoltageStopRange.Location = New System.Drawing.Point(282, 441)
         Me.lblVoltVarLowVoltageStopRange.Name = "lblVoltVarLowVoltageStopRange"
         Me.lblVoltVarLowVoltageStopRange.Size = New System.Drawing.Size(146, 17)
-        Me.lblVoltVarLowVoltageStopRange.TabIndex = 66
+        Me.lblVoltVarLowVoltageStopRange.TabIndex = 65
         '
         'lblVoltVarHighVoltageStartRange
         '
@@ -22866,7 +22890,7 @@ Partial Class fclsMain
         Me.lblVoltVarHighVoltageStartRange.Location = New System.Drawing.Point(282, 465)
         Me.lblVoltVarHighVoltageStartRange.Name = "lblVoltVarHighVoltageStartRange"
         Me.lblVoltVarHighVoltageStartRange.Size = New System.Drawing.Size(146, 17)
-        Me.lblVoltVarHighVoltageStartRange.TabIndex = 67
+        Me.lblVoltVarHighVoltageStartRange.TabIndex = 66
         '
         'lblVoltVarHighVoltageStopRange
         '
@@ -22875,39 +22899,39 @@ Partial Class fclsMain
         Me.lblVoltVarHighVoltageStopRange.Location = New System.Drawing.Point(282, 489)
         Me.lblVoltVarHighVoltageStopRange.Name = "lblVoltVarHighVoltageStopRange"
         Me.lblVoltVarHighVoltageStopRange.Size = New System.Drawing.Size(146, 17)
-        Me.lblVoltVarHighVoltageStopRange.TabIndex = 68
+        Me.lblVoltVarHighVoltageStopRange.TabIndex = 67
         '
         'gbPowerQualityGenerationManagement
         '
         Me.gbPowerQualityGenerationManagement.Text = "Power Quality Generation Management"
-        Me.gbPowerQualityGenerationManagement.Location = New System.Drawing.Point(444, 740)
+        Me.gbPowerQualityGenerationManagement.Location = New System.Drawing.Point(444, 686)
         Me.gbPowerQualityGenerationManagement.Name = "gbPowerQualityGenerationManagement"
         Me.gbPowerQualityGenerationManagement.Size = New System.Drawing.Size(160, 50)
-        Me.gbPowerQualityGenerationManagement.TabIndex = 69
+        Me.gbPowerQualityGenerationManagement.TabIndex = 68
         '
         'gbPowerQualityCos
         '
         Me.gbPowerQualityCos.Text = "Power Quality Cos"
-        Me.gbPowerQualityCos.Location = New System.Drawing.Point(444, 794)
+        Me.gbPowerQualityCos.Location = New System.Drawing.Point(444, 740)
         Me.gbPowerQualityCos.Name = "gbPowerQualityCos"
         Me.gbPowerQualityCos.Size = New System.Drawing.Size(160, 50)
-        Me.gbPowerQualityCos.TabIndex = 70
+        Me.gbPowerQualityCos.TabIndex = 69
         '
         'gbPowerQualityDrm
         '
         Me.gbPowerQualityDrm.Text = "Power Quality Drm"
-        Me.gbPowerQualityDrm.Location = New System.Drawing.Point(444, 848)
+        Me.gbPowerQualityDrm.Location = New System.Drawing.Point(444, 794)
         Me.gbPowerQualityDrm.Name = "gbPowerQualityDrm"
         Me.gbPowerQualityDrm.Size = New System.Drawing.Size(160, 50)
-        Me.gbPowerQualityDrm.TabIndex = 71
+        Me.gbPowerQualityDrm.TabIndex = 70
         '
         'gbPowerQualityVoltVar
         '
         Me.gbPowerQualityVoltVar.Text = "Power Quality Volt Var"
-        Me.gbPowerQualityVoltVar.Location = New System.Drawing.Point(444, 902)
+        Me.gbPowerQualityVoltVar.Location = New System.Drawing.Point(444, 848)
         Me.gbPowerQualityVoltVar.Name = "gbPowerQualityVoltVar"
         Me.gbPowerQualityVoltVar.Size = New System.Drawing.Size(160, 50)
-        Me.gbPowerQualityVoltVar.TabIndex = 72
+        Me.gbPowerQualityVoltVar.TabIndex = 71
         '
         'lblChargeReductionMode
         '
@@ -22916,7 +22940,7 @@ Partial Class fclsMain
         Me.lblChargeReductionMode.Location = New System.Drawing.Point(6, 753)
         Me.lblChargeReductionMode.Name = "lblChargeReductionMode"
         Me.lblChargeReductionMode.Size = New System.Drawing.Size(186, 17)
-        Me.lblChargeReductionMode.TabIndex = 73
+        Me.lblChargeReductionMode.TabIndex = 72
         '
         'lblChargeLowFrequencyRampEnd
         '
@@ -22925,7 +22949,7 @@ Partial Class fclsMain
         Me.lblChargeLowFrequencyRampEnd.Location = New System.Drawing.Point(6, 921)
         Me.lblChargeLowFrequencyRampEnd.Name = "lblChargeLowFrequencyRampEnd"
         Me.lblChargeLowFrequencyRampEnd.Size = New System.Drawing.Size(186, 17)
-        Me.lblChargeLowFrequencyRampEnd.TabIndex = 74
+        Me.lblChargeLowFrequencyRampEnd.TabIndex = 73
         '
         'lblChargeLowFrequencyRampEndRange
         '
@@ -22934,7 +22958,7 @@ Partial Class fclsMain
         Me.lblChargeLowFrequencyRampEndRange.Location = New System.Drawing.Point(282, 921)
         Me.lblChargeLowFrequencyRampEndRange.Name = "lblChargeLowFrequencyRampEndRange"
         Me.lblChargeLowFrequencyRampEndRange.Size = New System.Drawing.Size(146, 17)
-        Me.lblChargeLowFrequencyRampEndRange.TabIndex = 75
+        Me.lblChargeLowFrequencyRampEndRange.TabIndex = 74
         '
         'lblGenerationManagementRampUp
         '
@@ -22993,10 +23017,10 @@ Partial Class fclsMain
         'gbDcCoupling
         '
         Me.gbDcCoupling.Text = "DC Coupling"
-        Me.gbDcCoupling.Location = New System.Drawing.Point(444, 956)
+        Me.gbDcCoupling.Location = New System.Drawing.Point(444, 902)
         Me.gbDcCoupling.Name = "gbDcCoupling"
         Me.gbDcCoupling.Size = New System.Drawing.Size(160, 50)
-        Me.gbDcCoupling.TabIndex = 76
+        Me.gbDcCoupling.TabIndex = 75
         '
         'lblBMSBatteryCurrentTargetScaleRange
         '
@@ -24194,9 +24218,9 @@ Partial Class fclsMain
         Me.gbStringInverter_L2.Controls.Add(Me.cbKacoFallback_L2)
         Me.gbStringInverter_L2.Controls.Add(Me.cbKacoPort_L2)
         Me.gbStringInverter_L2.Controls.Add(Me.nudNumberOfKacosConnected_L2)
-        Me.gbStringInverter_L2.Controls.Add(Me.Label376)
-        Me.gbStringInverter_L2.Controls.Add(Me.Label377)
-        Me.gbStringInverter_L2.Controls.Add(Me.Label378)
+        Me.gbStringInverter_L2.Controls.Add(Me.Label372)
+        Me.gbStringInverter_L2.Controls.Add(Me.Label373)
+        Me.gbStringInverter_L2.Controls.Add(Me.Label374)
         Me.gbStringInverter_L2.Text = "String Inverter (L 2)"
         Me.gbStringInverter_L2.Location = New System.Drawing.Point(8, 20)
         Me.gbStringInverter_L2.Name = "gbStringInverter_L2"
@@ -24209,10 +24233,10 @@ Partial Class fclsMain
         Me.gbAnalogControl_L2.Controls.Add(Me.nudAnalogControlAssertLevel_L2)
         Me.gbAnalogControl_L2.Controls.Add(Me.nudAnalogControlDeassertLevel_L2)
         Me.gbAnalogControl_L2.Controls.Add(Me.cbAnalogControlOutput_L2)
-        Me.gbAnalogControl_L2.Controls.Add(Me.Label445)
-        Me.gbAnalogControl_L2.Controls.Add(Me.Label446)
-        Me.gbAnalogControl_L2.Controls.Add(Me.Label447)
-        Me.gbAnalogControl_L2.Controls.Add(Me.Label448)
+        Me.gbAnalogControl_L2.Controls.Add(Me.Label461)
+        Me.gbAnalogControl_L2.Controls.Add(Me.Label462)
+        Me.gbAnalogControl_L2.Controls.Add(Me.Label463)
+        Me.gbAnalogControl_L2.Controls.Add(Me.Label464)
         Me.gbAnalogControl_L2.Text = "Analog Control (L 2)"
         Me.gbAnalogControl_L2.Location = New System.Drawing.Point(8, 92)
         Me.gbAnalogControl_L2.Name = "gbAnalogControl_L2"
@@ -24226,11 +24250,11 @@ Partial Class fclsMain
         Me.gbACLoadOutputs_L2.Controls.Add(Me.nudAcLoadKwCtrlAssertThreshold_L2)
         Me.gbACLoadOutputs_L2.Controls.Add(Me.cbAcLoadKwCtrlOutput_L2)
         Me.gbACLoadOutputs_L2.Controls.Add(Me.cbZeroPercentAcCoupledOutput_L2)
-        Me.gbACLoadOutputs_L2.Controls.Add(Me.Label449)
-        Me.gbACLoadOutputs_L2.Controls.Add(Me.Label450)
-        Me.gbACLoadOutputs_L2.Controls.Add(Me.Label451)
-        Me.gbACLoadOutputs_L2.Controls.Add(Me.Label452)
-        Me.gbACLoadOutputs_L2.Controls.Add(Me.Label453)
+        Me.gbACLoadOutputs_L2.Controls.Add(Me.Label465)
+        Me.gbACLoadOutputs_L2.Controls.Add(Me.Label466)
+        Me.gbACLoadOutputs_L2.Controls.Add(Me.Label467)
+        Me.gbACLoadOutputs_L2.Controls.Add(Me.Label468)
+        Me.gbACLoadOutputs_L2.Controls.Add(Me.Label469)
         Me.gbACLoadOutputs_L2.Text = "AC Load Outputs (L 2)"
         Me.gbACLoadOutputs_L2.Location = New System.Drawing.Point(8, 220)
         Me.gbACLoadOutputs_L2.Name = "gbACLoadOutputs_L2"
@@ -24264,11 +24288,11 @@ Partial Class fclsMain
         Me.gbBatteryChargerOutputs_L2.Controls.Add(Me.cbAbsorbOutput_L2)
         Me.gbBatteryChargerOutputs_L2.Controls.Add(Me.cbFloatOutput_L2)
         Me.gbBatteryChargerOutputs_L2.Controls.Add(Me.cbEqualiseOutput_L2)
-        Me.gbBatteryChargerOutputs_L2.Controls.Add(Me.Label512)
-        Me.gbBatteryChargerOutputs_L2.Controls.Add(Me.Label513)
-        Me.gbBatteryChargerOutputs_L2.Controls.Add(Me.Label514)
-        Me.gbBatteryChargerOutputs_L2.Controls.Add(Me.Label515)
-        Me.gbBatteryChargerOutputs_L2.Controls.Add(Me.Label516)
+        Me.gbBatteryChargerOutputs_L2.Controls.Add(Me.Label528)
+        Me.gbBatteryChargerOutputs_L2.Controls.Add(Me.Label529)
+        Me.gbBatteryChargerOutputs_L2.Controls.Add(Me.Label530)
+        Me.gbBatteryChargerOutputs_L2.Controls.Add(Me.Label531)
+        Me.gbBatteryChargerOutputs_L2.Controls.Add(Me.Label532)
         Me.gbBatteryChargerOutputs_L2.Text = "Battery Charger Outputs (L 2)"
         Me.gbBatteryChargerOutputs_L2.Location = New System.Drawing.Point(8, 20)
         Me.gbBatteryChargerOutputs_L2.Name = "gbBatteryChargerOutputs_L2"
@@ -24284,13 +24308,13 @@ Partial Class fclsMain
         Me.gbBatteryOutput_L2.Controls.Add(Me.cbSoCOutput_L2)
         Me.gbBatteryOutput_L2.Controls.Add(Me.nudSocAssertLevel_L2)
         Me.gbBatteryOutput_L2.Controls.Add(Me.nudSocDeassertLevel_L2)
-        Me.gbBatteryOutput_L2.Controls.Add(Me.Label517)
-        Me.gbBatteryOutput_L2.Controls.Add(Me.Label518)
-        Me.gbBatteryOutput_L2.Controls.Add(Me.Label519)
-        Me.gbBatteryOutput_L2.Controls.Add(Me.Label520)
-        Me.gbBatteryOutput_L2.Controls.Add(Me.Label521)
-        Me.gbBatteryOutput_L2.Controls.Add(Me.Label522)
-        Me.gbBatteryOutput_L2.Controls.Add(Me.Label523)
+        Me.gbBatteryOutput_L2.Controls.Add(Me.Label533)
+        Me.gbBatteryOutput_L2.Controls.Add(Me.Label534)
+        Me.gbBatteryOutput_L2.Controls.Add(Me.Label535)
+        Me.gbBatteryOutput_L2.Controls.Add(Me.Label536)
+        Me.gbBatteryOutput_L2.Controls.Add(Me.Label537)
+        Me.gbBatteryOutput_L2.Controls.Add(Me.Label538)
+        Me.gbBatteryOutput_L2.Controls.Add(Me.Label539)
         Me.gbBatteryOutput_L2.Text = "Battery Output (L 2)"
         Me.gbBatteryOutput_L2.Location = New System.Drawing.Point(8, 172)
         Me.gbBatteryOutput_L2.Name = "gbBatteryOutput_L2"
@@ -24316,23 +24340,23 @@ Partial Class fclsMain
         Me.gbTimedAssertOutput_L2.Controls.Add(Me.cbTimeSchedule4Day_L2)
         Me.gbTimedAssertOutput_L2.Controls.Add(Me.dtpTimeSchedule4AssertTime_L2)
         Me.gbTimedAssertOutput_L2.Controls.Add(Me.dtpTimeSchedule4DeassertTime_L2)
-        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label571)
-        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label572)
-        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label573)
-        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label574)
-        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label575)
-        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label576)
-        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label577)
-        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label578)
-        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label579)
-        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label580)
-        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label581)
-        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label582)
-        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label583)
-        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label584)
-        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label585)
-        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label586)
         Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label587)
+        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label588)
+        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label589)
+        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label590)
+        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label591)
+        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label592)
+        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label593)
+        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label594)
+        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label595)
+        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label596)
+        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label597)
+        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label598)
+        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label599)
+        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label600)
+        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label601)
+        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label602)
+        Me.gbTimedAssertOutput_L2.Controls.Add(Me.Label603)
         Me.gbTimedAssertOutput_L2.Text = "Timed Assert Output (L 2)"
         Me.gbTimedAssertOutput_L2.Location = New System.Drawing.Point(8, 20)
         Me.gbTimedAssertOutput_L2.Name = "gbTimedAssertOutput_L2"
@@ -24354,9 +24378,9 @@ Partial Class fclsMain
         Me.gbShunt1_L2.Controls.Add(Me.nudScalingShunt1MaxCurrent_L2)
         Me.gbShunt1_L2.Controls.Add(Me.nudScalingShunt1MaxVoltage_L2)
         Me.gbShunt1_L2.Controls.Add(Me.cbShunt1Name_L2)
-        Me.gbShunt1_L2.Controls.Add(Me.Label416)
-        Me.gbShunt1_L2.Controls.Add(Me.Label417)
-        Me.gbShunt1_L2.Controls.Add(Me.Label418)
+        Me.gbShunt1_L2.Controls.Add(Me.Label412)
+        Me.gbShunt1_L2.Controls.Add(Me.Label413)
+        Me.gbShunt1_L2.Controls.Add(Me.Label414)
         Me.gbShunt1_L2.Text = "Shunt 1 (L 2)"
         Me.gbShunt1_L2.Location = New System.Drawing.Point(8, 20)
         Me.gbShunt1_L2.Name = "gbShunt1_L2"
@@ -24368,9 +24392,9 @@ Partial Class fclsMain
         Me.gbShunt2_L2.Controls.Add(Me.nudScalingShunt2MaxCurrent_L2)
         Me.gbShunt2_L2.Controls.Add(Me.nudScalingShunt2MaxVoltage_L2)
         Me.gbShunt2_L2.Controls.Add(Me.cbShunt2Name_L2)
-        Me.gbShunt2_L2.Controls.Add(Me.Label419)
-        Me.gbShunt2_L2.Controls.Add(Me.Label420)
-        Me.gbShunt2_L2.Controls.Add(Me.Label421)
+        Me.gbShunt2_L2.Controls.Add(Me.Label415)
+        Me.gbShunt2_L2.Controls.Add(Me.Label416)
+        Me.gbShunt2_L2.Controls.Add(Me.Label417)
         Me.gbShunt2_L2.Text = "Shunt 2 (L 2)"
         Me.gbShunt2_L2.Location = New System.Drawing.Point(8, 124)
         Me.gbShunt2_L2.Name = "gbShunt2_L2"
@@ -24462,9 +24486,9 @@ Partial Class fclsMain
         Me.gbStringInverter_L3.Controls.Add(Me.cbKacoFallback_L3)
         Me.gbStringInverter_L3.Controls.Add(Me.cbKacoPort_L3)
         Me.gbStringInverter_L3.Controls.Add(Me.nudNumberOfKacosConnected_L3)
-        Me.gbStringInverter_L3.Controls.Add(Me.Label379)
-        Me.gbStringInverter_L3.Controls.Add(Me.Label380)
-        Me.gbStringInverter_L3.Controls.Add(Me.Label381)
+        Me.gbStringInverter_L3.Controls.Add(Me.Label375)
+        Me.gbStringInverter_L3.Controls.Add(Me.Label376)
+        Me.gbStringInverter_L3.Controls.Add(Me.Label377)
         Me.gbStringInverter_L3.Text = "String Inverter (L 3)"
         Me.gbStringInverter_L3.Location = New System.Drawing.Point(8, 20)
         Me.gbStringInverter_L3.Name = "gbStringInverter_L3"
@@ -24477,10 +24501,10 @@ Partial Class fclsMain
         Me.gbAnalogControl_L3.Controls.Add(Me.nudAnalogControlAssertLevel_L3)
         Me.gbAnalogControl_L3.Controls.Add(Me.nudAnalogControlDeassertLevel_L3)
         Me.gbAnalogControl_L3.Controls.Add(Me.cbAnalogControlOutput_L3)
-        Me.gbAnalogControl_L3.Controls.Add(Me.Label457)
-        Me.gbAnalogControl_L3.Controls.Add(Me.Label458)
-        Me.gbAnalogControl_L3.Controls.Add(Me.Label459)
-        Me.gbAnalogControl_L3.Controls.Add(Me.Label460)
+        Me.gbAnalogControl_L3.Controls.Add(Me.Label473)
+        Me.gbAnalogControl_L3.Controls.Add(Me.Label474)
+        Me.gbAnalogControl_L3.Controls.Add(Me.Label475)
+        Me.gbAnalogControl_L3.Controls.Add(Me.Label476)
         Me.gbAnalogControl_L3.Text = "Analog Control (L 3)"
         Me.gbAnalogControl_L3.Location = New System.Drawing.Point(8, 92)
         Me.gbAnalogControl_L3.Name = "gbAnalogControl_L3"
@@ -24494,11 +24518,11 @@ Partial Class fclsMain
         Me.gbACLoadOutputs_L3.Controls.Add(Me.nudAcLoadKwCtrlAssertThreshold_L3)
         Me.gbACLoadOutputs_L3.Controls.Add(Me.cbAcLoadKwCtrlOutput_L3)
         Me.gbACLoadOutputs_L3.Controls.Add(Me.cbZeroPercentAcCoupledOutput_L3)
-        Me.gbACLoadOutputs_L3.Controls.Add(Me.Label461)
-        Me.gbACLoadOutputs_L3.Controls.Add(Me.Label462)
-        Me.gbACLoadOutputs_L3.Controls.Add(Me.Label463)
-        Me.gbACLoadOutputs_L3.Controls.Add(Me.Label464)
-        Me.gbACLoadOutputs_L3.Controls.Add(Me.Label465)
+        Me.gbACLoadOutputs_L3.Controls.Add(Me.Label477)
+        Me.gbACLoadOutputs_L3.Controls.Add(Me.Label478)
+        Me.gbACLoadOutputs_L3.Controls.Add(Me.Label479)
+        Me.gbACLoadOutputs_L3.Controls.Add(Me.Label480)
+        Me.gbACLoadOutputs_L3.Controls.Add(Me.Label481)
         Me.gbACLoadOutputs_L3.Text = "AC Load Outputs (L 3)"
         Me.gbACLoadOutputs_L3.Location = New System.Drawing.Point(8, 220)
         Me.gbACLoadOutputs_L3.Name = "gbACLoadOutputs_L3"
@@ -24532,11 +24556,11 @@ Partial Class fclsMain
         Me.gbBatteryChargerOutputs_L3.Controls.Add(Me.cbAbsorbOutput_L3)
         Me.gbBatteryChargerOutputs_L3.Controls.Add(Me.cbFloatOutput_L3)
         Me.gbBatteryChargerOutputs_L3.Controls.Add(Me.cbEqualiseOutput_L3)
-        Me.gbBatteryChargerOutputs_L3.Controls.Add(Me.Label524)
-        Me.gbBatteryChargerOutputs_L3.Controls.Add(Me.Label525)
-        Me.gbBatteryChargerOutputs_L3.Controls.Add(Me.Label526)
-        Me.gbBatteryChargerOutputs_L3.Controls.Add(Me.Label527)
-        Me.gbBatteryChargerOutputs_L3.Controls.Add(Me.Label528)
+        Me.gbBatteryChargerOutputs_L3.Controls.Add(Me.Label540)
+        Me.gbBatteryChargerOutputs_L3.Controls.Add(Me.Label541)
+        Me.gbBatteryChargerOutputs_L3.Controls.Add(Me.Label542)
+        Me.gbBatteryChargerOutputs_L3.Controls.Add(Me.Label543)
+        Me.gbBatteryChargerOutputs_L3.Controls.Add(Me.Label544)
         Me.gbBatteryChargerOutputs_L3.Text = "Battery Charger Outputs (L 3)"
         Me.gbBatteryChargerOutputs_L3.Location = New System.Drawing.Point(8, 20)
         Me.gbBatteryChargerOutputs_L3.Name = "gbBatteryChargerOutputs_L3"
@@ -24552,13 +24576,13 @@ Partial Class fclsMain
         Me.gbBatteryOutput_L3.Controls.Add(Me.cbSoCOutput_L3)
         Me.gbBatteryOutput_L3.Controls.Add(Me.nudSocAssertLevel_L3)
         Me.gbBatteryOutput_L3.Controls.Add(Me.nudSocDeassertLevel_L3)
-        Me.gbBatteryOutput_L3.Controls.Add(Me.Label529)
-        Me.gbBatteryOutput_L3.Controls.Add(Me.Label530)
-        Me.gbBatteryOutput_L3.Controls.Add(Me.Label531)
-        Me.gbBatteryOutput_L3.Controls.Add(Me.Label532)
-        Me.gbBatteryOutput_L3.Controls.Add(Me.Label533)
-        Me.gbBatteryOutput_L3.Controls.Add(Me.Label534)
-        Me.gbBatteryOutput_L3.Controls.Add(Me.Label535)
+        Me.gbBatteryOutput_L3.Controls.Add(Me.Label545)
+        Me.gbBatteryOutput_L3.Controls.Add(Me.Label546)
+        Me.gbBatteryOutput_L3.Controls.Add(Me.Label547)
+        Me.gbBatteryOutput_L3.Controls.Add(Me.Label548)
+        Me.gbBatteryOutput_L3.Controls.Add(Me.Label549)
+        Me.gbBatteryOutput_L3.Controls.Add(Me.Label550)
+        Me.gbBatteryOutput_L3.Controls.Add(Me.Label551)
         Me.gbBatteryOutput_L3.Text = "Battery Output (L 3)"
         Me.gbBatteryOutput_L3.Location = New System.Drawing.Point(8, 172)
         Me.gbBatteryOutput_L3.Name = "gbBatteryOutput_L3"
@@ -24584,23 +24608,23 @@ Partial Class fclsMain
         Me.gbTimedAssertOutput_L3.Controls.Add(Me.cbTimeSchedule4Day_L3)
         Me.gbTimedAssertOutput_L3.Controls.Add(Me.dtpTimeSchedule4AssertTime_L3)
         Me.gbTimedAssertOutput_L3.Controls.Add(Me.dtpTimeSchedule4DeassertTime_L3)
-        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label588)
-        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label589)
-        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label590)
-        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label591)
-        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label592)
-        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label593)
-        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label594)
-        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label595)
-        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label596)
-        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label597)
-        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label598)
-        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label599)
-        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label600)
-        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label601)
-        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label602)
-        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label603)
         Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label604)
+        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label605)
+        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label606)
+        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label607)
+        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label608)
+        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label609)
+        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label610)
+        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label611)
+        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label612)
+        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label613)
+        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label614)
+        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label615)
+        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label616)
+        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label617)
+        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label618)
+        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label619)
+        Me.gbTimedAssertOutput_L3.Controls.Add(Me.Label620)
         Me.gbTimedAssertOutput_L3.Text = "Timed Assert Output (L 3)"
         Me.gbTimedAssertOutput_L3.Location = New System.Drawing.Point(8, 20)
         Me.gbTimedAssertOutput_L3.Name = "gbTimedAssertOutput_L3"
@@ -24622,9 +24646,9 @@ Partial Class fclsMain
         Me.gbShunt1_L3.Controls.Add(Me.nudScalingShunt1MaxCurrent_L3)
         Me.gbShunt1_L3.Controls.Add(Me.nudScalingShunt1MaxVoltage_L3)
         Me.gbShunt1_L3.Controls.Add(Me.cbShunt1Name_L3)
-        Me.gbShunt1_L3.Controls.Add(Me.Label422)
-        Me.gbShunt1_L3.Controls.Add(Me.Label423)
-        Me.gbShunt1_L3.Controls.Add(Me.Label424)
+        Me.gbShunt1_L3.Controls.Add(Me.Label418)
+        Me.gbShunt1_L3.Controls.Add(Me.Label419)
+        Me.gbShunt1_L3.Controls.Add(Me.Label420)
         Me.gbShunt1_L3.Text = "Shunt 1 (L 3)"
         Me.gbShunt1_L3.Location = New System.Drawing.Point(8, 20)
         Me.gbShunt1_L3.Name = "gbShunt1_L3"
@@ -24636,9 +24660,9 @@ Partial Class fclsMain
         Me.gbShunt2_L3.Controls.Add(Me.nudScalingShunt2MaxCurrent_L3)
         Me.gbShunt2_L3.Controls.Add(Me.nudScalingShunt2MaxVoltage_L3)
         Me.gbShunt2_L3.Controls.Add(Me.cbShunt2Name_L3)
-        Me.gbShunt2_L3.Controls.Add(Me.Label425)
-        Me.gbShunt2_L3.Controls.Add(Me.Label426)
-        Me.gbShunt2_L3.Controls.Add(Me.Label427)
+        Me.gbShunt2_L3.Controls.Add(Me.Label421)
+        Me.gbShunt2_L3.Controls.Add(Me.Label422)
+        Me.gbShunt2_L3.Controls.Add(Me.Label423)
         Me.gbShunt2_L3.Text = "Shunt 2 (L 3)"
         Me.gbShunt2_L3.Location = New System.Drawing.Point(8, 124)
         Me.gbShunt2_L3.Name = "gbShunt2_L3"
@@ -24739,9 +24763,9 @@ Partial Class fclsMain
         Me.gbStringInverter_L4.Controls.Add(Me.cbKacoFallback_L4)
         Me.gbStringInverter_L4.Controls.Add(Me.cbKacoPort_L4)
         Me.gbStringInverter_L4.Controls.Add(Me.nudNumberOfKacosConnected_L4)
-        Me.gbStringInverter_L4.Controls.Add(Me.Label382)
-        Me.gbStringInverter_L4.Controls.Add(Me.Label383)
-        Me.gbStringInverter_L4.Controls.Add(Me.Label384)
+        Me.gbStringInverter_L4.Controls.Add(Me.Label378)
+        Me.gbStringInverter_L4.Controls.Add(Me.Label379)
+        Me.gbStringInverter_L4.Controls.Add(Me.Label380)
         Me.gbStringInverter_L4.Text = "String Inverter (L 4)"
         Me.gbStringInverter_L4.Location = New System.Drawing.Point(8, 20)
         Me.gbStringInverter_L4.Name = "gbStringInverter_L4"
@@ -24754,10 +24778,10 @@ Partial Class fclsMain
         Me.gbAnalogControl_L4.Controls.Add(Me.nudAnalogControlAssertLevel_L4)
         Me.gbAnalogControl_L4.Controls.Add(Me.nudAnalogControlDeassertLevel_L4)
         Me.gbAnalogControl_L4.Controls.Add(Me.cbAnalogControlOutput_L4)
-        Me.gbAnalogControl_L4.Controls.Add(Me.Label469)
-        Me.gbAnalogControl_L4.Controls.Add(Me.Label470)
-        Me.gbAnalogControl_L4.Controls.Add(Me.Label471)
-        Me.gbAnalogControl_L4.Controls.Add(Me.Label472)
+        Me.gbAnalogControl_L4.Controls.Add(Me.Label485)
+        Me.gbAnalogControl_L4.Controls.Add(Me.Label486)
+        Me.gbAnalogControl_L4.Controls.Add(Me.Label487)
+        Me.gbAnalogControl_L4.Controls.Add(Me.Label488)
         Me.gbAnalogControl_L4.Text = "Analog Control (L 4)"
         Me.gbAnalogControl_L4.Location = New System.Drawing.Point(8, 92)
         Me.gbAnalogControl_L4.Name = "gbAnalogControl_L4"
@@ -24771,11 +24795,11 @@ Partial Class fclsMain
         Me.gbACLoadOutputs_L4.Controls.Add(Me.nudAcLoadKwCtrlAssertThreshold_L4)
         Me.gbACLoadOutputs_L4.Controls.Add(Me.cbAcLoadKwCtrlOutput_L4)
         Me.gbACLoadOutputs_L4.Controls.Add(Me.cbZeroPercentAcCoupledOutput_L4)
-        Me.gbACLoadOutputs_L4.Controls.Add(Me.Label473)
-        Me.gbACLoadOutputs_L4.Controls.Add(Me.Label474)
-        Me.gbACLoadOutputs_L4.Controls.Add(Me.Label475)
-        Me.gbACLoadOutputs_L4.Controls.Add(Me.Label476)
-        Me.gbACLoadOutputs_L4.Controls.Add(Me.Label477)
+        Me.gbACLoadOutputs_L4.Controls.Add(Me.Label489)
+        Me.gbACLoadOutputs_L4.Controls.Add(Me.Label490)
+        Me.gbACLoadOutputs_L4.Controls.Add(Me.Label491)
+        Me.gbACLoadOutputs_L4.Controls.Add(Me.Label492)
+        Me.gbACLoadOutputs_L4.Controls.Add(Me.Label493)
         Me.gbACLoadOutputs_L4.Text = "AC Load Outputs (L 4)"
         Me.gbACLoadOutputs_L4.Location = New System.Drawing.Point(8, 220)
         Me.gbACLoadOutputs_L4.Name = "gbACLoadOutputs_L4"
@@ -24809,11 +24833,11 @@ Partial Class fclsMain
         Me.gbBatteryChargerOutputs_L4.Controls.Add(Me.cbAbsorbOutput_L4)
         Me.gbBatteryChargerOutputs_L4.Controls.Add(Me.cbFloatOutput_L4)
         Me.gbBatteryChargerOutputs_L4.Controls.Add(Me.cbEqualiseOutput_L4)
-        Me.gbBatteryChargerOutputs_L4.Controls.Add(Me.Label536)
-        Me.gbBatteryChargerOutputs_L4.Controls.Add(Me.Label537)
-        Me.gbBatteryChargerOutputs_L4.Controls.Add(Me.Label538)
-        Me.gbBatteryChargerOutputs_L4.Controls.Add(Me.Label539)
-        Me.gbBatteryChargerOutputs_L4.Controls.Add(Me.Label540)
+        Me.gbBatteryChargerOutputs_L4.Controls.Add(Me.Label552)
+        Me.gbBatteryChargerOutputs_L4.Controls.Add(Me.Label553)
+        Me.gbBatteryChargerOutputs_L4.Controls.Add(Me.Label554)
+        Me.gbBatteryChargerOutputs_L4.Controls.Add(Me.Label555)
+        Me.gbBatteryChargerOutputs_L4.Controls.Add(Me.Label556)
         Me.gbBatteryChargerOutputs_L4.Text = "Battery Charger Outputs (L 4)"
         Me.gbBatteryChargerOutputs_L4.Location = New System.Drawing.Point(8, 20)
         Me.gbBatteryChargerOutputs_L4.Name = "gbBatteryChargerOutputs_L4"
@@ -24829,13 +24853,13 @@ Partial Class fclsMain
         Me.gbBatteryOutput_L4.Controls.Add(Me.cbSoCOutput_L4)
         Me.gbBatteryOutput_L4.Controls.Add(Me.nudSocAssertLevel_L4)
         Me.gbBatteryOutput_L4.Controls.Add(Me.nudSocDeassertLevel_L4)
-        Me.gbBatteryOutput_L4.Controls.Add(Me.Label541)
-        Me.gbBatteryOutput_L4.Controls.Add(Me.Label542)
-        Me.gbBatteryOutput_L4.Controls.Add(Me.Label543)
-        Me.gbBatteryOutput_L4.Controls.Add(Me.Label544)
-        Me.gbBatteryOutput_L4.Controls.Add(Me.Label545)
-        Me.gbBatteryOutput_L4.Controls.Add(Me.Label546)
-        Me.gbBatteryOutput_L4.Controls.Add(Me.Label547)
+        Me.gbBatteryOutput_L4.Controls.Add(Me.Label557)
+        Me.gbBatteryOutput_L4.Controls.Add(Me.Label558)
+        Me.gbBatteryOutput_L4.Controls.Add(Me.Label559)
+        Me.gbBatteryOutput_L4.Controls.Add(Me.Label560)
+        Me.gbBatteryOutput_L4.Controls.Add(Me.Label561)
+        Me.gbBatteryOutput_L4.Controls.Add(Me.Label562)
+        Me.gbBatteryOutput_L4.Controls.Add(Me.Label563)
         Me.gbBatteryOutput_L4.Text = "Battery Output (L 4)"
         Me.gbBatteryOutput_L4.Location = New System.Drawing.Point(8, 172)
         Me.gbBatteryOutput_L4.Name = "gbBatteryOutput_L4"
@@ -24861,23 +24885,23 @@ Partial Class fclsMain
         Me.gbTimedAssertOutput_L4.Controls.Add(Me.cbTimeSchedule4Day_L4)
         Me.gbTimedAssertOutput_L4.Controls.Add(Me.dtpTimeSchedule4AssertTime_L4)
         Me.gbTimedAssertOutput_L4.Controls.Add(Me.dtpTimeSchedule4DeassertTime_L4)
-        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label605)
-        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label606)
-        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label607)
-        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label608)
-        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label609)
-        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label610)
-        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label611)
-        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label612)
-        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label613)
-        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label614)
-        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label615)
-        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label616)
-        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label617)
-        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label618)
-        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label619)
-        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label620)
         Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label621)
+        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label622)
+        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label623)
+        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label624)
+        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label625)
+        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label626)
+        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label627)
+        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label628)
+        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label629)
+        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label630)
+        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label631)
+        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label632)
+        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label633)
+        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label634)
+        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label635)
+        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label636)
+        Me.gbTimedAssertOutput_L4.Controls.Add(Me.Label637)
         Me.gbTimedAssertOutput_L4.Text = "Timed Assert Output (L 4)"
         Me.gbTimedAssertOutput_L4.Location = New System.Drawing.Point(8, 20)
         Me.gbTimedAssertOutput_L4.Name = "gbTimedAssertOutput_L4"
@@ -24899,9 +24923,9 @@ Partial Class fclsMain
         Me.gbShunt1_L4.Controls.Add(Me.nudScalingShunt1MaxCurrent_L4)
         Me.gbShunt1_L4.Controls.Add(Me.nudScalingShunt1MaxVoltage_L4)
         Me.gbShunt1_L4.Controls.Add(Me.cbShunt1Name_L4)
-        Me.gbShunt1_L4.Controls.Add(Me.Label428)
-        Me.gbShunt1_L4.Controls.Add(Me.Label429)
-        Me.gbShunt1_L4.Controls.Add(Me.Label430)
+        Me.gbShunt1_L4.Controls.Add(Me.Label424)
+        Me.gbShunt1_L4.Controls.Add(Me.Label425)
+        Me.gbShunt1_L4.Controls.Add(Me.Label426)
         Me.gbShunt1_L4.Text = "Shunt 1 (L 4)"
         Me.gbShunt1_L4.Location = New System.Drawing.Point(8, 20)
         Me.gbShunt1_L4.Name = "gbShunt1_L4"
@@ -24913,9 +24937,9 @@ Partial Class fclsMain
         Me.gbShunt2_L4.Controls.Add(Me.nudScalingShunt2MaxCurrent_L4)
         Me.gbShunt2_L4.Controls.Add(Me.nudScalingShunt2MaxVoltage_L4)
         Me.gbShunt2_L4.Controls.Add(Me.cbShunt2Name_L4)
-        Me.gbShunt2_L4.Controls.Add(Me.Label431)
-        Me.gbShunt2_L4.Controls.Add(Me.Label432)
-        Me.gbShunt2_L4.Controls.Add(Me.Label433)
+        Me.gbShunt2_L4.Controls.Add(Me.Label427)
+        Me.gbShunt2_L4.Controls.Add(Me.Label428)
+        Me.gbShunt2_L4.Controls.Add(Me.Label429)
         Me.gbShunt2_L4.Text = "Shunt 2 (L 4)"
         Me.gbShunt2_L4.Location = New System.Drawing.Point(8, 124)
         Me.gbShunt2_L4.Name = "gbShunt2_L4"
@@ -24925,10 +24949,10 @@ Partial Class fclsMain
         'gbPowerQualityVoltageBalance
         '
         Me.gbPowerQualityVoltageBalance.Text = "Power Quality Voltage Balance"
-        Me.gbPowerQualityVoltageBalance.Location = New System.Drawing.Point(444, 1010)
+        Me.gbPowerQualityVoltageBalance.Location = New System.Drawing.Point(444, 956)
         Me.gbPowerQualityVoltageBalance.Name = "gbPowerQualityVoltageBalance"
         Me.gbPowerQualityVoltageBalance.Size = New System.Drawing.Size(160, 50)
-        Me.gbPowerQualityVoltageBalance.TabIndex = 77
+        Me.gbPowerQualityVoltageBalance.TabIndex = 76
         '
         'lblAdvancedMultiphaseNumberOfWorkers
         '
@@ -24955,7 +24979,7 @@ Partial Class fclsMain
         Me.lblAcCoupledFrequencyRampRate.Location = New System.Drawing.Point(6, 297)
         Me.lblAcCoupledFrequencyRampRate.Name = "lblAcCoupledFrequencyRampRate"
         Me.lblAcCoupledFrequencyRampRate.Size = New System.Drawing.Size(186, 17)
-        Me.lblAcCoupledFrequencyRampRate.TabIndex = 78
+        Me.lblAcCoupledFrequencyRampRate.TabIndex = 77
         '
         'lblAcCoupledFrequencyRampRateRange
         '
@@ -24964,7 +24988,7 @@ Partial Class fclsMain
         Me.lblAcCoupledFrequencyRampRateRange.Location = New System.Drawing.Point(282, 297)
         Me.lblAcCoupledFrequencyRampRateRange.Name = "lblAcCoupledFrequencyRampRateRange"
         Me.lblAcCoupledFrequencyRampRateRange.Size = New System.Drawing.Size(146, 17)
-        Me.lblAcCoupledFrequencyRampRateRange.TabIndex = 79
+        Me.lblAcCoupledFrequencyRampRateRange.TabIndex = 78
         '
         'lblAcCoupledFrequencyRampLimit
         '
@@ -24973,7 +24997,7 @@ Partial Class fclsMain
         Me.lblAcCoupledFrequencyRampLimit.Location = New System.Drawing.Point(6, 225)
         Me.lblAcCoupledFrequencyRampLimit.Name = "lblAcCoupledFrequencyRampLimit"
         Me.lblAcCoupledFrequencyRampLimit.Size = New System.Drawing.Size(186, 17)
-        Me.lblAcCoupledFrequencyRampLimit.TabIndex = 80
+        Me.lblAcCoupledFrequencyRampLimit.TabIndex = 79
         '
         'lblAcCoupledFrequencyRampLimitRange
         '
@@ -24982,7 +25006,7 @@ Partial Class fclsMain
         Me.lblAcCoupledFrequencyRampLimitRange.Location = New System.Drawing.Point(282, 225)
         Me.lblAcCoupledFrequencyRampLimitRange.Name = "lblAcCoupledFrequencyRampLimitRange"
         Me.lblAcCoupledFrequencyRampLimitRange.Size = New System.Drawing.Size(146, 17)
-        Me.lblAcCoupledFrequencyRampLimitRange.TabIndex = 81
+        Me.lblAcCoupledFrequencyRampLimitRange.TabIndex = 80
         '
         'lblScalingShunt1MaxVoltage
         '
@@ -25024,10 +25048,10 @@ Partial Class fclsMain
         '
         Me.lblEnableIOCS_VoltVar.Text = "Enable IOCS Volt Var"
         Me.lblEnableIOCS_VoltVar.AutoEllipsis = True
-        Me.lblEnableIOCS_VoltVar.Location = New System.Drawing.Point(444, 1064)
+        Me.lblEnableIOCS_VoltVar.Location = New System.Drawing.Point(444, 1010)
         Me.lblEnableIOCS_VoltVar.Name = "lblEnableIOCS_VoltVar"
         Me.lblEnableIOCS_VoltVar.Size = New System.Drawing.Size(260, 20)
-        Me.lblEnableIOCS_VoltVar.TabIndex = 82
+        Me.lblEnableIOCS_VoltVar.TabIndex = 81
         '
         'cbUseDebugMemory
         '
@@ -26026,7 +26050,7 @@ Partial Class fclsMain
         Me.gbStringInverter.Controls.Add(Me.nudNumberOfKacosConnected)
         Me.gbStringInverter.Controls.Add(Me.lblNumberOfKacosConnected)
         Me.gbStringInverter.Controls.Add(Me.lblKacoFallback)
-        Me.gbStringInverter.Controls.Add(Me.Label375)
+        Me.gbStringInverter.Controls.Add(Me.Label371)
         Me.gbStringInverter.Text = "String Inverter"
         Me.gbStringInverter.Location = New System.Drawing.Point(8, 20)
         Me.gbStringInverter.Name = "gbStringInverter"
@@ -26039,10 +26063,10 @@ Partial Class fclsMain
         Me.gbAnalogControl.Controls.Add(Me.nudAnalogControlAssertLevel)
         Me.gbAnalogControl.Controls.Add(Me.nudAnalogControlDeassertLevel)
         Me.gbAnalogControl.Controls.Add(Me.cbAnalogControlInput)
-        Me.gbAnalogControl.Controls.Add(Me.Label434)
-        Me.gbAnalogControl.Controls.Add(Me.Label435)
-        Me.gbAnalogControl.Controls.Add(Me.Label436)
-        Me.gbAnalogControl.Controls.Add(Me.Label437)
+        Me.gbAnalogControl.Controls.Add(Me.Label450)
+        Me.gbAnalogControl.Controls.Add(Me.Label451)
+        Me.gbAnalogControl.Controls.Add(Me.Label452)
+        Me.gbAnalogControl.Controls.Add(Me.Label453)
         Me.gbAnalogControl.Text = "Analog Control"
         Me.gbAnalogControl.Location = New System.Drawing.Point(8, 92)
         Me.gbAnalogControl.Name = "gbAnalogControl"
@@ -26056,11 +26080,11 @@ Partial Class fclsMain
         Me.gbACLoadOutputs.Controls.Add(Me.nudAcLoadKwCtrlAssertThreshold)
         Me.gbACLoadOutputs.Controls.Add(Me.cbAcLoadKwCtrlOutput)
         Me.gbACLoadOutputs.Controls.Add(Me.cbZeroPercentAcCoupledOutput)
-        Me.gbACLoadOutputs.Controls.Add(Me.Label438)
-        Me.gbACLoadOutputs.Controls.Add(Me.Label439)
-        Me.gbACLoadOutputs.Controls.Add(Me.Label440)
-        Me.gbACLoadOutputs.Controls.Add(Me.Label441)
-        Me.gbACLoadOutputs.Controls.Add(Me.Label442)
+        Me.gbACLoadOutputs.Controls.Add(Me.Label454)
+        Me.gbACLoadOutputs.Controls.Add(Me.Label455)
+        Me.gbACLoadOutputs.Controls.Add(Me.Label456)
+        Me.gbACLoadOutputs.Controls.Add(Me.Label457)
+        Me.gbACLoadOutputs.Controls.Add(Me.Label458)
         Me.gbACLoadOutputs.Text = "AC Load Outputs"
         Me.gbACLoadOutputs.Location = New System.Drawing.Point(8, 220)
         Me.gbACLoadOutputs.Name = "gbACLoadOutputs"
@@ -26077,8 +26101,8 @@ Partial Class fclsMain
         Me.gbBatteryChargerOutputs.Controls.Add(Me.lblInitialOutput)
         Me.gbBatteryChargerOutputs.Controls.Add(Me.lblBulkOutput)
         Me.gbBatteryChargerOutputs.Controls.Add(Me.lblEqualiseOutput)
-        Me.gbBatteryChargerOutputs.Controls.Add(Me.Label503)
-        Me.gbBatteryChargerOutputs.Controls.Add(Me.Label504)
+        Me.gbBatteryChargerOutputs.Controls.Add(Me.Label519)
+        Me.gbBatteryChargerOutputs.Controls.Add(Me.Label520)
         Me.gbBatteryChargerOutputs.Text = "Battery Charger Outputs"
         Me.gbBatteryChargerOutputs.Location = New System.Drawing.Point(8, 20)
         Me.gbBatteryChargerOutputs.Name = "gbBatteryChargerOutputs"
@@ -26094,13 +26118,13 @@ Partial Class fclsMain
         Me.gbBatteryOutput.Controls.Add(Me.nudSocAssertLevel)
         Me.gbBatteryOutput.Controls.Add(Me.nudSocDeassertLevel)
         Me.gbBatteryOutput.Controls.Add(Me.cbHighBatteryAlert)
-        Me.gbBatteryOutput.Controls.Add(Me.Label505)
-        Me.gbBatteryOutput.Controls.Add(Me.Label506)
-        Me.gbBatteryOutput.Controls.Add(Me.Label507)
-        Me.gbBatteryOutput.Controls.Add(Me.Label508)
-        Me.gbBatteryOutput.Controls.Add(Me.Label509)
-        Me.gbBatteryOutput.Controls.Add(Me.Label510)
-        Me.gbBatteryOutput.Controls.Add(Me.Label511)
+        Me.gbBatteryOutput.Controls.Add(Me.Label521)
+        Me.gbBatteryOutput.Controls.Add(Me.Label522)
+        Me.gbBatteryOutput.Controls.Add(Me.Label523)
+        Me.gbBatteryOutput.Controls.Add(Me.Label524)
+        Me.gbBatteryOutput.Controls.Add(Me.Label525)
+        Me.gbBatteryOutput.Controls.Add(Me.Label526)
+        Me.gbBatteryOutput.Controls.Add(Me.Label527)
         Me.gbBatteryOutput.Text = "Battery Output"
         Me.gbBatteryOutput.Location = New System.Drawing.Point(8, 172)
         Me.gbBatteryOutput.Name = "gbBatteryOutput"
@@ -26126,23 +26150,23 @@ Partial Class fclsMain
         Me.gbTimedAssertOutput.Controls.Add(Me.cbTimeSchedule4Day)
         Me.gbTimedAssertOutput.Controls.Add(Me.dtpTimeSchedule4AssertTime)
         Me.gbTimedAssertOutput.Controls.Add(Me.dtpTimeSchedule4DeassertTime)
-        Me.gbTimedAssertOutput.Controls.Add(Me.Label554)
-        Me.gbTimedAssertOutput.Controls.Add(Me.Label555)
-        Me.gbTimedAssertOutput.Controls.Add(Me.Label556)
-        Me.gbTimedAssertOutput.Controls.Add(Me.Label557)
-        Me.gbTimedAssertOutput.Controls.Add(Me.Label558)
-        Me.gbTimedAssertOutput.Controls.Add(Me.Label559)
-        Me.gbTimedAssertOutput.Controls.Add(Me.Label560)
-        Me.gbTimedAssertOutput.Controls.Add(Me.Label561)
-        Me.gbTimedAssertOutput.Controls.Add(Me.Label562)
-        Me.gbTimedAssertOutput.Controls.Add(Me.Label563)
-        Me.gbTimedAssertOutput.Controls.Add(Me.Label564)
-        Me.gbTimedAssertOutput.Controls.Add(Me.Label565)
-        Me.gbTimedAssertOutput.Controls.Add(Me.Label566)
-        Me.gbTimedAssertOutput.Controls.Add(Me.Label567)
-        Me.gbTimedAssertOutput.Controls.Add(Me.Label568)
-        Me.gbTimedAssertOutput.Controls.Add(Me.Label569)
         Me.gbTimedAssertOutput.Controls.Add(Me.Label570)
+        Me.gbTimedAssertOutput.Controls.Add(Me.Label571)
+        Me.gbTimedAssertOutput.Controls.Add(Me.Label572)
+        Me.gbTimedAssertOutput.Controls.Add(Me.Label573)
+        Me.gbTimedAssertOutput.Controls.Add(Me.Label574)
+        Me.gbTimedAssertOutput.Controls.Add(Me.Label575)
+        Me.gbTimedAssertOutput.Controls.Add(Me.Label576)
+        Me.gbTimedAssertOutput.Controls.Add(Me.Label577)
+        Me.gbTimedAssertOutput.Controls.Add(Me.Label578)
+        Me.gbTimedAssertOutput.Controls.Add(Me.Label579)
+        Me.gbTimedAssertOutput.Controls.Add(Me.Label580)
+        Me.gbTimedAssertOutput.Controls.Add(Me.Label581)
+        Me.gbTimedAssertOutput.Controls.Add(Me.Label582)
+        Me.gbTimedAssertOutput.Controls.Add(Me.Label583)
+        Me.gbTimedAssertOutput.Controls.Add(Me.Label584)
+        Me.gbTimedAssertOutput.Controls.Add(Me.Label585)
+        Me.gbTimedAssertOutput.Controls.Add(Me.Label586)
         Me.gbTimedAssertOutput.Text = "Timed Assert Output"
         Me.gbTimedAssertOutput.Location = New System.Drawing.Point(8, 20)
         Me.gbTimedAssertOutput.Name = "gbTimedAssertOutput"
@@ -26157,7 +26181,7 @@ Partial Class fclsMain
         Me.gbShunt1.Controls.Add(Me.lblScalingShunt1MaxCurrentRange)
         Me.gbShunt1.Controls.Add(Me.lblScalingShunt1MaxVoltage)
         Me.gbShunt1.Controls.Add(Me.lblScalingShunt1MaxCurrent)
-        Me.gbShunt1.Controls.Add(Me.Label412)
+        Me.gbShunt1.Controls.Add(Me.Label408)
         Me.gbShunt1.Text = "Shunt 1"
         Me.gbShunt1.Location = New System.Drawing.Point(8, 20)
         Me.gbShunt1.Name = "gbShunt1"
@@ -26170,9 +26194,9 @@ Partial Class fclsMain
         Me.gbShunt2.Controls.Add(Me.nudScalingShunt2MaxVoltage)
         Me.gbShunt2.Controls.Add(Me.cbShunt2Name)
         Me.gbShunt2.Controls.Add(Me.lblScalingShunt2MaxCurrentRange)
-        Me.gbShunt2.Controls.Add(Me.Label413)
-        Me.gbShunt2.Controls.Add(Me.Label414)
-        Me.gbShunt2.Controls.Add(Me.Label415)
+        Me.gbShunt2.Controls.Add(Me.Label409)
+        Me.gbShunt2.Controls.Add(Me.Label410)
+        Me.gbShunt2.Controls.Add(Me.Label411)
         Me.gbShunt2.Text = "Shunt 2"
         Me.gbShunt2.Location = New System.Drawing.Point(8, 124)
         Me.gbShunt2.Name = "gbShunt2"
@@ -26189,16 +26213,17 @@ Partial Class fclsMain
         Me.gbPhaseColumn1_tabIoBattery.Size = New System.Drawing.Size(378, 380)
         Me.gbPhaseColumn1_tabIoBattery.TabIndex = 22
         '
-        'gbPhaseColumn2_tabAC_Source
+        'gbPhaseColumn3_tabMultiPhaseData
         '
-        Me.gbPhaseColumn2_tabAC_Source.Controls.Add(Me.cbRemoteAcInputContactor_L2)
-        Me.gbPhaseColumn2_tabAC_Source.Controls.Add(Me.lblRemoteAcInputContactor_L2)
-        Me.gbPhaseColumn2_tabAC_Source.Controls.Add(Me.Label260)
-        Me.gbPhaseColumn2_tabAC_Source.Text = "L2"
-        Me.gbPhaseColumn2_tabAC_Source.Location = New System.Drawing.Point(376, 394)
-        Me.gbPhaseColumn2_tabAC_Source.Name = "gbPhaseColumn2_tabAC_Source"
-        Me.gbPhaseColumn2_tabAC_Source.Size = New System.Drawing.Size(362, 52)
-        Me.gbPhaseColumn2_tabAC_Source.TabIndex = 59
+        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L3)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L3)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.Label1174)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.Label1175)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Text = "L3"
+        Me.gbPhaseColumn3_tabMultiPhaseData.Location = New System.Drawing.Point(666, 463)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Name = "gbPhaseColumn3_tabMultiPhaseData"
+        Me.gbPhaseColumn3_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
+        Me.gbPhaseColumn3_tabMultiPhaseData.TabIndex = 56
         '
         'gbPhaseColumn2_tabIoControl
         '
@@ -26209,98 +26234,14 @@ Partial Class fclsMain
         Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.gbACLoadOutputs_L2)
         Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.lblAcSourceInToleranceOutput_L2)
         Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.lblBackupSelectOutput_L2)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label454)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label455)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label456)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label470)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label471)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label472)
         Me.gbPhaseColumn2_tabIoControl.Text = "L2"
         Me.gbPhaseColumn2_tabIoControl.Location = New System.Drawing.Point(392, 250)
         Me.gbPhaseColumn2_tabIoControl.Name = "gbPhaseColumn2_tabIoControl"
         Me.gbPhaseColumn2_tabIoControl.Size = New System.Drawing.Size(378, 380)
         Me.gbPhaseColumn2_tabIoControl.TabIndex = 37
-        '
-        'gbPhaseColumn1_tabInverter
-        '
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbPort2DTRDCD)
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbPort2Baudrate)
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L1)
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label151)
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label152)
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label153)
-        Me.gbPhaseColumn1_tabInverter.Text = "L1"
-        Me.gbPhaseColumn1_tabInverter.Location = New System.Drawing.Point(6, 610)
-        Me.gbPhaseColumn1_tabInverter.Name = "gbPhaseColumn1_tabInverter"
-        Me.gbPhaseColumn1_tabInverter.Size = New System.Drawing.Size(362, 100)
-        Me.gbPhaseColumn1_tabInverter.TabIndex = 43
-        '
-        'gbPhaseColumn3_tabAC_Source
-        '
-        Me.gbPhaseColumn3_tabAC_Source.Controls.Add(Me.cbRemoteAcInputContactor_L3)
-        Me.gbPhaseColumn3_tabAC_Source.Controls.Add(Me.lblRemoteAcInputContactor_L3)
-        Me.gbPhaseColumn3_tabAC_Source.Controls.Add(Me.Label261)
-        Me.gbPhaseColumn3_tabAC_Source.Text = "L3"
-        Me.gbPhaseColumn3_tabAC_Source.Location = New System.Drawing.Point(746, 394)
-        Me.gbPhaseColumn3_tabAC_Source.Name = "gbPhaseColumn3_tabAC_Source"
-        Me.gbPhaseColumn3_tabAC_Source.Size = New System.Drawing.Size(362, 52)
-        Me.gbPhaseColumn3_tabAC_Source.TabIndex = 60
-        '
-        'gbPhaseColumn2_tabIoBattery
-        '
-        Me.gbPhaseColumn2_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L2)
-        Me.gbPhaseColumn2_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L2)
-        Me.gbPhaseColumn2_tabIoBattery.Text = "L2"
-        Me.gbPhaseColumn2_tabIoBattery.Location = New System.Drawing.Point(392, 130)
-        Me.gbPhaseColumn2_tabIoBattery.Name = "gbPhaseColumn2_tabIoBattery"
-        Me.gbPhaseColumn2_tabIoBattery.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn2_tabIoBattery.TabIndex = 23
-        '
-        'gbPhaseColumn4_tabInverter
-        '
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L4)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbPort2Baudrate_L4)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L4)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label160)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label161)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label162)
-        Me.gbPhaseColumn4_tabInverter.Text = "L4"
-        Me.gbPhaseColumn4_tabInverter.Location = New System.Drawing.Point(1116, 610)
-        Me.gbPhaseColumn4_tabInverter.Name = "gbPhaseColumn4_tabInverter"
-        Me.gbPhaseColumn4_tabInverter.Size = New System.Drawing.Size(362, 100)
-        Me.gbPhaseColumn4_tabInverter.TabIndex = 44
-        '
-        'gbPhaseColumn1_tabIoControl
-        '
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbBackupSelectOutput)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.lblAcCoupledAlarmOutput)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.gbAnalogControl)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.gbACLoadOutputs)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.Label443)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.Label444)
-        Me.gbPhaseColumn1_tabIoControl.Text = "L1"
-        Me.gbPhaseColumn1_tabIoControl.Location = New System.Drawing.Point(6, 250)
-        Me.gbPhaseColumn1_tabIoControl.Name = "gbPhaseColumn1_tabIoControl"
-        Me.gbPhaseColumn1_tabIoControl.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn1_tabIoControl.TabIndex = 38
-        '
-        'gbPhaseColumn2_TabShunts
-        '
-        Me.gbPhaseColumn2_TabShunts.Controls.Add(Me.gbShunt1_L2)
-        Me.gbPhaseColumn2_TabShunts.Controls.Add(Me.gbShunt2_L2)
-        Me.gbPhaseColumn2_TabShunts.Text = "L2"
-        Me.gbPhaseColumn2_TabShunts.Location = New System.Drawing.Point(472, 6)
-        Me.gbPhaseColumn2_TabShunts.Name = "gbPhaseColumn2_TabShunts"
-        Me.gbPhaseColumn2_TabShunts.Size = New System.Drawing.Size(378, 236)
-        Me.gbPhaseColumn2_TabShunts.TabIndex = 0
-        '
-        'gbPhaseColumn4_tabSystem
-        '
-        Me.gbPhaseColumn4_tabSystem.Controls.Add(Me.gbStringInverter_L4)
-        Me.gbPhaseColumn4_tabSystem.Text = "L4"
-        Me.gbPhaseColumn4_tabSystem.Location = New System.Drawing.Point(1164, 1091)
-        Me.gbPhaseColumn4_tabSystem.Name = "gbPhaseColumn4_tabSystem"
-        Me.gbPhaseColumn4_tabSystem.Size = New System.Drawing.Size(378, 132)
-        Me.gbPhaseColumn4_tabSystem.TabIndex = 83
         '
         'gbPhaseColumn2_tabInverter
         '
@@ -26314,89 +26255,35 @@ Partial Class fclsMain
         Me.gbPhaseColumn2_tabInverter.Location = New System.Drawing.Point(376, 610)
         Me.gbPhaseColumn2_tabInverter.Name = "gbPhaseColumn2_tabInverter"
         Me.gbPhaseColumn2_tabInverter.Size = New System.Drawing.Size(362, 100)
-        Me.gbPhaseColumn2_tabInverter.TabIndex = 45
+        Me.gbPhaseColumn2_tabInverter.TabIndex = 43
+        '
+        'gbPhaseColumn1_TabShunts
+        '
+        Me.gbPhaseColumn1_TabShunts.Controls.Add(Me.gbShunt1)
+        Me.gbPhaseColumn1_TabShunts.Controls.Add(Me.gbShunt2)
+        Me.gbPhaseColumn1_TabShunts.Text = "L1"
+        Me.gbPhaseColumn1_TabShunts.Location = New System.Drawing.Point(6, 6)
+        Me.gbPhaseColumn1_TabShunts.Name = "gbPhaseColumn1_TabShunts"
+        Me.gbPhaseColumn1_TabShunts.Size = New System.Drawing.Size(458, 236)
+        Me.gbPhaseColumn1_TabShunts.TabIndex = 0
         '
         'gbPhaseColumn3_tabIoSchedule
         '
         Me.gbPhaseColumn3_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L3)
         Me.gbPhaseColumn3_tabIoSchedule.Text = "L3"
-        Me.gbPhaseColumn3_tabIoSchedule.Location = New System.Drawing.Point(778, 154)
+        Me.gbPhaseColumn3_tabIoSchedule.Location = New System.Drawing.Point(778, 6)
         Me.gbPhaseColumn3_tabIoSchedule.Name = "gbPhaseColumn3_tabIoSchedule"
         Me.gbPhaseColumn3_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
-        Me.gbPhaseColumn3_tabIoSchedule.TabIndex = 16
-        '
-        'gbPhaseColumn3_tabMultiPhaseData
-        '
-        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L3)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L3)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.Label1174)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.Label1175)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Text = "L3"
-        Me.gbPhaseColumn3_tabMultiPhaseData.Location = New System.Drawing.Point(666, 463)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Name = "gbPhaseColumn3_tabMultiPhaseData"
-        Me.gbPhaseColumn3_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
-        Me.gbPhaseColumn3_tabMultiPhaseData.TabIndex = 56
-        '
-        'gbPhaseColumn1_tabSystem
-        '
-        Me.gbPhaseColumn1_tabSystem.Controls.Add(Me.gbStringInverter)
-        Me.gbPhaseColumn1_tabSystem.Text = "L1"
-        Me.gbPhaseColumn1_tabSystem.Location = New System.Drawing.Point(6, 1091)
-        Me.gbPhaseColumn1_tabSystem.Name = "gbPhaseColumn1_tabSystem"
-        Me.gbPhaseColumn1_tabSystem.Size = New System.Drawing.Size(378, 132)
-        Me.gbPhaseColumn1_tabSystem.TabIndex = 84
-        '
-        'gbPhaseColumn2_tabSystem
-        '
-        Me.gbPhaseColumn2_tabSystem.Controls.Add(Me.gbStringInverter_L2)
-        Me.gbPhaseColumn2_tabSystem.Text = "L2"
-        Me.gbPhaseColumn2_tabSystem.Location = New System.Drawing.Point(392, 1091)
-        Me.gbPhaseColumn2_tabSystem.Name = "gbPhaseColumn2_tabSystem"
-        Me.gbPhaseColumn2_tabSystem.Size = New System.Drawing.Size(378, 132)
-        Me.gbPhaseColumn2_tabSystem.TabIndex = 85
-        '
-        'gbPhaseColumn3_tabIoBattery
-        '
-        Me.gbPhaseColumn3_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L3)
-        Me.gbPhaseColumn3_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L3)
-        Me.gbPhaseColumn3_tabIoBattery.Text = "L3"
-        Me.gbPhaseColumn3_tabIoBattery.Location = New System.Drawing.Point(778, 130)
-        Me.gbPhaseColumn3_tabIoBattery.Name = "gbPhaseColumn3_tabIoBattery"
-        Me.gbPhaseColumn3_tabIoBattery.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn3_tabIoBattery.TabIndex = 24
+        Me.gbPhaseColumn3_tabIoSchedule.TabIndex = 0
         '
         'gbPhaseColumn3_tabSystem
         '
         Me.gbPhaseColumn3_tabSystem.Controls.Add(Me.gbStringInverter_L3)
         Me.gbPhaseColumn3_tabSystem.Text = "L3"
-        Me.gbPhaseColumn3_tabSystem.Location = New System.Drawing.Point(778, 1091)
+        Me.gbPhaseColumn3_tabSystem.Location = New System.Drawing.Point(778, 1037)
         Me.gbPhaseColumn3_tabSystem.Name = "gbPhaseColumn3_tabSystem"
         Me.gbPhaseColumn3_tabSystem.Size = New System.Drawing.Size(378, 132)
-        Me.gbPhaseColumn3_tabSystem.TabIndex = 86
-        '
-        'gbPhaseColumn4_tabIoBattery
-        '
-        Me.gbPhaseColumn4_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L4)
-        Me.gbPhaseColumn4_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L4)
-        Me.gbPhaseColumn4_tabIoBattery.Text = "L4"
-        Me.gbPhaseColumn4_tabIoBattery.Location = New System.Drawing.Point(1164, 130)
-        Me.gbPhaseColumn4_tabIoBattery.Name = "gbPhaseColumn4_tabIoBattery"
-        Me.gbPhaseColumn4_tabIoBattery.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn4_tabIoBattery.TabIndex = 25
-        '
-        'gbPhaseColumn3_tabInverter
-        '
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L3)
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbPort2Baudrate_L3)
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L3)
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label157)
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label158)
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label159)
-        Me.gbPhaseColumn3_tabInverter.Text = "L3"
-        Me.gbPhaseColumn3_tabInverter.Location = New System.Drawing.Point(746, 610)
-        Me.gbPhaseColumn3_tabInverter.Name = "gbPhaseColumn3_tabInverter"
-        Me.gbPhaseColumn3_tabInverter.Size = New System.Drawing.Size(362, 100)
-        Me.gbPhaseColumn3_tabInverter.TabIndex = 46
+        Me.gbPhaseColumn3_tabSystem.TabIndex = 82
         '
         'gbPhaseColumn1_tabMultiPhaseData
         '
@@ -26410,102 +26297,94 @@ Partial Class fclsMain
         Me.gbPhaseColumn1_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
         Me.gbPhaseColumn1_tabMultiPhaseData.TabIndex = 57
         '
-        'gbPhaseColumn1_tabIoSchedule
+        'gbPhaseColumn3_tabInverter
         '
-        Me.gbPhaseColumn1_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput)
-        Me.gbPhaseColumn1_tabIoSchedule.Text = "L1"
-        Me.gbPhaseColumn1_tabIoSchedule.Location = New System.Drawing.Point(6, 154)
-        Me.gbPhaseColumn1_tabIoSchedule.Name = "gbPhaseColumn1_tabIoSchedule"
-        Me.gbPhaseColumn1_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
-        Me.gbPhaseColumn1_tabIoSchedule.TabIndex = 17
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L3)
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbPort2Baudrate_L3)
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L3)
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label157)
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label158)
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label159)
+        Me.gbPhaseColumn3_tabInverter.Text = "L3"
+        Me.gbPhaseColumn3_tabInverter.Location = New System.Drawing.Point(746, 610)
+        Me.gbPhaseColumn3_tabInverter.Name = "gbPhaseColumn3_tabInverter"
+        Me.gbPhaseColumn3_tabInverter.Size = New System.Drawing.Size(362, 100)
+        Me.gbPhaseColumn3_tabInverter.TabIndex = 44
+        '
+        'gbPhaseColumn3_tabIoBattery
+        '
+        Me.gbPhaseColumn3_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L3)
+        Me.gbPhaseColumn3_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L3)
+        Me.gbPhaseColumn3_tabIoBattery.Text = "L3"
+        Me.gbPhaseColumn3_tabIoBattery.Location = New System.Drawing.Point(778, 130)
+        Me.gbPhaseColumn3_tabIoBattery.Name = "gbPhaseColumn3_tabIoBattery"
+        Me.gbPhaseColumn3_tabIoBattery.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn3_tabIoBattery.TabIndex = 23
+        '
+        'gbPhaseColumn1_tabSystem
+        '
+        Me.gbPhaseColumn1_tabSystem.Controls.Add(Me.gbStringInverter)
+        Me.gbPhaseColumn1_tabSystem.Text = "L1"
+        Me.gbPhaseColumn1_tabSystem.Location = New System.Drawing.Point(6, 1037)
+        Me.gbPhaseColumn1_tabSystem.Name = "gbPhaseColumn1_tabSystem"
+        Me.gbPhaseColumn1_tabSystem.Size = New System.Drawing.Size(378, 132)
+        Me.gbPhaseColumn1_tabSystem.TabIndex = 83
         '
         'gbPhaseColumn4_tabIoSchedule
         '
         Me.gbPhaseColumn4_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L4)
         Me.gbPhaseColumn4_tabIoSchedule.Text = "L4"
-        Me.gbPhaseColumn4_tabIoSchedule.Location = New System.Drawing.Point(1164, 154)
+        Me.gbPhaseColumn4_tabIoSchedule.Location = New System.Drawing.Point(1164, 6)
         Me.gbPhaseColumn4_tabIoSchedule.Name = "gbPhaseColumn4_tabIoSchedule"
         Me.gbPhaseColumn4_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
-        Me.gbPhaseColumn4_tabIoSchedule.TabIndex = 18
+        Me.gbPhaseColumn4_tabIoSchedule.TabIndex = 1
         '
-        'gbPhaseColumn4_tabIoControl
+        'gbPhaseColumn4_TabShunts
         '
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput_L4)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.cbBackupSelectOutput_L4)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput_L4)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.gbAnalogControl_L4)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.gbACLoadOutputs_L4)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.lblAcSourceInToleranceOutput_L4)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.lblBackupSelectOutput_L4)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.Label478)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.Label479)
-        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.Label480)
-        Me.gbPhaseColumn4_tabIoControl.Text = "L4"
-        Me.gbPhaseColumn4_tabIoControl.Location = New System.Drawing.Point(1164, 250)
-        Me.gbPhaseColumn4_tabIoControl.Name = "gbPhaseColumn4_tabIoControl"
-        Me.gbPhaseColumn4_tabIoControl.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn4_tabIoControl.TabIndex = 39
+        Me.gbPhaseColumn4_TabShunts.Controls.Add(Me.gbShunt1_L4)
+        Me.gbPhaseColumn4_TabShunts.Controls.Add(Me.gbShunt2_L4)
+        Me.gbPhaseColumn4_TabShunts.Text = "L4"
+        Me.gbPhaseColumn4_TabShunts.Location = New System.Drawing.Point(1244, 6)
+        Me.gbPhaseColumn4_TabShunts.Name = "gbPhaseColumn4_TabShunts"
+        Me.gbPhaseColumn4_TabShunts.Size = New System.Drawing.Size(378, 236)
+        Me.gbPhaseColumn4_TabShunts.TabIndex = 1
         '
-        'gbPhaseColumn3_tabIoControl
+        'gbPhaseColumn2_tabIoSchedule
         '
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbBackupSelectOutput_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.gbAnalogControl_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.gbACLoadOutputs_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.lblAcSourceInToleranceOutput_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.lblBackupSelectOutput_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label466)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label467)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label468)
-        Me.gbPhaseColumn3_tabIoControl.Text = "L3"
-        Me.gbPhaseColumn3_tabIoControl.Location = New System.Drawing.Point(778, 250)
-        Me.gbPhaseColumn3_tabIoControl.Name = "gbPhaseColumn3_tabIoControl"
-        Me.gbPhaseColumn3_tabIoControl.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn3_tabIoControl.TabIndex = 40
+        Me.gbPhaseColumn2_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L2)
+        Me.gbPhaseColumn2_tabIoSchedule.Text = "L2"
+        Me.gbPhaseColumn2_tabIoSchedule.Location = New System.Drawing.Point(392, 6)
+        Me.gbPhaseColumn2_tabIoSchedule.Name = "gbPhaseColumn2_tabIoSchedule"
+        Me.gbPhaseColumn2_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
+        Me.gbPhaseColumn2_tabIoSchedule.TabIndex = 2
         '
-        'gbPhaseColumn4_tabAC_Source
+        'gbPhaseColumn2_tabSystem
         '
-        Me.gbPhaseColumn4_tabAC_Source.Controls.Add(Me.cbRemoteAcInputContactor_L4)
-        Me.gbPhaseColumn4_tabAC_Source.Controls.Add(Me.lblRemoteAcInputContactor_L4)
-        Me.gbPhaseColumn4_tabAC_Source.Controls.Add(Me.Label262)
-        Me.gbPhaseColumn4_tabAC_Source.Text = "L4"
-        Me.gbPhaseColumn4_tabAC_Source.Location = New System.Drawing.Point(1116, 394)
-        Me.gbPhaseColumn4_tabAC_Source.Name = "gbPhaseColumn4_tabAC_Source"
-        Me.gbPhaseColumn4_tabAC_Source.Size = New System.Drawing.Size(362, 52)
-        Me.gbPhaseColumn4_tabAC_Source.TabIndex = 61
+        Me.gbPhaseColumn2_tabSystem.Controls.Add(Me.gbStringInverter_L2)
+        Me.gbPhaseColumn2_tabSystem.Text = "L2"
+        Me.gbPhaseColumn2_tabSystem.Location = New System.Drawing.Point(392, 1037)
+        Me.gbPhaseColumn2_tabSystem.Name = "gbPhaseColumn2_tabSystem"
+        Me.gbPhaseColumn2_tabSystem.Size = New System.Drawing.Size(378, 132)
+        Me.gbPhaseColumn2_tabSystem.TabIndex = 84
         '
-        'gbPhaseColumn2_tabMultiPhaseData
+        'gbPhaseColumn4_tabIoBattery
         '
-        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L2)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L2)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.Label1172)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.Label1173)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Text = "L2"
-        Me.gbPhaseColumn2_tabMultiPhaseData.Location = New System.Drawing.Point(336, 463)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Name = "gbPhaseColumn2_tabMultiPhaseData"
-        Me.gbPhaseColumn2_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
-        Me.gbPhaseColumn2_tabMultiPhaseData.TabIndex = 58
+        Me.gbPhaseColumn4_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L4)
+        Me.gbPhaseColumn4_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L4)
+        Me.gbPhaseColumn4_tabIoBattery.Text = "L4"
+        Me.gbPhaseColumn4_tabIoBattery.Location = New System.Drawing.Point(1164, 130)
+        Me.gbPhaseColumn4_tabIoBattery.Name = "gbPhaseColumn4_tabIoBattery"
+        Me.gbPhaseColumn4_tabIoBattery.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn4_tabIoBattery.TabIndex = 24
         '
-        'gbPhaseColumn1_TabShunts
+        'gbPhaseColumn4_tabSystem
         '
-        Me.gbPhaseColumn1_TabShunts.Controls.Add(Me.gbShunt1)
-        Me.gbPhaseColumn1_TabShunts.Controls.Add(Me.gbShunt2)
-        Me.gbPhaseColumn1_TabShunts.Text = "L1"
-        Me.gbPhaseColumn1_TabShunts.Location = New System.Drawing.Point(6, 6)
-        Me.gbPhaseColumn1_TabShunts.Name = "gbPhaseColumn1_TabShunts"
-        Me.gbPhaseColumn1_TabShunts.Size = New System.Drawing.Size(458, 236)
-        Me.gbPhaseColumn1_TabShunts.TabIndex = 1
-        '
-        'gbPhaseColumn1_tabAC_Source
-        '
-        Me.gbPhaseColumn1_tabAC_Source.Controls.Add(Me.cbRemoteAcInputContactor)
-        Me.gbPhaseColumn1_tabAC_Source.Controls.Add(Me.Label259)
-        Me.gbPhaseColumn1_tabAC_Source.Text = "L1"
-        Me.gbPhaseColumn1_tabAC_Source.Location = New System.Drawing.Point(6, 394)
-        Me.gbPhaseColumn1_tabAC_Source.Name = "gbPhaseColumn1_tabAC_Source"
-        Me.gbPhaseColumn1_tabAC_Source.Size = New System.Drawing.Size(362, 52)
-        Me.gbPhaseColumn1_tabAC_Source.TabIndex = 62
+        Me.gbPhaseColumn4_tabSystem.Controls.Add(Me.gbStringInverter_L4)
+        Me.gbPhaseColumn4_tabSystem.Text = "L4"
+        Me.gbPhaseColumn4_tabSystem.Location = New System.Drawing.Point(1164, 1037)
+        Me.gbPhaseColumn4_tabSystem.Name = "gbPhaseColumn4_tabSystem"
+        Me.gbPhaseColumn4_tabSystem.Size = New System.Drawing.Size(378, 132)
+        Me.gbPhaseColumn4_tabSystem.TabIndex = 85
         '
         'gbPhaseColumn4_tabMultiPhaseData
         '
@@ -26517,17 +26396,7 @@ Partial Class fclsMain
         Me.gbPhaseColumn4_tabMultiPhaseData.Location = New System.Drawing.Point(996, 463)
         Me.gbPhaseColumn4_tabMultiPhaseData.Name = "gbPhaseColumn4_tabMultiPhaseData"
         Me.gbPhaseColumn4_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
-        Me.gbPhaseColumn4_tabMultiPhaseData.TabIndex = 59
-        '
-        'gbPhaseColumn4_TabShunts
-        '
-        Me.gbPhaseColumn4_TabShunts.Controls.Add(Me.gbShunt1_L4)
-        Me.gbPhaseColumn4_TabShunts.Controls.Add(Me.gbShunt2_L4)
-        Me.gbPhaseColumn4_TabShunts.Text = "L4"
-        Me.gbPhaseColumn4_TabShunts.Location = New System.Drawing.Point(1244, 6)
-        Me.gbPhaseColumn4_TabShunts.Name = "gbPhaseColumn4_TabShunts"
-        Me.gbPhaseColumn4_TabShunts.Size = New System.Drawing.Size(378, 236)
-        Me.gbPhaseColumn4_TabShunts.TabIndex = 2
+        Me.gbPhaseColumn4_tabMultiPhaseData.TabIndex = 58
         '
         'gbPhaseColumn3_TabShunts
         '
@@ -26537,19 +26406,175 @@ Partial Class fclsMain
         Me.gbPhaseColumn3_TabShunts.Location = New System.Drawing.Point(858, 6)
         Me.gbPhaseColumn3_TabShunts.Name = "gbPhaseColumn3_TabShunts"
         Me.gbPhaseColumn3_TabShunts.Size = New System.Drawing.Size(378, 236)
-        Me.gbPhaseColumn3_TabShunts.TabIndex = 3
+        Me.gbPhaseColumn3_TabShunts.TabIndex = 2
         '
-        'gbPhaseColumn2_tabIoSchedule
+        'gbPhaseColumn4_tabInverter
         '
-        Me.gbPhaseColumn2_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L2)
-        Me.gbPhaseColumn2_tabIoSchedule.Text = "L2"
-        Me.gbPhaseColumn2_tabIoSchedule.Location = New System.Drawing.Point(392, 154)
-        Me.gbPhaseColumn2_tabIoSchedule.Name = "gbPhaseColumn2_tabIoSchedule"
-        Me.gbPhaseColumn2_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
-        Me.gbPhaseColumn2_tabIoSchedule.TabIndex = 19
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L4)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbPort2Baudrate_L4)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L4)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label160)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label161)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label162)
+        Me.gbPhaseColumn4_tabInverter.Text = "L4"
+        Me.gbPhaseColumn4_tabInverter.Location = New System.Drawing.Point(1116, 610)
+        Me.gbPhaseColumn4_tabInverter.Name = "gbPhaseColumn4_tabInverter"
+        Me.gbPhaseColumn4_tabInverter.Size = New System.Drawing.Size(362, 100)
+        Me.gbPhaseColumn4_tabInverter.TabIndex = 45
+        '
+        'gbPhaseColumn2_TabShunts
+        '
+        Me.gbPhaseColumn2_TabShunts.Controls.Add(Me.gbShunt1_L2)
+        Me.gbPhaseColumn2_TabShunts.Controls.Add(Me.gbShunt2_L2)
+        Me.gbPhaseColumn2_TabShunts.Text = "L2"
+        Me.gbPhaseColumn2_TabShunts.Location = New System.Drawing.Point(472, 6)
+        Me.gbPhaseColumn2_TabShunts.Name = "gbPhaseColumn2_TabShunts"
+        Me.gbPhaseColumn2_TabShunts.Size = New System.Drawing.Size(378, 236)
+        Me.gbPhaseColumn2_TabShunts.TabIndex = 3
+        '
+        'gbPhaseColumn1_tabIoSchedule
+        '
+        Me.gbPhaseColumn1_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput)
+        Me.gbPhaseColumn1_tabIoSchedule.Text = "L1"
+        Me.gbPhaseColumn1_tabIoSchedule.Location = New System.Drawing.Point(6, 6)
+        Me.gbPhaseColumn1_tabIoSchedule.Name = "gbPhaseColumn1_tabIoSchedule"
+        Me.gbPhaseColumn1_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
+        Me.gbPhaseColumn1_tabIoSchedule.TabIndex = 3
+        '
+        'gbPhaseColumn2_tabMultiPhaseData
+        '
+        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L2)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L2)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.Label1172)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.Label1173)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Text = "L2"
+        Me.gbPhaseColumn2_tabMultiPhaseData.Location = New System.Drawing.Point(336, 463)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Name = "gbPhaseColumn2_tabMultiPhaseData"
+        Me.gbPhaseColumn2_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
+        Me.gbPhaseColumn2_tabMultiPhaseData.TabIndex = 59
+        '
+        'gbPhaseColumn1_tabInverter
+        '
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbPort2DTRDCD)
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbPort2Baudrate)
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L1)
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label151)
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label152)
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label153)
+        Me.gbPhaseColumn1_tabInverter.Text = "L1"
+        Me.gbPhaseColumn1_tabInverter.Location = New System.Drawing.Point(6, 610)
+        Me.gbPhaseColumn1_tabInverter.Name = "gbPhaseColumn1_tabInverter"
+        Me.gbPhaseColumn1_tabInverter.Size = New System.Drawing.Size(362, 100)
+        Me.gbPhaseColumn1_tabInverter.TabIndex = 46
+        '
+        'gbPhaseColumn3_tabIoControl
+        '
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbBackupSelectOutput_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.gbAnalogControl_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.gbACLoadOutputs_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.lblAcSourceInToleranceOutput_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.lblBackupSelectOutput_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label482)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label483)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label484)
+        Me.gbPhaseColumn3_tabIoControl.Text = "L3"
+        Me.gbPhaseColumn3_tabIoControl.Location = New System.Drawing.Point(778, 250)
+        Me.gbPhaseColumn3_tabIoControl.Name = "gbPhaseColumn3_tabIoControl"
+        Me.gbPhaseColumn3_tabIoControl.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn3_tabIoControl.TabIndex = 38
+        '
+        'gbPhaseColumn1_tabIoControl
+        '
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbBackupSelectOutput)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.lblAcCoupledAlarmOutput)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.gbAnalogControl)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.gbACLoadOutputs)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.Label459)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.Label460)
+        Me.gbPhaseColumn1_tabIoControl.Text = "L1"
+        Me.gbPhaseColumn1_tabIoControl.Location = New System.Drawing.Point(6, 250)
+        Me.gbPhaseColumn1_tabIoControl.Name = "gbPhaseColumn1_tabIoControl"
+        Me.gbPhaseColumn1_tabIoControl.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn1_tabIoControl.TabIndex = 39
+        '
+        'gbPhaseColumn4_tabIoControl
+        '
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput_L4)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.cbBackupSelectOutput_L4)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput_L4)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.gbAnalogControl_L4)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.gbACLoadOutputs_L4)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.lblAcSourceInToleranceOutput_L4)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.lblBackupSelectOutput_L4)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.Label494)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.Label495)
+        Me.gbPhaseColumn4_tabIoControl.Controls.Add(Me.Label496)
+        Me.gbPhaseColumn4_tabIoControl.Text = "L4"
+        Me.gbPhaseColumn4_tabIoControl.Location = New System.Drawing.Point(1164, 250)
+        Me.gbPhaseColumn4_tabIoControl.Name = "gbPhaseColumn4_tabIoControl"
+        Me.gbPhaseColumn4_tabIoControl.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn4_tabIoControl.TabIndex = 40
+        '
+        'gbPhaseColumn2_tabIoBattery
+        '
+        Me.gbPhaseColumn2_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L2)
+        Me.gbPhaseColumn2_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L2)
+        Me.gbPhaseColumn2_tabIoBattery.Text = "L2"
+        Me.gbPhaseColumn2_tabIoBattery.Location = New System.Drawing.Point(392, 130)
+        Me.gbPhaseColumn2_tabIoBattery.Name = "gbPhaseColumn2_tabIoBattery"
+        Me.gbPhaseColumn2_tabIoBattery.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn2_tabIoBattery.TabIndex = 25
+        '
+        'gbPhaseColumn3_tabACSourceMain
+        '
+        Me.gbPhaseColumn3_tabACSourceMain.Controls.Add(Me.cbRemoteAcInputContactor_L3)
+        Me.gbPhaseColumn3_tabACSourceMain.Controls.Add(Me.lblRemoteAcInputContactor_L3)
+        Me.gbPhaseColumn3_tabACSourceMain.Controls.Add(Me.Label433)
+        Me.gbPhaseColumn3_tabACSourceMain.Text = "L3"
+        Me.gbPhaseColumn3_tabACSourceMain.Location = New System.Drawing.Point(746, 394)
+        Me.gbPhaseColumn3_tabACSourceMain.Name = "gbPhaseColumn3_tabACSourceMain"
+        Me.gbPhaseColumn3_tabACSourceMain.Size = New System.Drawing.Size(362, 52)
+        Me.gbPhaseColumn3_tabACSourceMain.TabIndex = 59
+        '
+        'gbPhaseColumn2_tabACSourceMain
+        '
+        Me.gbPhaseColumn2_tabACSourceMain.Controls.Add(Me.cbRemoteAcInputContactor_L2)
+        Me.gbPhaseColumn2_tabACSourceMain.Controls.Add(Me.lblRemoteAcInputContactor_L2)
+        Me.gbPhaseColumn2_tabACSourceMain.Controls.Add(Me.Label432)
+        Me.gbPhaseColumn2_tabACSourceMain.Text = "L2"
+        Me.gbPhaseColumn2_tabACSourceMain.Location = New System.Drawing.Point(376, 394)
+        Me.gbPhaseColumn2_tabACSourceMain.Name = "gbPhaseColumn2_tabACSourceMain"
+        Me.gbPhaseColumn2_tabACSourceMain.Size = New System.Drawing.Size(362, 52)
+        Me.gbPhaseColumn2_tabACSourceMain.TabIndex = 60
+        '
+        'gbPhaseColumn1_tabACSourceMain
+        '
+        Me.gbPhaseColumn1_tabACSourceMain.Controls.Add(Me.cbRemoteAcInputContactor)
+        Me.gbPhaseColumn1_tabACSourceMain.Controls.Add(Me.Label431)
+        Me.gbPhaseColumn1_tabACSourceMain.Text = "L1"
+        Me.gbPhaseColumn1_tabACSourceMain.Location = New System.Drawing.Point(6, 394)
+        Me.gbPhaseColumn1_tabACSourceMain.Name = "gbPhaseColumn1_tabACSourceMain"
+        Me.gbPhaseColumn1_tabACSourceMain.Size = New System.Drawing.Size(362, 52)
+        Me.gbPhaseColumn1_tabACSourceMain.TabIndex = 61
+        '
+        'gbPhaseColumn4_tabACSourceMain
+        '
+        Me.gbPhaseColumn4_tabACSourceMain.Controls.Add(Me.cbRemoteAcInputContactor_L4)
+        Me.gbPhaseColumn4_tabACSourceMain.Controls.Add(Me.lblRemoteAcInputContactor_L4)
+        Me.gbPhaseColumn4_tabACSourceMain.Controls.Add(Me.Label434)
+        Me.gbPhaseColumn4_tabACSourceMain.Text = "L4"
+        Me.gbPhaseColumn4_tabACSourceMain.Location = New System.Drawing.Point(1116, 394)
+        Me.gbPhaseColumn4_tabACSourceMain.Name = "gbPhaseColumn4_tabACSourceMain"
+        Me.gbPhaseColumn4_tabACSourceMain.Size = New System.Drawing.Size(362, 52)
+        Me.gbPhaseColumn4_tabACSourceMain.TabIndex = 62
         '
         'Label1
         '
+        Me.Label1.BackColor = System.Drawing.Color.Transparent
         Me.Label1.Location = New System.Drawing.Point(14, 68)
         Me.Label1.Name = "Label1"
         Me.Label1.Size = New System.Drawing.Size(64, 30)
@@ -26557,6 +26582,7 @@ Partial Class fclsMain
         '
         'Label2
         '
+        Me.Label2.BackColor = System.Drawing.Color.Transparent
         Me.Label2.Location = New System.Drawing.Point(82, 68)
         Me.Label2.Name = "Label2"
         Me.Label2.Size = New System.Drawing.Size(64, 30)
@@ -26564,6 +26590,7 @@ Partial Class fclsMain
         '
         'Label3
         '
+        Me.Label3.BackColor = System.Drawing.Color.Transparent
         Me.Label3.Location = New System.Drawing.Point(150, 68)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(64, 30)
@@ -26571,6 +26598,7 @@ Partial Class fclsMain
         '
         'Label4
         '
+        Me.Label4.BackColor = System.Drawing.Color.Transparent
         Me.Label4.Location = New System.Drawing.Point(218, 68)
         Me.Label4.Name = "Label4"
         Me.Label4.Size = New System.Drawing.Size(64, 30)
@@ -26578,6 +26606,7 @@ Partial Class fclsMain
         '
         'Label5
         '
+        Me.Label5.BackColor = System.Drawing.Color.Transparent
         Me.Label5.Location = New System.Drawing.Point(286, 68)
         Me.Label5.Name = "Label5"
         Me.Label5.Size = New System.Drawing.Size(64, 30)
@@ -26585,6 +26614,7 @@ Partial Class fclsMain
         '
         'Label6
         '
+        Me.Label6.BackColor = System.Drawing.Color.Transparent
         Me.Label6.Location = New System.Drawing.Point(354, 68)
         Me.Label6.Name = "Label6"
         Me.Label6.Size = New System.Drawing.Size(64, 30)
@@ -26592,6 +26622,7 @@ Partial Class fclsMain
         '
         'Label7
         '
+        Me.Label7.BackColor = System.Drawing.Color.Transparent
         Me.Label7.Location = New System.Drawing.Point(422, 68)
         Me.Label7.Name = "Label7"
         Me.Label7.Size = New System.Drawing.Size(64, 30)
@@ -26599,6 +26630,7 @@ Partial Class fclsMain
         '
         'Label8
         '
+        Me.Label8.BackColor = System.Drawing.Color.Transparent
         Me.Label8.Location = New System.Drawing.Point(490, 68)
         Me.Label8.Name = "Label8"
         Me.Label8.Size = New System.Drawing.Size(64, 30)
@@ -26606,6 +26638,7 @@ Partial Class fclsMain
         '
         'Label9
         '
+        Me.Label9.BackColor = System.Drawing.Color.Transparent
         Me.Label9.Location = New System.Drawing.Point(558, 68)
         Me.Label9.Name = "Label9"
         Me.Label9.Size = New System.Drawing.Size(64, 30)
@@ -26613,6 +26646,7 @@ Partial Class fclsMain
         '
         'Label10
         '
+        Me.Label10.BackColor = System.Drawing.Color.Transparent
         Me.Label10.Location = New System.Drawing.Point(626, 68)
         Me.Label10.Name = "Label10"
         Me.Label10.Size = New System.Drawing.Size(64, 30)
@@ -26620,6 +26654,7 @@ Partial Class fclsMain
         '
         'Label11
         '
+        Me.Label11.BackColor = System.Drawing.Color.Transparent
         Me.Label11.Location = New System.Drawing.Point(694, 68)
         Me.Label11.Name = "Label11"
         Me.Label11.Size = New System.Drawing.Size(64, 30)
@@ -26627,6 +26662,7 @@ Partial Class fclsMain
         '
         'Label12
         '
+        Me.Label12.BackColor = System.Drawing.Color.Transparent
         Me.Label12.Location = New System.Drawing.Point(14, 158)
         Me.Label12.Name = "Label12"
         Me.Label12.Size = New System.Drawing.Size(64, 30)
@@ -26634,6 +26670,7 @@ Partial Class fclsMain
         '
         'Label13
         '
+        Me.Label13.BackColor = System.Drawing.Color.Transparent
         Me.Label13.Location = New System.Drawing.Point(82, 158)
         Me.Label13.Name = "Label13"
         Me.Label13.Size = New System.Drawing.Size(64, 30)
@@ -26641,6 +26678,7 @@ Partial Class fclsMain
         '
         'Label14
         '
+        Me.Label14.BackColor = System.Drawing.Color.Transparent
         Me.Label14.Location = New System.Drawing.Point(150, 158)
         Me.Label14.Name = "Label14"
         Me.Label14.Size = New System.Drawing.Size(64, 30)
@@ -26648,6 +26686,7 @@ Partial Class fclsMain
         '
         'Label15
         '
+        Me.Label15.BackColor = System.Drawing.Color.Transparent
         Me.Label15.Location = New System.Drawing.Point(218, 158)
         Me.Label15.Name = "Label15"
         Me.Label15.Size = New System.Drawing.Size(64, 30)
@@ -26655,6 +26694,7 @@ Partial Class fclsMain
         '
         'Label16
         '
+        Me.Label16.BackColor = System.Drawing.Color.Transparent
         Me.Label16.Location = New System.Drawing.Point(286, 158)
         Me.Label16.Name = "Label16"
         Me.Label16.Size = New System.Drawing.Size(64, 30)
@@ -26662,6 +26702,7 @@ Partial Class fclsMain
         '
         'Label17
         '
+        Me.Label17.BackColor = System.Drawing.Color.Transparent
         Me.Label17.Location = New System.Drawing.Point(354, 158)
         Me.Label17.Name = "Label17"
         Me.Label17.Size = New System.Drawing.Size(64, 30)
@@ -26669,6 +26710,7 @@ Partial Class fclsMain
         '
         'Label18
         '
+        Me.Label18.BackColor = System.Drawing.Color.Transparent
         Me.Label18.Location = New System.Drawing.Point(422, 158)
         Me.Label18.Name = "Label18"
         Me.Label18.Size = New System.Drawing.Size(64, 30)
@@ -26676,6 +26718,7 @@ Partial Class fclsMain
         '
         'Label19
         '
+        Me.Label19.BackColor = System.Drawing.Color.Transparent
         Me.Label19.Location = New System.Drawing.Point(490, 158)
         Me.Label19.Name = "Label19"
         Me.Label19.Size = New System.Drawing.Size(64, 30)
@@ -26683,6 +26726,7 @@ Partial Class fclsMain
         '
         'Label20
         '
+        Me.Label20.BackColor = System.Drawing.Color.Transparent
         Me.Label20.Location = New System.Drawing.Point(558, 158)
         Me.Label20.Name = "Label20"
         Me.Label20.Size = New System.Drawing.Size(64, 30)
@@ -26690,6 +26734,7 @@ Partial Class fclsMain
         '
         'Label21
         '
+        Me.Label21.BackColor = System.Drawing.Color.Transparent
         Me.Label21.Location = New System.Drawing.Point(626, 158)
         Me.Label21.Name = "Label21"
         Me.Label21.Size = New System.Drawing.Size(64, 30)
@@ -26697,6 +26742,7 @@ Partial Class fclsMain
         '
         'Label22
         '
+        Me.Label22.BackColor = System.Drawing.Color.Transparent
         Me.Label22.Location = New System.Drawing.Point(694, 158)
         Me.Label22.Name = "Label22"
         Me.Label22.Size = New System.Drawing.Size(64, 30)
@@ -26704,6 +26750,7 @@ Partial Class fclsMain
         '
         'Label23
         '
+        Me.Label23.BackColor = System.Drawing.Color.Transparent
         Me.Label23.Location = New System.Drawing.Point(150, 272)
         Me.Label23.Name = "Label23"
         Me.Label23.Size = New System.Drawing.Size(100, 17)
@@ -26711,6 +26758,7 @@ Partial Class fclsMain
         '
         'Label24
         '
+        Me.Label24.BackColor = System.Drawing.Color.Transparent
         Me.Label24.Location = New System.Drawing.Point(330, 272)
         Me.Label24.Name = "Label24"
         Me.Label24.Size = New System.Drawing.Size(100, 17)
@@ -26718,6 +26766,7 @@ Partial Class fclsMain
         '
         'Label25
         '
+        Me.Label25.BackColor = System.Drawing.Color.Transparent
         Me.Label25.Location = New System.Drawing.Point(510, 272)
         Me.Label25.Name = "Label25"
         Me.Label25.Size = New System.Drawing.Size(100, 17)
@@ -28352,2660 +28401,2660 @@ Partial Class fclsMain
         Me.Label258.Location = New System.Drawing.Point(8, 23)
         Me.Label258.Name = "Label258"
         Me.Label258.Size = New System.Drawing.Size(186, 17)
-        Me.Label258.Text = "Disable Source Pre Trip"
+        Me.Label258.Text = "AC Charger Lockout Schedule 1"
         '
         'Label259
         '
-        Me.Label259.Location = New System.Drawing.Point(8, 23)
+        Me.Label259.Location = New System.Drawing.Point(8, 47)
         Me.Label259.Name = "Label259"
         Me.Label259.Size = New System.Drawing.Size(186, 17)
-        Me.Label259.Text = "Remote AC Input Contactor"
+        Me.Label259.Text = "AC Charger Lockout Schedule 1 Day"
         '
         'Label260
         '
-        Me.Label260.Location = New System.Drawing.Point(8, 23)
+        Me.Label260.Location = New System.Drawing.Point(8, 71)
         Me.Label260.Name = "Label260"
         Me.Label260.Size = New System.Drawing.Size(186, 17)
-        Me.Label260.Text = "Remote AC Input Contactor (L 2)"
+        Me.Label260.Text = "AC Charger Lockout Schedule 1 Start Time"
         '
         'Label261
         '
-        Me.Label261.Location = New System.Drawing.Point(8, 23)
+        Me.Label261.Location = New System.Drawing.Point(8, 95)
         Me.Label261.Name = "Label261"
         Me.Label261.Size = New System.Drawing.Size(186, 17)
-        Me.Label261.Text = "Remote AC Input Contactor (L 3)"
+        Me.Label261.Text = "AC Charger Lockout Schedule 1 Stop Time"
         '
         'Label262
         '
-        Me.Label262.Location = New System.Drawing.Point(8, 23)
+        Me.Label262.Location = New System.Drawing.Point(8, 119)
         Me.Label262.Name = "Label262"
         Me.Label262.Size = New System.Drawing.Size(186, 17)
-        Me.Label262.Text = "Remote AC Input Contactor (L 4)"
+        Me.Label262.Text = "AC Charger Lockout Schedule 2"
         '
         'Label263
         '
-        Me.Label263.Location = New System.Drawing.Point(6, 9)
+        Me.Label263.Location = New System.Drawing.Point(8, 143)
         Me.Label263.Name = "Label263"
         Me.Label263.Size = New System.Drawing.Size(186, 17)
-        Me.Label263.Text = "External Contactor CT"
+        Me.Label263.Text = "AC Charger Lockout Schedule 2 Day"
         '
         'Label264
         '
-        Me.Label264.Location = New System.Drawing.Point(6, 33)
+        Me.Label264.Location = New System.Drawing.Point(366, 23)
         Me.Label264.Name = "Label264"
         Me.Label264.Size = New System.Drawing.Size(186, 17)
-        Me.Label264.Text = "External CT Ratio"
+        Me.Label264.Text = "AC Charger Lockout Schedule 2 Start Time"
         '
         'Label265
         '
-        Me.Label265.Location = New System.Drawing.Point(6, 105)
+        Me.Label265.Location = New System.Drawing.Point(366, 47)
         Me.Label265.Name = "Label265"
         Me.Label265.Size = New System.Drawing.Size(186, 17)
-        Me.Label265.Text = "ACV Min"
+        Me.Label265.Text = "AC Charger Lockout Schedule 2 Stop Time"
         '
         'Label266
         '
-        Me.Label266.Location = New System.Drawing.Point(6, 129)
+        Me.Label266.Location = New System.Drawing.Point(366, 71)
         Me.Label266.Name = "Label266"
         Me.Label266.Size = New System.Drawing.Size(186, 17)
-        Me.Label266.Text = "ACV Max"
+        Me.Label266.Text = "AC Charger Lockout Schedule 3"
         '
         'Label267
         '
-        Me.Label267.Location = New System.Drawing.Point(6, 153)
+        Me.Label267.Location = New System.Drawing.Point(366, 95)
         Me.Label267.Name = "Label267"
         Me.Label267.Size = New System.Drawing.Size(186, 17)
-        Me.Label267.Text = "AC Freq Min"
+        Me.Label267.Text = "AC Charger Lockout Schedule 3 Day"
         '
         'Label268
         '
-        Me.Label268.Location = New System.Drawing.Point(6, 177)
+        Me.Label268.Location = New System.Drawing.Point(366, 119)
         Me.Label268.Name = "Label268"
         Me.Label268.Size = New System.Drawing.Size(186, 17)
-        Me.Label268.Text = "AC Freq Max"
+        Me.Label268.Text = "AC Charger Lockout Schedule 3 Start Time"
         '
         'Label269
         '
-        Me.Label269.Location = New System.Drawing.Point(6, 201)
+        Me.Label269.Location = New System.Drawing.Point(366, 143)
         Me.Label269.Name = "Label269"
         Me.Label269.Size = New System.Drawing.Size(186, 17)
-        Me.Label269.Text = "Grid Fail Backup Enable"
+        Me.Label269.Text = "AC Charger Lockout Schedule 3 Stop Time"
         '
         'Label270
         '
-        Me.Label270.Location = New System.Drawing.Point(6, 225)
+        Me.Label270.Location = New System.Drawing.Point(724, 23)
         Me.Label270.Name = "Label270"
         Me.Label270.Size = New System.Drawing.Size(186, 17)
-        Me.Label270.Text = "Alternative ACV Min"
+        Me.Label270.Text = "AC Charger Lockout Schedule 4"
         '
         'Label271
         '
-        Me.Label271.Location = New System.Drawing.Point(6, 249)
+        Me.Label271.Location = New System.Drawing.Point(724, 47)
         Me.Label271.Name = "Label271"
         Me.Label271.Size = New System.Drawing.Size(186, 17)
-        Me.Label271.Text = "Alternative ACV Max"
+        Me.Label271.Text = "AC Charger Lockout Schedule 4 Day"
         '
         'Label272
         '
-        Me.Label272.Location = New System.Drawing.Point(6, 273)
+        Me.Label272.Location = New System.Drawing.Point(724, 71)
         Me.Label272.Name = "Label272"
         Me.Label272.Size = New System.Drawing.Size(186, 17)
-        Me.Label272.Text = "Alternative AC Freq Min"
+        Me.Label272.Text = "AC Charger Lockout Schedule 4 Start Time"
         '
         'Label273
         '
-        Me.Label273.Location = New System.Drawing.Point(6, 297)
+        Me.Label273.Location = New System.Drawing.Point(724, 95)
         Me.Label273.Name = "Label273"
         Me.Label273.Size = New System.Drawing.Size(186, 17)
-        Me.Label273.Text = "Alternative AC Freq Max"
+        Me.Label273.Text = "AC Charger Lockout Schedule 4 Stop Time"
         '
         'Label274
         '
-        Me.Label274.Location = New System.Drawing.Point(444, 57)
+        Me.Label274.Location = New System.Drawing.Point(6, 9)
         Me.Label274.Name = "Label274"
         Me.Label274.Size = New System.Drawing.Size(186, 17)
-        Me.Label274.Text = "ACV Min Connect"
+        Me.Label274.Text = "AC Input Charge Alert"
         '
         'Label275
         '
-        Me.Label275.Location = New System.Drawing.Point(444, 81)
+        Me.Label275.Location = New System.Drawing.Point(6, 33)
         Me.Label275.Name = "Label275"
         Me.Label275.Size = New System.Drawing.Size(186, 17)
-        Me.Label275.Text = "ACV Max Connect"
+        Me.Label275.Text = "Primary Max Power"
         '
         'Label276
         '
-        Me.Label276.Location = New System.Drawing.Point(444, 105)
+        Me.Label276.Location = New System.Drawing.Point(6, 57)
         Me.Label276.Name = "Label276"
         Me.Label276.Size = New System.Drawing.Size(186, 17)
-        Me.Label276.Text = "AC Freq Min Connect"
+        Me.Label276.Text = "Primary Max Power Units"
         '
         'Label277
         '
-        Me.Label277.Location = New System.Drawing.Point(444, 129)
+        Me.Label277.Location = New System.Drawing.Point(6, 81)
         Me.Label277.Name = "Label277"
         Me.Label277.Size = New System.Drawing.Size(186, 17)
-        Me.Label277.Text = "AC Freq Max Connect"
+        Me.Label277.Text = "Alternate Max Power"
         '
         'Label278
         '
-        Me.Label278.Location = New System.Drawing.Point(8, 23)
+        Me.Label278.Location = New System.Drawing.Point(6, 105)
         Me.Label278.Name = "Label278"
         Me.Label278.Size = New System.Drawing.Size(186, 17)
-        Me.Label278.Text = "AC Charger Lockout Schedule 1"
+        Me.Label278.Text = "Alternate Max Power Units"
         '
         'Label279
         '
-        Me.Label279.Location = New System.Drawing.Point(8, 47)
+        Me.Label279.Location = New System.Drawing.Point(6, 129)
         Me.Label279.Name = "Label279"
         Me.Label279.Size = New System.Drawing.Size(186, 17)
-        Me.Label279.Text = "AC Charger Lockout Schedule 1 Day"
+        Me.Label279.Text = "AC Input Lockout"
         '
         'Label280
         '
-        Me.Label280.Location = New System.Drawing.Point(8, 71)
+        Me.Label280.Location = New System.Drawing.Point(6, 153)
         Me.Label280.Name = "Label280"
         Me.Label280.Size = New System.Drawing.Size(186, 17)
-        Me.Label280.Text = "AC Charger Lockout Schedule 1 Start Time"
+        Me.Label280.Text = "AC Input Start Time"
         '
         'Label281
         '
-        Me.Label281.Location = New System.Drawing.Point(8, 95)
+        Me.Label281.Location = New System.Drawing.Point(6, 177)
         Me.Label281.Name = "Label281"
         Me.Label281.Size = New System.Drawing.Size(186, 17)
-        Me.Label281.Text = "AC Charger Lockout Schedule 1 Stop Time"
+        Me.Label281.Text = "AC Input Stop Time"
         '
         'Label282
         '
-        Me.Label282.Location = New System.Drawing.Point(8, 119)
+        Me.Label282.Location = New System.Drawing.Point(6, 201)
         Me.Label282.Name = "Label282"
         Me.Label282.Size = New System.Drawing.Size(186, 17)
-        Me.Label282.Text = "AC Charger Lockout Schedule 2"
+        Me.Label282.Text = "AC Input Schedule 1"
         '
         'Label283
         '
-        Me.Label283.Location = New System.Drawing.Point(8, 143)
+        Me.Label283.Location = New System.Drawing.Point(364, 9)
         Me.Label283.Name = "Label283"
         Me.Label283.Size = New System.Drawing.Size(186, 17)
-        Me.Label283.Text = "AC Charger Lockout Schedule 2 Day"
+        Me.Label283.Text = "AC Input Schedule 1 Power"
         '
         'Label284
         '
-        Me.Label284.Location = New System.Drawing.Point(366, 23)
+        Me.Label284.Location = New System.Drawing.Point(364, 33)
         Me.Label284.Name = "Label284"
         Me.Label284.Size = New System.Drawing.Size(186, 17)
-        Me.Label284.Text = "AC Charger Lockout Schedule 2 Start Time"
+        Me.Label284.Text = "AC Input Schedule 1 Day"
         '
         'Label285
         '
-        Me.Label285.Location = New System.Drawing.Point(366, 47)
+        Me.Label285.Location = New System.Drawing.Point(364, 57)
         Me.Label285.Name = "Label285"
         Me.Label285.Size = New System.Drawing.Size(186, 17)
-        Me.Label285.Text = "AC Charger Lockout Schedule 2 Stop Time"
+        Me.Label285.Text = "AC Input Schedule 1 Start Time"
         '
         'Label286
         '
-        Me.Label286.Location = New System.Drawing.Point(366, 71)
+        Me.Label286.Location = New System.Drawing.Point(364, 81)
         Me.Label286.Name = "Label286"
         Me.Label286.Size = New System.Drawing.Size(186, 17)
-        Me.Label286.Text = "AC Charger Lockout Schedule 3"
+        Me.Label286.Text = "AC Input Schedule 1 Stop Time"
         '
         'Label287
         '
-        Me.Label287.Location = New System.Drawing.Point(366, 95)
+        Me.Label287.Location = New System.Drawing.Point(364, 105)
         Me.Label287.Name = "Label287"
         Me.Label287.Size = New System.Drawing.Size(186, 17)
-        Me.Label287.Text = "AC Charger Lockout Schedule 3 Day"
+        Me.Label287.Text = "AC Input Schedule 2"
         '
         'Label288
         '
-        Me.Label288.Location = New System.Drawing.Point(366, 119)
+        Me.Label288.Location = New System.Drawing.Point(364, 129)
         Me.Label288.Name = "Label288"
         Me.Label288.Size = New System.Drawing.Size(186, 17)
-        Me.Label288.Text = "AC Charger Lockout Schedule 3 Start Time"
+        Me.Label288.Text = "AC Input Schedule 2 Power"
         '
         'Label289
         '
-        Me.Label289.Location = New System.Drawing.Point(366, 143)
+        Me.Label289.Location = New System.Drawing.Point(364, 153)
         Me.Label289.Name = "Label289"
         Me.Label289.Size = New System.Drawing.Size(186, 17)
-        Me.Label289.Text = "AC Charger Lockout Schedule 3 Stop Time"
+        Me.Label289.Text = "AC Input Schedule 2 Day"
         '
         'Label290
         '
-        Me.Label290.Location = New System.Drawing.Point(724, 23)
+        Me.Label290.Location = New System.Drawing.Point(364, 177)
         Me.Label290.Name = "Label290"
         Me.Label290.Size = New System.Drawing.Size(186, 17)
-        Me.Label290.Text = "AC Charger Lockout Schedule 4"
+        Me.Label290.Text = "AC Input Schedule 2 Start Time"
         '
         'Label291
         '
-        Me.Label291.Location = New System.Drawing.Point(724, 47)
+        Me.Label291.Location = New System.Drawing.Point(364, 201)
         Me.Label291.Name = "Label291"
         Me.Label291.Size = New System.Drawing.Size(186, 17)
-        Me.Label291.Text = "AC Charger Lockout Schedule 4 Day"
+        Me.Label291.Text = "AC Input Schedule 2 Stop Time"
         '
         'Label292
         '
-        Me.Label292.Location = New System.Drawing.Point(724, 71)
+        Me.Label292.Location = New System.Drawing.Point(722, 9)
         Me.Label292.Name = "Label292"
         Me.Label292.Size = New System.Drawing.Size(186, 17)
-        Me.Label292.Text = "AC Charger Lockout Schedule 4 Start Time"
+        Me.Label292.Text = "AC Input Schedule 3"
         '
         'Label293
         '
-        Me.Label293.Location = New System.Drawing.Point(724, 95)
+        Me.Label293.Location = New System.Drawing.Point(722, 33)
         Me.Label293.Name = "Label293"
         Me.Label293.Size = New System.Drawing.Size(186, 17)
-        Me.Label293.Text = "AC Charger Lockout Schedule 4 Stop Time"
+        Me.Label293.Text = "AC Input Schedule 3 Power"
         '
         'Label294
         '
-        Me.Label294.Location = New System.Drawing.Point(6, 9)
+        Me.Label294.Location = New System.Drawing.Point(722, 57)
         Me.Label294.Name = "Label294"
         Me.Label294.Size = New System.Drawing.Size(186, 17)
-        Me.Label294.Text = "AC Input Charge Alert"
+        Me.Label294.Text = "AC Input Schedule 3 Day"
         '
         'Label295
         '
-        Me.Label295.Location = New System.Drawing.Point(6, 33)
+        Me.Label295.Location = New System.Drawing.Point(722, 81)
         Me.Label295.Name = "Label295"
         Me.Label295.Size = New System.Drawing.Size(186, 17)
-        Me.Label295.Text = "Primary Max Power"
+        Me.Label295.Text = "AC Input Schedule 3 Start Time"
         '
         'Label296
         '
-        Me.Label296.Location = New System.Drawing.Point(6, 57)
+        Me.Label296.Location = New System.Drawing.Point(722, 105)
         Me.Label296.Name = "Label296"
         Me.Label296.Size = New System.Drawing.Size(186, 17)
-        Me.Label296.Text = "Primary Max Power Units"
+        Me.Label296.Text = "AC Input Schedule 3 Stop Time"
         '
         'Label297
         '
-        Me.Label297.Location = New System.Drawing.Point(6, 81)
+        Me.Label297.Location = New System.Drawing.Point(722, 129)
         Me.Label297.Name = "Label297"
         Me.Label297.Size = New System.Drawing.Size(186, 17)
-        Me.Label297.Text = "Alternate Max Power"
+        Me.Label297.Text = "AC Input Schedule 4"
         '
         'Label298
         '
-        Me.Label298.Location = New System.Drawing.Point(6, 105)
+        Me.Label298.Location = New System.Drawing.Point(722, 153)
         Me.Label298.Name = "Label298"
         Me.Label298.Size = New System.Drawing.Size(186, 17)
-        Me.Label298.Text = "Alternate Max Power Units"
+        Me.Label298.Text = "AC Input Schedule 4 Power"
         '
         'Label299
         '
-        Me.Label299.Location = New System.Drawing.Point(6, 129)
+        Me.Label299.Location = New System.Drawing.Point(722, 177)
         Me.Label299.Name = "Label299"
         Me.Label299.Size = New System.Drawing.Size(186, 17)
-        Me.Label299.Text = "AC Input Lockout"
+        Me.Label299.Text = "AC Input Schedule 4 Day"
         '
         'Label300
         '
-        Me.Label300.Location = New System.Drawing.Point(6, 153)
+        Me.Label300.Location = New System.Drawing.Point(722, 201)
         Me.Label300.Name = "Label300"
         Me.Label300.Size = New System.Drawing.Size(186, 17)
-        Me.Label300.Text = "AC Input Start Time"
+        Me.Label300.Text = "AC Input Schedule 4 Start Time"
         '
         'Label301
         '
-        Me.Label301.Location = New System.Drawing.Point(6, 177)
+        Me.Label301.Location = New System.Drawing.Point(722, 225)
         Me.Label301.Name = "Label301"
         Me.Label301.Size = New System.Drawing.Size(186, 17)
-        Me.Label301.Text = "AC Input Stop Time"
+        Me.Label301.Text = "AC Input Schedule 4 Stop Time"
         '
         'Label302
         '
-        Me.Label302.Location = New System.Drawing.Point(6, 201)
+        Me.Label302.Location = New System.Drawing.Point(6, 9)
         Me.Label302.Name = "Label302"
         Me.Label302.Size = New System.Drawing.Size(186, 17)
-        Me.Label302.Text = "AC Input Schedule 1"
+        Me.Label302.Text = "Generator Available"
         '
         'Label303
         '
-        Me.Label303.Location = New System.Drawing.Point(364, 9)
+        Me.Label303.Location = New System.Drawing.Point(6, 33)
         Me.Label303.Name = "Label303"
         Me.Label303.Size = New System.Drawing.Size(186, 17)
-        Me.Label303.Text = "AC Input Schedule 1 Power"
+        Me.Label303.Text = "Generator Minimum Run Time"
         '
         'Label304
         '
-        Me.Label304.Location = New System.Drawing.Point(364, 33)
+        Me.Label304.Location = New System.Drawing.Point(6, 57)
         Me.Label304.Name = "Label304"
         Me.Label304.Size = New System.Drawing.Size(186, 17)
-        Me.Label304.Text = "AC Input Schedule 1 Day"
+        Me.Label304.Text = "Generator Start Delay"
         '
         'Label305
         '
-        Me.Label305.Location = New System.Drawing.Point(364, 57)
+        Me.Label305.Location = New System.Drawing.Point(6, 81)
         Me.Label305.Name = "Label305"
         Me.Label305.Size = New System.Drawing.Size(186, 17)
-        Me.Label305.Text = "AC Input Schedule 1 Start Time"
+        Me.Label305.Text = "Generator Start Time"
         '
         'Label306
         '
-        Me.Label306.Location = New System.Drawing.Point(364, 81)
+        Me.Label306.Location = New System.Drawing.Point(6, 105)
         Me.Label306.Name = "Label306"
         Me.Label306.Size = New System.Drawing.Size(186, 17)
-        Me.Label306.Text = "AC Input Schedule 1 Stop Time"
+        Me.Label306.Text = "Generator Cool Down"
         '
         'Label307
         '
-        Me.Label307.Location = New System.Drawing.Point(364, 105)
+        Me.Label307.Location = New System.Drawing.Point(6, 129)
         Me.Label307.Name = "Label307"
         Me.Label307.Size = New System.Drawing.Size(186, 17)
-        Me.Label307.Text = "AC Input Schedule 2"
+        Me.Label307.Text = "Generator Warm Up"
         '
         'Label308
         '
-        Me.Label308.Location = New System.Drawing.Point(364, 129)
+        Me.Label308.Location = New System.Drawing.Point(6, 153)
         Me.Label308.Name = "Label308"
         Me.Label308.Size = New System.Drawing.Size(186, 17)
-        Me.Label308.Text = "AC Input Schedule 2 Power"
+        Me.Label308.Text = "Generator Wait External AC Time"
         '
         'Label309
         '
-        Me.Label309.Location = New System.Drawing.Point(364, 153)
+        Me.Label309.Location = New System.Drawing.Point(364, 9)
         Me.Label309.Name = "Label309"
         Me.Label309.Size = New System.Drawing.Size(186, 17)
-        Me.Label309.Text = "AC Input Schedule 2 Day"
+        Me.Label309.Text = "Generator Control"
         '
         'Label310
         '
-        Me.Label310.Location = New System.Drawing.Point(364, 177)
+        Me.Label310.Location = New System.Drawing.Point(364, 33)
         Me.Label310.Name = "Label310"
         Me.Label310.Size = New System.Drawing.Size(186, 17)
-        Me.Label310.Text = "AC Input Schedule 2 Start Time"
+        Me.Label310.Text = "Generic AC Coupling"
         '
         'Label311
         '
-        Me.Label311.Location = New System.Drawing.Point(364, 201)
+        Me.Label311.Location = New System.Drawing.Point(364, 57)
         Me.Label311.Name = "Label311"
         Me.Label311.Size = New System.Drawing.Size(186, 17)
-        Me.Label311.Text = "AC Input Schedule 2 Stop Time"
+        Me.Label311.Text = "Generation Management Mode"
         '
         'Label312
         '
-        Me.Label312.Location = New System.Drawing.Point(722, 9)
+        Me.Label312.Location = New System.Drawing.Point(364, 129)
         Me.Label312.Name = "Label312"
         Me.Label312.Size = New System.Drawing.Size(186, 17)
-        Me.Label312.Text = "AC Input Schedule 3"
+        Me.Label312.Text = "Generation Management Minimum SoC"
         '
         'Label313
         '
-        Me.Label313.Location = New System.Drawing.Point(722, 33)
+        Me.Label313.Location = New System.Drawing.Point(364, 153)
         Me.Label313.Name = "Label313"
         Me.Label313.Size = New System.Drawing.Size(186, 17)
-        Me.Label313.Text = "AC Input Schedule 3 Power"
+        Me.Label313.Text = "Generation Management Maximum Export Power"
         '
         'Label314
         '
-        Me.Label314.Location = New System.Drawing.Point(722, 57)
+        Me.Label314.Location = New System.Drawing.Point(6, 9)
         Me.Label314.Name = "Label314"
         Me.Label314.Size = New System.Drawing.Size(186, 17)
-        Me.Label314.Text = "AC Input Schedule 3 Day"
+        Me.Label314.Text = "Low So C To Start Gen"
         '
         'Label315
         '
-        Me.Label315.Location = New System.Drawing.Point(722, 81)
+        Me.Label315.Location = New System.Drawing.Point(6, 33)
         Me.Label315.Name = "Label315"
         Me.Label315.Size = New System.Drawing.Size(186, 17)
-        Me.Label315.Text = "AC Input Schedule 3 Start Time"
+        Me.Label315.Text = "Low So C To Start Gen Start So C"
         '
         'Label316
         '
-        Me.Label316.Location = New System.Drawing.Point(722, 105)
+        Me.Label316.Location = New System.Drawing.Point(6, 57)
         Me.Label316.Name = "Label316"
         Me.Label316.Size = New System.Drawing.Size(186, 17)
-        Me.Label316.Text = "AC Input Schedule 3 Stop Time"
+        Me.Label316.Text = "Low So C To Start Gen Stop So C"
         '
         'Label317
         '
-        Me.Label317.Location = New System.Drawing.Point(722, 129)
+        Me.Label317.Location = New System.Drawing.Point(6, 81)
         Me.Label317.Name = "Label317"
         Me.Label317.Size = New System.Drawing.Size(186, 17)
-        Me.Label317.Text = "AC Input Schedule 4"
+        Me.Label317.Text = "Gen Lock Out"
         '
         'Label318
         '
-        Me.Label318.Location = New System.Drawing.Point(722, 153)
+        Me.Label318.Location = New System.Drawing.Point(6, 105)
         Me.Label318.Name = "Label318"
         Me.Label318.Size = New System.Drawing.Size(186, 17)
-        Me.Label318.Text = "AC Input Schedule 4 Power"
+        Me.Label318.Text = "Gen Lock Out Start Time"
         '
         'Label319
         '
-        Me.Label319.Location = New System.Drawing.Point(722, 177)
+        Me.Label319.Location = New System.Drawing.Point(6, 129)
         Me.Label319.Name = "Label319"
         Me.Label319.Size = New System.Drawing.Size(186, 17)
-        Me.Label319.Text = "AC Input Schedule 4 Day"
+        Me.Label319.Text = "Gen Lock Out Stop Time"
         '
         'Label320
         '
-        Me.Label320.Location = New System.Drawing.Point(722, 201)
+        Me.Label320.Location = New System.Drawing.Point(364, 9)
         Me.Label320.Name = "Label320"
         Me.Label320.Size = New System.Drawing.Size(186, 17)
-        Me.Label320.Text = "AC Input Schedule 4 Start Time"
+        Me.Label320.Text = "5 Min Ave Battery Power To Start Gen"
         '
         'Label321
         '
-        Me.Label321.Location = New System.Drawing.Point(722, 225)
+        Me.Label321.Location = New System.Drawing.Point(364, 33)
         Me.Label321.Name = "Label321"
         Me.Label321.Size = New System.Drawing.Size(186, 17)
-        Me.Label321.Text = "AC Input Schedule 4 Stop Time"
+        Me.Label321.Text = "15 Min Ave Battery Power To Start Gen"
         '
         'Label322
         '
-        Me.Label322.Location = New System.Drawing.Point(6, 9)
+        Me.Label322.Location = New System.Drawing.Point(364, 57)
         Me.Label322.Name = "Label322"
         Me.Label322.Size = New System.Drawing.Size(186, 17)
-        Me.Label322.Text = "Generator Available"
+        Me.Label322.Text = "5 Minute Average Battery To Start Generator"
         '
         'Label323
         '
-        Me.Label323.Location = New System.Drawing.Point(6, 33)
+        Me.Label323.Location = New System.Drawing.Point(364, 81)
         Me.Label323.Name = "Label323"
         Me.Label323.Size = New System.Drawing.Size(186, 17)
-        Me.Label323.Text = "Generator Minimum Run Time"
+        Me.Label323.Text = "15 Minute Average Battery To Start Generator"
         '
         'Label324
         '
-        Me.Label324.Location = New System.Drawing.Point(6, 57)
+        Me.Label324.Location = New System.Drawing.Point(364, 105)
         Me.Label324.Name = "Label324"
         Me.Label324.Size = New System.Drawing.Size(186, 17)
-        Me.Label324.Text = "Generator Start Delay"
+        Me.Label324.Text = "Battery Mid Point Start Generator"
         '
         'Label325
         '
-        Me.Label325.Location = New System.Drawing.Point(6, 81)
+        Me.Label325.Location = New System.Drawing.Point(364, 129)
         Me.Label325.Name = "Label325"
         Me.Label325.Size = New System.Drawing.Size(186, 17)
-        Me.Label325.Text = "Generator Start Time"
+        Me.Label325.Text = "Low Battery To Start Gen No Load"
         '
         'Label326
         '
-        Me.Label326.Location = New System.Drawing.Point(6, 105)
+        Me.Label326.Location = New System.Drawing.Point(364, 153)
         Me.Label326.Name = "Label326"
         Me.Label326.Size = New System.Drawing.Size(186, 17)
-        Me.Label326.Text = "Generator Cool Down"
+        Me.Label326.Text = "Low Battery To Start Gen Full Load"
         '
         'Label327
         '
-        Me.Label327.Location = New System.Drawing.Point(6, 129)
+        Me.Label327.Location = New System.Drawing.Point(8, 23)
         Me.Label327.Name = "Label327"
         Me.Label327.Size = New System.Drawing.Size(186, 17)
-        Me.Label327.Text = "Generator Warm Up"
+        Me.Label327.Text = "Shutdown Time Schedule 1"
         '
         'Label328
         '
-        Me.Label328.Location = New System.Drawing.Point(6, 153)
+        Me.Label328.Location = New System.Drawing.Point(8, 47)
         Me.Label328.Name = "Label328"
         Me.Label328.Size = New System.Drawing.Size(186, 17)
-        Me.Label328.Text = "Generator Wait External AC Time"
+        Me.Label328.Text = "Shutdown Time Schedule 1 Day"
         '
         'Label329
         '
-        Me.Label329.Location = New System.Drawing.Point(364, 9)
+        Me.Label329.Location = New System.Drawing.Point(8, 71)
         Me.Label329.Name = "Label329"
         Me.Label329.Size = New System.Drawing.Size(186, 17)
-        Me.Label329.Text = "Generator Control"
+        Me.Label329.Text = "Shutdown Time Schedule 1 Start Time"
         '
         'Label330
         '
-        Me.Label330.Location = New System.Drawing.Point(364, 33)
+        Me.Label330.Location = New System.Drawing.Point(8, 95)
         Me.Label330.Name = "Label330"
         Me.Label330.Size = New System.Drawing.Size(186, 17)
-        Me.Label330.Text = "Generic AC Coupling"
+        Me.Label330.Text = "Shutdown Time Schedule 1 Stop Time"
         '
         'Label331
         '
-        Me.Label331.Location = New System.Drawing.Point(364, 57)
+        Me.Label331.Location = New System.Drawing.Point(8, 119)
         Me.Label331.Name = "Label331"
         Me.Label331.Size = New System.Drawing.Size(186, 17)
-        Me.Label331.Text = "Generation Management Mode"
+        Me.Label331.Text = "Shutdown Time Schedule 2"
         '
         'Label332
         '
-        Me.Label332.Location = New System.Drawing.Point(364, 129)
+        Me.Label332.Location = New System.Drawing.Point(366, 23)
         Me.Label332.Name = "Label332"
         Me.Label332.Size = New System.Drawing.Size(186, 17)
-        Me.Label332.Text = "Generation Management Minimum SoC"
+        Me.Label332.Text = "Shutdown Time Schedule 2 Day"
         '
         'Label333
         '
-        Me.Label333.Location = New System.Drawing.Point(364, 153)
+        Me.Label333.Location = New System.Drawing.Point(366, 47)
         Me.Label333.Name = "Label333"
         Me.Label333.Size = New System.Drawing.Size(186, 17)
-        Me.Label333.Text = "Generation Management Maximum Export Power"
+        Me.Label333.Text = "Shutdown Time Schedule 2 Start Time"
         '
         'Label334
         '
-        Me.Label334.Location = New System.Drawing.Point(6, 9)
+        Me.Label334.Location = New System.Drawing.Point(366, 71)
         Me.Label334.Name = "Label334"
         Me.Label334.Size = New System.Drawing.Size(186, 17)
-        Me.Label334.Text = "Low So C To Start Gen"
+        Me.Label334.Text = "Shutdown Time Schedule 2 Stop Time"
         '
         'Label335
         '
-        Me.Label335.Location = New System.Drawing.Point(6, 33)
+        Me.Label335.Location = New System.Drawing.Point(366, 95)
         Me.Label335.Name = "Label335"
         Me.Label335.Size = New System.Drawing.Size(186, 17)
-        Me.Label335.Text = "Low So C To Start Gen Start So C"
+        Me.Label335.Text = "Shutdown Time Schedule 3"
         '
         'Label336
         '
-        Me.Label336.Location = New System.Drawing.Point(6, 57)
+        Me.Label336.Location = New System.Drawing.Point(366, 119)
         Me.Label336.Name = "Label336"
         Me.Label336.Size = New System.Drawing.Size(186, 17)
-        Me.Label336.Text = "Low So C To Start Gen Stop So C"
+        Me.Label336.Text = "Shutdown Time Schedule 3 Day"
         '
         'Label337
         '
-        Me.Label337.Location = New System.Drawing.Point(6, 81)
+        Me.Label337.Location = New System.Drawing.Point(724, 23)
         Me.Label337.Name = "Label337"
         Me.Label337.Size = New System.Drawing.Size(186, 17)
-        Me.Label337.Text = "Gen Lock Out"
+        Me.Label337.Text = "Shutdown Time Schedule 3 Start Time"
         '
         'Label338
         '
-        Me.Label338.Location = New System.Drawing.Point(6, 105)
+        Me.Label338.Location = New System.Drawing.Point(724, 47)
         Me.Label338.Name = "Label338"
         Me.Label338.Size = New System.Drawing.Size(186, 17)
-        Me.Label338.Text = "Gen Lock Out Start Time"
+        Me.Label338.Text = "Shutdown Time Schedule 3 Stop Time"
         '
         'Label339
         '
-        Me.Label339.Location = New System.Drawing.Point(6, 129)
+        Me.Label339.Location = New System.Drawing.Point(724, 71)
         Me.Label339.Name = "Label339"
         Me.Label339.Size = New System.Drawing.Size(186, 17)
-        Me.Label339.Text = "Gen Lock Out Stop Time"
+        Me.Label339.Text = "Shutdown Time Schedule 4"
         '
         'Label340
         '
-        Me.Label340.Location = New System.Drawing.Point(364, 9)
+        Me.Label340.Location = New System.Drawing.Point(724, 95)
         Me.Label340.Name = "Label340"
         Me.Label340.Size = New System.Drawing.Size(186, 17)
-        Me.Label340.Text = "5 Min Ave Battery Power To Start Gen"
+        Me.Label340.Text = "Shutdown Time Schedule 4 Day"
         '
         'Label341
         '
-        Me.Label341.Location = New System.Drawing.Point(364, 33)
+        Me.Label341.Location = New System.Drawing.Point(724, 119)
         Me.Label341.Name = "Label341"
         Me.Label341.Size = New System.Drawing.Size(186, 17)
-        Me.Label341.Text = "15 Min Ave Battery Power To Start Gen"
+        Me.Label341.Text = "Shutdown Time Schedule 4 Start Time"
         '
         'Label342
         '
-        Me.Label342.Location = New System.Drawing.Point(364, 57)
+        Me.Label342.Location = New System.Drawing.Point(724, 143)
         Me.Label342.Name = "Label342"
         Me.Label342.Size = New System.Drawing.Size(186, 17)
-        Me.Label342.Text = "5 Minute Average Battery To Start Generator"
+        Me.Label342.Text = "Shutdown Time Schedule 4 Stop Time"
         '
         'Label343
         '
-        Me.Label343.Location = New System.Drawing.Point(364, 81)
+        Me.Label343.Location = New System.Drawing.Point(6, 9)
         Me.Label343.Name = "Label343"
         Me.Label343.Size = New System.Drawing.Size(186, 17)
-        Me.Label343.Text = "15 Minute Average Battery To Start Generator"
+        Me.Label343.Text = "Generator Schedule 1"
         '
         'Label344
         '
-        Me.Label344.Location = New System.Drawing.Point(364, 105)
+        Me.Label344.Location = New System.Drawing.Point(6, 33)
         Me.Label344.Name = "Label344"
         Me.Label344.Size = New System.Drawing.Size(186, 17)
-        Me.Label344.Text = "Battery Mid Point Start Generator"
+        Me.Label344.Text = "Generator Schedule 1 Day"
         '
         'Label345
         '
-        Me.Label345.Location = New System.Drawing.Point(364, 129)
+        Me.Label345.Location = New System.Drawing.Point(6, 57)
         Me.Label345.Name = "Label345"
         Me.Label345.Size = New System.Drawing.Size(186, 17)
-        Me.Label345.Text = "Low Battery To Start Gen No Load"
+        Me.Label345.Text = "Generator Schedule 1 Start Time"
         '
         'Label346
         '
-        Me.Label346.Location = New System.Drawing.Point(364, 153)
+        Me.Label346.Location = New System.Drawing.Point(6, 81)
         Me.Label346.Name = "Label346"
         Me.Label346.Size = New System.Drawing.Size(186, 17)
-        Me.Label346.Text = "Low Battery To Start Gen Full Load"
+        Me.Label346.Text = "Generator Schedule 1 Stop Time"
         '
         'Label347
         '
-        Me.Label347.Location = New System.Drawing.Point(6, 9)
+        Me.Label347.Location = New System.Drawing.Point(6, 105)
         Me.Label347.Name = "Label347"
         Me.Label347.Size = New System.Drawing.Size(186, 17)
-        Me.Label347.Text = "Generator Schedule 1"
+        Me.Label347.Text = "Generator Schedule 1 Stop Time"
         '
         'Label348
         '
-        Me.Label348.Location = New System.Drawing.Point(6, 33)
+        Me.Label348.Location = New System.Drawing.Point(6, 129)
         Me.Label348.Name = "Label348"
         Me.Label348.Size = New System.Drawing.Size(186, 17)
-        Me.Label348.Text = "Generator Schedule 1 Day"
+        Me.Label348.Text = "Generator Schedule 2"
         '
         'Label349
         '
-        Me.Label349.Location = New System.Drawing.Point(6, 57)
+        Me.Label349.Location = New System.Drawing.Point(6, 153)
         Me.Label349.Name = "Label349"
         Me.Label349.Size = New System.Drawing.Size(186, 17)
-        Me.Label349.Text = "Generator Schedule 1 Start Time"
+        Me.Label349.Text = "Generator Schedule 2 Day"
         '
         'Label350
         '
-        Me.Label350.Location = New System.Drawing.Point(6, 81)
+        Me.Label350.Location = New System.Drawing.Point(6, 177)
         Me.Label350.Name = "Label350"
         Me.Label350.Size = New System.Drawing.Size(186, 17)
-        Me.Label350.Text = "Generator Schedule 1 Stop Time"
+        Me.Label350.Text = "Generator Schedule 2 Start Time"
         '
         'Label351
         '
-        Me.Label351.Location = New System.Drawing.Point(6, 105)
+        Me.Label351.Location = New System.Drawing.Point(364, 9)
         Me.Label351.Name = "Label351"
         Me.Label351.Size = New System.Drawing.Size(186, 17)
-        Me.Label351.Text = "Generator Schedule 1 Stop Time"
+        Me.Label351.Text = "Generator Schedule 2 Stop Time"
         '
         'Label352
         '
-        Me.Label352.Location = New System.Drawing.Point(6, 129)
+        Me.Label352.Location = New System.Drawing.Point(364, 33)
         Me.Label352.Name = "Label352"
         Me.Label352.Size = New System.Drawing.Size(186, 17)
-        Me.Label352.Text = "Generator Schedule 2"
+        Me.Label352.Text = "Generator Schedule 2 Stop Time"
         '
         'Label353
         '
-        Me.Label353.Location = New System.Drawing.Point(6, 153)
+        Me.Label353.Location = New System.Drawing.Point(364, 57)
         Me.Label353.Name = "Label353"
         Me.Label353.Size = New System.Drawing.Size(186, 17)
-        Me.Label353.Text = "Generator Schedule 2 Day"
+        Me.Label353.Text = "Generator Schedule 3"
         '
         'Label354
         '
-        Me.Label354.Location = New System.Drawing.Point(6, 177)
+        Me.Label354.Location = New System.Drawing.Point(364, 81)
         Me.Label354.Name = "Label354"
         Me.Label354.Size = New System.Drawing.Size(186, 17)
-        Me.Label354.Text = "Generator Schedule 2 Start Time"
+        Me.Label354.Text = "Generator Schedule 3 Day"
         '
         'Label355
         '
-        Me.Label355.Location = New System.Drawing.Point(364, 9)
+        Me.Label355.Location = New System.Drawing.Point(364, 105)
         Me.Label355.Name = "Label355"
         Me.Label355.Size = New System.Drawing.Size(186, 17)
-        Me.Label355.Text = "Generator Schedule 2 Stop Time"
+        Me.Label355.Text = "Generator Schedule 3 Start Time"
         '
         'Label356
         '
-        Me.Label356.Location = New System.Drawing.Point(364, 33)
+        Me.Label356.Location = New System.Drawing.Point(364, 129)
         Me.Label356.Name = "Label356"
         Me.Label356.Size = New System.Drawing.Size(186, 17)
-        Me.Label356.Text = "Generator Schedule 2 Stop Time"
+        Me.Label356.Text = "Generator Schedule 3 Stop Time"
         '
         'Label357
         '
-        Me.Label357.Location = New System.Drawing.Point(364, 57)
+        Me.Label357.Location = New System.Drawing.Point(364, 153)
         Me.Label357.Name = "Label357"
         Me.Label357.Size = New System.Drawing.Size(186, 17)
-        Me.Label357.Text = "Generator Schedule 3"
+        Me.Label357.Text = "Generator Schedule 3 Stop Time"
         '
         'Label358
         '
-        Me.Label358.Location = New System.Drawing.Point(364, 81)
+        Me.Label358.Location = New System.Drawing.Point(364, 177)
         Me.Label358.Name = "Label358"
         Me.Label358.Size = New System.Drawing.Size(186, 17)
-        Me.Label358.Text = "Generator Schedule 3 Day"
+        Me.Label358.Text = "Generator Schedule 4"
         '
         'Label359
         '
-        Me.Label359.Location = New System.Drawing.Point(364, 105)
+        Me.Label359.Location = New System.Drawing.Point(722, 9)
         Me.Label359.Name = "Label359"
         Me.Label359.Size = New System.Drawing.Size(186, 17)
-        Me.Label359.Text = "Generator Schedule 3 Start Time"
+        Me.Label359.Text = "Generator Schedule 4 Day"
         '
         'Label360
         '
-        Me.Label360.Location = New System.Drawing.Point(364, 129)
+        Me.Label360.Location = New System.Drawing.Point(722, 33)
         Me.Label360.Name = "Label360"
         Me.Label360.Size = New System.Drawing.Size(186, 17)
-        Me.Label360.Text = "Generator Schedule 3 Stop Time"
+        Me.Label360.Text = "Generator Schedule 4 Start Time"
         '
         'Label361
         '
-        Me.Label361.Location = New System.Drawing.Point(364, 153)
+        Me.Label361.Location = New System.Drawing.Point(722, 57)
         Me.Label361.Name = "Label361"
         Me.Label361.Size = New System.Drawing.Size(186, 17)
-        Me.Label361.Text = "Generator Schedule 3 Stop Time"
+        Me.Label361.Text = "Generator Schedule 4 Stop Time"
         '
         'Label362
         '
-        Me.Label362.Location = New System.Drawing.Point(364, 177)
+        Me.Label362.Location = New System.Drawing.Point(722, 81)
         Me.Label362.Name = "Label362"
         Me.Label362.Size = New System.Drawing.Size(186, 17)
-        Me.Label362.Text = "Generator Schedule 4"
+        Me.Label362.Text = "Generator Schedule 4 Stop Time"
         '
         'Label363
         '
-        Me.Label363.Location = New System.Drawing.Point(722, 9)
+        Me.Label363.Location = New System.Drawing.Point(722, 105)
         Me.Label363.Name = "Label363"
         Me.Label363.Size = New System.Drawing.Size(186, 17)
-        Me.Label363.Text = "Generator Schedule 4 Day"
+        Me.Label363.Text = "Generator Max Days Exercise"
         '
         'Label364
         '
-        Me.Label364.Location = New System.Drawing.Point(722, 33)
+        Me.Label364.Location = New System.Drawing.Point(722, 129)
         Me.Label364.Name = "Label364"
         Me.Label364.Size = New System.Drawing.Size(186, 17)
-        Me.Label364.Text = "Generator Schedule 4 Start Time"
+        Me.Label364.Text = "Generator Start Time Exercise"
         '
         'Label365
         '
-        Me.Label365.Location = New System.Drawing.Point(722, 57)
+        Me.Label365.Location = New System.Drawing.Point(722, 153)
         Me.Label365.Name = "Label365"
         Me.Label365.Size = New System.Drawing.Size(186, 17)
-        Me.Label365.Text = "Generator Schedule 4 Stop Time"
+        Me.Label365.Text = "Generator Exercise"
         '
         'Label366
         '
-        Me.Label366.Location = New System.Drawing.Point(722, 81)
+        Me.Label366.Location = New System.Drawing.Point(8, 23)
         Me.Label366.Name = "Label366"
         Me.Label366.Size = New System.Drawing.Size(186, 17)
-        Me.Label366.Text = "Generator Schedule 4 Stop Time"
+        Me.Label366.Text = "Multiple Chargers"
         '
         'Label367
         '
-        Me.Label367.Location = New System.Drawing.Point(722, 105)
+        Me.Label367.Location = New System.Drawing.Point(8, 23)
         Me.Label367.Name = "Label367"
         Me.Label367.Size = New System.Drawing.Size(186, 17)
-        Me.Label367.Text = "Generator Max Days Exercise"
+        Me.Label367.Text = "Parallel Connect Mode"
         '
         'Label368
         '
-        Me.Label368.Location = New System.Drawing.Point(722, 129)
+        Me.Label368.Location = New System.Drawing.Point(8, 23)
         Me.Label368.Name = "Label368"
         Me.Label368.Size = New System.Drawing.Size(186, 17)
-        Me.Label368.Text = "Generator Start Time Exercise"
+        Me.Label368.Text = "AC Coupled Export Pre Trip Time"
         '
         'Label369
         '
-        Me.Label369.Location = New System.Drawing.Point(722, 153)
+        Me.Label369.Location = New System.Drawing.Point(8, 47)
         Me.Label369.Name = "Label369"
         Me.Label369.Size = New System.Drawing.Size(186, 17)
-        Me.Label369.Text = "Generator Exercise"
+        Me.Label369.Text = "AC Coupled Export Pre Trip Power Limit"
         '
         'Label370
         '
-        Me.Label370.Location = New System.Drawing.Point(8, 23)
+        Me.Label370.Location = New System.Drawing.Point(8, 71)
         Me.Label370.Name = "Label370"
         Me.Label370.Size = New System.Drawing.Size(186, 17)
-        Me.Label370.Text = "Multiple Chargers"
+        Me.Label370.Text = "AC Coupled Export Pre Trip Power Limit Units"
         '
         'Label371
         '
-        Me.Label371.Location = New System.Drawing.Point(8, 23)
+        Me.Label371.Location = New System.Drawing.Point(8, 47)
         Me.Label371.Name = "Label371"
         Me.Label371.Size = New System.Drawing.Size(186, 17)
-        Me.Label371.Text = "Parallel Connect Mode"
+        Me.Label371.Text = "AC Coupled Port"
         '
         'Label372
         '
         Me.Label372.Location = New System.Drawing.Point(8, 23)
         Me.Label372.Name = "Label372"
         Me.Label372.Size = New System.Drawing.Size(186, 17)
-        Me.Label372.Text = "AC Coupled Export Pre Trip Time"
+        Me.Label372.Text = "AC Coupled Fallback (L 2)"
         '
         'Label373
         '
         Me.Label373.Location = New System.Drawing.Point(8, 47)
         Me.Label373.Name = "Label373"
         Me.Label373.Size = New System.Drawing.Size(186, 17)
-        Me.Label373.Text = "AC Coupled Export Pre Trip Power Limit"
+        Me.Label373.Text = "AC Coupled Port (L 2)"
         '
         'Label374
         '
         Me.Label374.Location = New System.Drawing.Point(8, 71)
         Me.Label374.Name = "Label374"
         Me.Label374.Size = New System.Drawing.Size(186, 17)
-        Me.Label374.Text = "AC Coupled Export Pre Trip Power Limit Units"
+        Me.Label374.Text = "Number Of AC Coupled Inverters Connected (L 2)"
         '
         'Label375
         '
-        Me.Label375.Location = New System.Drawing.Point(8, 47)
+        Me.Label375.Location = New System.Drawing.Point(8, 23)
         Me.Label375.Name = "Label375"
         Me.Label375.Size = New System.Drawing.Size(186, 17)
-        Me.Label375.Text = "AC Coupled Port"
+        Me.Label375.Text = "AC Coupled Fallback (L 3)"
         '
         'Label376
         '
-        Me.Label376.Location = New System.Drawing.Point(8, 23)
+        Me.Label376.Location = New System.Drawing.Point(8, 47)
         Me.Label376.Name = "Label376"
         Me.Label376.Size = New System.Drawing.Size(186, 17)
-        Me.Label376.Text = "AC Coupled Fallback (L 2)"
+        Me.Label376.Text = "AC Coupled Port (L 3)"
         '
         'Label377
         '
-        Me.Label377.Location = New System.Drawing.Point(8, 47)
+        Me.Label377.Location = New System.Drawing.Point(8, 71)
         Me.Label377.Name = "Label377"
         Me.Label377.Size = New System.Drawing.Size(186, 17)
-        Me.Label377.Text = "AC Coupled Port (L 2)"
+        Me.Label377.Text = "Number Of AC Coupled Inverters Connected (L 3)"
         '
         'Label378
         '
-        Me.Label378.Location = New System.Drawing.Point(8, 71)
+        Me.Label378.Location = New System.Drawing.Point(8, 23)
         Me.Label378.Name = "Label378"
         Me.Label378.Size = New System.Drawing.Size(186, 17)
-        Me.Label378.Text = "Number Of AC Coupled Inverters Connected (L 2)"
+        Me.Label378.Text = "AC Coupled Fallback (L 4)"
         '
         'Label379
         '
-        Me.Label379.Location = New System.Drawing.Point(8, 23)
+        Me.Label379.Location = New System.Drawing.Point(8, 47)
         Me.Label379.Name = "Label379"
         Me.Label379.Size = New System.Drawing.Size(186, 17)
-        Me.Label379.Text = "AC Coupled Fallback (L 3)"
+        Me.Label379.Text = "AC Coupled Port (L 4)"
         '
         'Label380
         '
-        Me.Label380.Location = New System.Drawing.Point(8, 47)
+        Me.Label380.Location = New System.Drawing.Point(8, 71)
         Me.Label380.Name = "Label380"
         Me.Label380.Size = New System.Drawing.Size(186, 17)
-        Me.Label380.Text = "AC Coupled Port (L 3)"
+        Me.Label380.Text = "Number Of AC Coupled Inverters Connected (L 4)"
         '
         'Label381
         '
-        Me.Label381.Location = New System.Drawing.Point(8, 71)
+        Me.Label381.Location = New System.Drawing.Point(6, 9)
         Me.Label381.Name = "Label381"
         Me.Label381.Size = New System.Drawing.Size(186, 17)
-        Me.Label381.Text = "Number Of AC Coupled Inverters Connected (L 3)"
+        Me.Label381.Text = "AC Coupled Inverter Control"
         '
         'Label382
         '
-        Me.Label382.Location = New System.Drawing.Point(8, 23)
+        Me.Label382.Location = New System.Drawing.Point(6, 33)
         Me.Label382.Name = "Label382"
         Me.Label382.Size = New System.Drawing.Size(186, 17)
-        Me.Label382.Text = "AC Coupled Fallback (L 4)"
+        Me.Label382.Text = "Export Capacity Limit Enable"
         '
         'Label383
         '
-        Me.Label383.Location = New System.Drawing.Point(8, 47)
+        Me.Label383.Location = New System.Drawing.Point(6, 57)
         Me.Label383.Name = "Label383"
         Me.Label383.Size = New System.Drawing.Size(186, 17)
-        Me.Label383.Text = "AC Coupled Port (L 4)"
+        Me.Label383.Text = "Export Capacity Limit Power"
         '
         'Label384
         '
-        Me.Label384.Location = New System.Drawing.Point(8, 71)
+        Me.Label384.Location = New System.Drawing.Point(6, 81)
         Me.Label384.Name = "Label384"
         Me.Label384.Size = New System.Drawing.Size(186, 17)
-        Me.Label384.Text = "Number Of AC Coupled Inverters Connected (L 4)"
+        Me.Label384.Text = "Export Capacity Limit Power Units"
         '
         'Label385
         '
-        Me.Label385.Location = New System.Drawing.Point(6, 9)
+        Me.Label385.Location = New System.Drawing.Point(6, 105)
         Me.Label385.Name = "Label385"
         Me.Label385.Size = New System.Drawing.Size(186, 17)
-        Me.Label385.Text = "AC Coupled Inverter Control"
+        Me.Label385.Text = "Support Power Factor"
         '
         'Label386
         '
-        Me.Label386.Location = New System.Drawing.Point(6, 33)
+        Me.Label386.Location = New System.Drawing.Point(6, 129)
         Me.Label386.Name = "Label386"
         Me.Label386.Size = New System.Drawing.Size(186, 17)
-        Me.Label386.Text = "Export Capacity Limit Enable"
+        Me.Label386.Text = "Support Power Factor"
         '
         'Label387
         '
-        Me.Label387.Location = New System.Drawing.Point(6, 57)
+        Me.Label387.Location = New System.Drawing.Point(6, 153)
         Me.Label387.Name = "Label387"
         Me.Label387.Size = New System.Drawing.Size(186, 17)
-        Me.Label387.Text = "Export Capacity Limit Power"
+        Me.Label387.Text = "Charge Power Factor"
         '
         'Label388
         '
-        Me.Label388.Location = New System.Drawing.Point(6, 81)
+        Me.Label388.Location = New System.Drawing.Point(6, 177)
         Me.Label388.Name = "Label388"
         Me.Label388.Size = New System.Drawing.Size(186, 17)
-        Me.Label388.Text = "Export Capacity Limit Power Units"
+        Me.Label388.Text = "Charge Power Factor"
         '
         'Label389
         '
-        Me.Label389.Location = New System.Drawing.Point(6, 105)
+        Me.Label389.Location = New System.Drawing.Point(6, 321)
         Me.Label389.Name = "Label389"
         Me.Label389.Size = New System.Drawing.Size(186, 17)
-        Me.Label389.Text = "Support Power Factor"
+        Me.Label389.Text = "MPPT Model"
         '
         'Label390
         '
-        Me.Label390.Location = New System.Drawing.Point(6, 129)
+        Me.Label390.Location = New System.Drawing.Point(6, 345)
         Me.Label390.Name = "Label390"
         Me.Label390.Size = New System.Drawing.Size(186, 17)
-        Me.Label390.Text = "Support Power Factor"
+        Me.Label390.Text = "MPPT Number"
         '
         'Label391
         '
-        Me.Label391.Location = New System.Drawing.Point(6, 153)
+        Me.Label391.Location = New System.Drawing.Point(6, 417)
         Me.Label391.Name = "Label391"
         Me.Label391.Size = New System.Drawing.Size(186, 17)
-        Me.Label391.Text = "Charge Power Factor"
+        Me.Label391.Text = "Volt Var Low Voltage Start"
         '
         'Label392
         '
-        Me.Label392.Location = New System.Drawing.Point(6, 177)
+        Me.Label392.Location = New System.Drawing.Point(6, 441)
         Me.Label392.Name = "Label392"
         Me.Label392.Size = New System.Drawing.Size(186, 17)
-        Me.Label392.Text = "Charge Power Factor"
+        Me.Label392.Text = "Volt Var Low Voltage Stop"
         '
         'Label393
         '
-        Me.Label393.Location = New System.Drawing.Point(6, 321)
+        Me.Label393.Location = New System.Drawing.Point(6, 465)
         Me.Label393.Name = "Label393"
         Me.Label393.Size = New System.Drawing.Size(186, 17)
-        Me.Label393.Text = "MPPT Model"
+        Me.Label393.Text = "Volt Var High Voltage Start"
         '
         'Label394
         '
-        Me.Label394.Location = New System.Drawing.Point(6, 345)
+        Me.Label394.Location = New System.Drawing.Point(6, 489)
         Me.Label394.Name = "Label394"
         Me.Label394.Size = New System.Drawing.Size(186, 17)
-        Me.Label394.Text = "MPPT Number"
+        Me.Label394.Text = "Volt Var High Voltage Stop"
         '
         'Label395
         '
-        Me.Label395.Location = New System.Drawing.Point(6, 417)
+        Me.Label395.Location = New System.Drawing.Point(6, 513)
         Me.Label395.Name = "Label395"
         Me.Label395.Size = New System.Drawing.Size(186, 17)
-        Me.Label395.Text = "Volt Var Low Voltage Start"
+        Me.Label395.Text = "Leading Var Max"
         '
         'Label396
         '
-        Me.Label396.Location = New System.Drawing.Point(6, 441)
+        Me.Label396.Location = New System.Drawing.Point(6, 537)
         Me.Label396.Name = "Label396"
         Me.Label396.Size = New System.Drawing.Size(186, 17)
-        Me.Label396.Text = "Volt Var Low Voltage Stop"
+        Me.Label396.Text = "Lagging Var Max"
         '
         'Label397
         '
-        Me.Label397.Location = New System.Drawing.Point(6, 465)
+        Me.Label397.Location = New System.Drawing.Point(6, 561)
         Me.Label397.Name = "Label397"
         Me.Label397.Size = New System.Drawing.Size(186, 17)
-        Me.Label397.Text = "Volt Var High Voltage Start"
+        Me.Label397.Text = "Cos Power Factor End"
         '
         'Label398
         '
-        Me.Label398.Location = New System.Drawing.Point(6, 489)
+        Me.Label398.Location = New System.Drawing.Point(6, 585)
         Me.Label398.Name = "Label398"
         Me.Label398.Size = New System.Drawing.Size(186, 17)
-        Me.Label398.Text = "Volt Var High Voltage Stop"
+        Me.Label398.Text = "Cos Power Factor End"
         '
         'Label399
         '
-        Me.Label399.Location = New System.Drawing.Point(6, 513)
+        Me.Label399.Location = New System.Drawing.Point(6, 633)
         Me.Label399.Name = "Label399"
         Me.Label399.Size = New System.Drawing.Size(186, 17)
-        Me.Label399.Text = "Leading Var Max"
+        Me.Label399.Text = "Volt Var Mode"
         '
         'Label400
         '
-        Me.Label400.Location = New System.Drawing.Point(6, 537)
+        Me.Label400.Location = New System.Drawing.Point(6, 657)
         Me.Label400.Name = "Label400"
         Me.Label400.Size = New System.Drawing.Size(186, 17)
-        Me.Label400.Text = "Lagging Var Max"
+        Me.Label400.Text = "Cos Mode"
         '
         'Label401
         '
-        Me.Label401.Location = New System.Drawing.Point(6, 561)
+        Me.Label401.Location = New System.Drawing.Point(6, 681)
         Me.Label401.Name = "Label401"
         Me.Label401.Size = New System.Drawing.Size(186, 17)
-        Me.Label401.Text = "Cos Power Factor End"
+        Me.Label401.Text = "Voltage Balance Mode"
         '
         'Label402
         '
-        Me.Label402.Location = New System.Drawing.Point(6, 585)
+        Me.Label402.Location = New System.Drawing.Point(6, 705)
         Me.Label402.Name = "Label402"
         Me.Label402.Size = New System.Drawing.Size(186, 17)
-        Me.Label402.Text = "Cos Power Factor End"
+        Me.Label402.Text = "Drm Mode"
         '
         'Label403
         '
-        Me.Label403.Location = New System.Drawing.Point(6, 633)
+        Me.Label403.Location = New System.Drawing.Point(6, 729)
         Me.Label403.Name = "Label403"
         Me.Label403.Size = New System.Drawing.Size(186, 17)
-        Me.Label403.Text = "Volt Var Mode"
+        Me.Label403.Text = "Drm Source"
         '
         'Label404
         '
-        Me.Label404.Location = New System.Drawing.Point(6, 657)
+        Me.Label404.Location = New System.Drawing.Point(6, 825)
         Me.Label404.Name = "Label404"
         Me.Label404.Size = New System.Drawing.Size(186, 17)
-        Me.Label404.Text = "Cos Mode"
+        Me.Label404.Text = "Drm 3 Reactive Power"
         '
         'Label405
         '
-        Me.Label405.Location = New System.Drawing.Point(6, 681)
+        Me.Label405.Location = New System.Drawing.Point(6, 849)
         Me.Label405.Name = "Label405"
         Me.Label405.Size = New System.Drawing.Size(186, 17)
-        Me.Label405.Text = "Voltage Balance Mode"
+        Me.Label405.Text = "Drm 7 Reactive Power"
         '
         'Label406
         '
-        Me.Label406.Location = New System.Drawing.Point(6, 705)
+        Me.Label406.Location = New System.Drawing.Point(6, 873)
         Me.Label406.Name = "Label406"
         Me.Label406.Size = New System.Drawing.Size(186, 17)
-        Me.Label406.Text = "Drm Mode"
+        Me.Label406.Text = "Constant Var Percent"
         '
         'Label407
         '
-        Me.Label407.Location = New System.Drawing.Point(6, 729)
+        Me.Label407.Location = New System.Drawing.Point(6, 897)
         Me.Label407.Name = "Label407"
         Me.Label407.Size = New System.Drawing.Size(186, 17)
-        Me.Label407.Text = "Drm Source"
+        Me.Label407.Text = "Constant Var Percent"
         '
         'Label408
         '
-        Me.Label408.Location = New System.Drawing.Point(6, 825)
+        Me.Label408.Location = New System.Drawing.Point(8, 71)
         Me.Label408.Name = "Label408"
         Me.Label408.Size = New System.Drawing.Size(186, 17)
-        Me.Label408.Text = "Drm 3 Reactive Power"
+        Me.Label408.Text = "Shunt 1 Name"
         '
         'Label409
         '
-        Me.Label409.Location = New System.Drawing.Point(6, 849)
+        Me.Label409.Location = New System.Drawing.Point(8, 23)
         Me.Label409.Name = "Label409"
         Me.Label409.Size = New System.Drawing.Size(186, 17)
-        Me.Label409.Text = "Drm 7 Reactive Power"
+        Me.Label409.Text = "Scaling Shunt 2 Max Current"
         '
         'Label410
         '
-        Me.Label410.Location = New System.Drawing.Point(6, 873)
+        Me.Label410.Location = New System.Drawing.Point(8, 47)
         Me.Label410.Name = "Label410"
         Me.Label410.Size = New System.Drawing.Size(186, 17)
-        Me.Label410.Text = "Constant Var Percent"
+        Me.Label410.Text = "Scaling Shunt 2 Max Voltage"
         '
         'Label411
         '
-        Me.Label411.Location = New System.Drawing.Point(6, 897)
+        Me.Label411.Location = New System.Drawing.Point(8, 71)
         Me.Label411.Name = "Label411"
         Me.Label411.Size = New System.Drawing.Size(186, 17)
-        Me.Label411.Text = "Constant Var Percent"
+        Me.Label411.Text = "Shunt 2 Name"
         '
         'Label412
         '
-        Me.Label412.Location = New System.Drawing.Point(8, 71)
+        Me.Label412.Location = New System.Drawing.Point(8, 23)
         Me.Label412.Name = "Label412"
         Me.Label412.Size = New System.Drawing.Size(186, 17)
-        Me.Label412.Text = "Shunt 1 Name"
+        Me.Label412.Text = "Scaling Shunt 1 Max Current (L 2)"
         '
         'Label413
         '
-        Me.Label413.Location = New System.Drawing.Point(8, 23)
+        Me.Label413.Location = New System.Drawing.Point(8, 47)
         Me.Label413.Name = "Label413"
         Me.Label413.Size = New System.Drawing.Size(186, 17)
-        Me.Label413.Text = "Scaling Shunt 2 Max Current"
+        Me.Label413.Text = "Scaling Shunt 1 Max Voltage (L 2)"
         '
         'Label414
         '
-        Me.Label414.Location = New System.Drawing.Point(8, 47)
+        Me.Label414.Location = New System.Drawing.Point(8, 71)
         Me.Label414.Name = "Label414"
         Me.Label414.Size = New System.Drawing.Size(186, 17)
-        Me.Label414.Text = "Scaling Shunt 2 Max Voltage"
+        Me.Label414.Text = "Shunt 1 Name (L 2)"
         '
         'Label415
         '
-        Me.Label415.Location = New System.Drawing.Point(8, 71)
+        Me.Label415.Location = New System.Drawing.Point(8, 23)
         Me.Label415.Name = "Label415"
         Me.Label415.Size = New System.Drawing.Size(186, 17)
-        Me.Label415.Text = "Shunt 2 Name"
+        Me.Label415.Text = "Scaling Shunt 2 Max Current (L 2)"
         '
         'Label416
         '
-        Me.Label416.Location = New System.Drawing.Point(8, 23)
+        Me.Label416.Location = New System.Drawing.Point(8, 47)
         Me.Label416.Name = "Label416"
         Me.Label416.Size = New System.Drawing.Size(186, 17)
-        Me.Label416.Text = "Scaling Shunt 1 Max Current (L 2)"
+        Me.Label416.Text = "Scaling Shunt 2 Max Voltage (L 2)"
         '
         'Label417
         '
-        Me.Label417.Location = New System.Drawing.Point(8, 47)
+        Me.Label417.Location = New System.Drawing.Point(8, 71)
         Me.Label417.Name = "Label417"
         Me.Label417.Size = New System.Drawing.Size(186, 17)
-        Me.Label417.Text = "Scaling Shunt 1 Max Voltage (L 2)"
+        Me.Label417.Text = "Shunt 2 Name (L 2)"
         '
         'Label418
         '
-        Me.Label418.Location = New System.Drawing.Point(8, 71)
+        Me.Label418.Location = New System.Drawing.Point(8, 23)
         Me.Label418.Name = "Label418"
         Me.Label418.Size = New System.Drawing.Size(186, 17)
-        Me.Label418.Text = "Shunt 1 Name (L 2)"
+        Me.Label418.Text = "Scaling Shunt 1 Max Current (L 3)"
         '
         'Label419
         '
-        Me.Label419.Location = New System.Drawing.Point(8, 23)
+        Me.Label419.Location = New System.Drawing.Point(8, 47)
         Me.Label419.Name = "Label419"
         Me.Label419.Size = New System.Drawing.Size(186, 17)
-        Me.Label419.Text = "Scaling Shunt 2 Max Current (L 2)"
+        Me.Label419.Text = "Scaling Shunt 1 Max Voltage (L 3)"
         '
         'Label420
         '
-        Me.Label420.Location = New System.Drawing.Point(8, 47)
+        Me.Label420.Location = New System.Drawing.Point(8, 71)
         Me.Label420.Name = "Label420"
         Me.Label420.Size = New System.Drawing.Size(186, 17)
-        Me.Label420.Text = "Scaling Shunt 2 Max Voltage (L 2)"
+        Me.Label420.Text = "Shunt 1 Name (L 3)"
         '
         'Label421
         '
-        Me.Label421.Location = New System.Drawing.Point(8, 71)
+        Me.Label421.Location = New System.Drawing.Point(8, 23)
         Me.Label421.Name = "Label421"
         Me.Label421.Size = New System.Drawing.Size(186, 17)
-        Me.Label421.Text = "Shunt 2 Name (L 2)"
+        Me.Label421.Text = "Scaling Shunt 2 Max Current (L 3)"
         '
         'Label422
         '
-        Me.Label422.Location = New System.Drawing.Point(8, 23)
+        Me.Label422.Location = New System.Drawing.Point(8, 47)
         Me.Label422.Name = "Label422"
         Me.Label422.Size = New System.Drawing.Size(186, 17)
-        Me.Label422.Text = "Scaling Shunt 1 Max Current (L 3)"
+        Me.Label422.Text = "Scaling Shunt 2 Max Voltage (L 3)"
         '
         'Label423
         '
-        Me.Label423.Location = New System.Drawing.Point(8, 47)
+        Me.Label423.Location = New System.Drawing.Point(8, 71)
         Me.Label423.Name = "Label423"
         Me.Label423.Size = New System.Drawing.Size(186, 17)
-        Me.Label423.Text = "Scaling Shunt 1 Max Voltage (L 3)"
+        Me.Label423.Text = "Shunt 2 Name (L 3)"
         '
         'Label424
         '
-        Me.Label424.Location = New System.Drawing.Point(8, 71)
+        Me.Label424.Location = New System.Drawing.Point(8, 23)
         Me.Label424.Name = "Label424"
         Me.Label424.Size = New System.Drawing.Size(186, 17)
-        Me.Label424.Text = "Shunt 1 Name (L 3)"
+        Me.Label424.Text = "Scaling Shunt 1 Max Current (L 4)"
         '
         'Label425
         '
-        Me.Label425.Location = New System.Drawing.Point(8, 23)
+        Me.Label425.Location = New System.Drawing.Point(8, 47)
         Me.Label425.Name = "Label425"
         Me.Label425.Size = New System.Drawing.Size(186, 17)
-        Me.Label425.Text = "Scaling Shunt 2 Max Current (L 3)"
+        Me.Label425.Text = "Scaling Shunt 1 Max Voltage (L 4)"
         '
         'Label426
         '
-        Me.Label426.Location = New System.Drawing.Point(8, 47)
+        Me.Label426.Location = New System.Drawing.Point(8, 71)
         Me.Label426.Name = "Label426"
         Me.Label426.Size = New System.Drawing.Size(186, 17)
-        Me.Label426.Text = "Scaling Shunt 2 Max Voltage (L 3)"
+        Me.Label426.Text = "Shunt 1 Name (L 4)"
         '
         'Label427
         '
-        Me.Label427.Location = New System.Drawing.Point(8, 71)
+        Me.Label427.Location = New System.Drawing.Point(8, 23)
         Me.Label427.Name = "Label427"
         Me.Label427.Size = New System.Drawing.Size(186, 17)
-        Me.Label427.Text = "Shunt 2 Name (L 3)"
+        Me.Label427.Text = "Scaling Shunt 2 Max Current (L 4)"
         '
         'Label428
         '
-        Me.Label428.Location = New System.Drawing.Point(8, 23)
+        Me.Label428.Location = New System.Drawing.Point(8, 47)
         Me.Label428.Name = "Label428"
         Me.Label428.Size = New System.Drawing.Size(186, 17)
-        Me.Label428.Text = "Scaling Shunt 1 Max Current (L 4)"
+        Me.Label428.Text = "Scaling Shunt 2 Max Voltage (L 4)"
         '
         'Label429
         '
-        Me.Label429.Location = New System.Drawing.Point(8, 47)
+        Me.Label429.Location = New System.Drawing.Point(8, 71)
         Me.Label429.Name = "Label429"
         Me.Label429.Size = New System.Drawing.Size(186, 17)
-        Me.Label429.Text = "Scaling Shunt 1 Max Voltage (L 4)"
+        Me.Label429.Text = "Shunt 2 Name (L 4)"
         '
         'Label430
         '
-        Me.Label430.Location = New System.Drawing.Point(8, 71)
+        Me.Label430.Location = New System.Drawing.Point(8, 23)
         Me.Label430.Name = "Label430"
         Me.Label430.Size = New System.Drawing.Size(186, 17)
-        Me.Label430.Text = "Shunt 1 Name (L 4)"
+        Me.Label430.Text = "Disable Source Pre Trip"
         '
         'Label431
         '
         Me.Label431.Location = New System.Drawing.Point(8, 23)
         Me.Label431.Name = "Label431"
         Me.Label431.Size = New System.Drawing.Size(186, 17)
-        Me.Label431.Text = "Scaling Shunt 2 Max Current (L 4)"
+        Me.Label431.Text = "Remote AC Input Contactor"
         '
         'Label432
         '
-        Me.Label432.Location = New System.Drawing.Point(8, 47)
+        Me.Label432.Location = New System.Drawing.Point(8, 23)
         Me.Label432.Name = "Label432"
         Me.Label432.Size = New System.Drawing.Size(186, 17)
-        Me.Label432.Text = "Scaling Shunt 2 Max Voltage (L 4)"
+        Me.Label432.Text = "Remote AC Input Contactor (L 2)"
         '
         'Label433
         '
-        Me.Label433.Location = New System.Drawing.Point(8, 71)
+        Me.Label433.Location = New System.Drawing.Point(8, 23)
         Me.Label433.Name = "Label433"
         Me.Label433.Size = New System.Drawing.Size(186, 17)
-        Me.Label433.Text = "Shunt 2 Name (L 4)"
+        Me.Label433.Text = "Remote AC Input Contactor (L 3)"
         '
         'Label434
         '
         Me.Label434.Location = New System.Drawing.Point(8, 23)
         Me.Label434.Name = "Label434"
         Me.Label434.Size = New System.Drawing.Size(186, 17)
-        Me.Label434.Text = "Analog Control Output"
+        Me.Label434.Text = "Remote AC Input Contactor (L 4)"
         '
         'Label435
         '
-        Me.Label435.Location = New System.Drawing.Point(8, 47)
+        Me.Label435.Location = New System.Drawing.Point(6, 9)
         Me.Label435.Name = "Label435"
         Me.Label435.Size = New System.Drawing.Size(186, 17)
-        Me.Label435.Text = "Analog Control Assert Level"
+        Me.Label435.Text = "External Contactor CT"
         '
         'Label436
         '
-        Me.Label436.Location = New System.Drawing.Point(8, 71)
+        Me.Label436.Location = New System.Drawing.Point(6, 33)
         Me.Label436.Name = "Label436"
         Me.Label436.Size = New System.Drawing.Size(186, 17)
-        Me.Label436.Text = "Analog Control Deassert Level"
+        Me.Label436.Text = "External CT Ratio"
         '
         'Label437
         '
-        Me.Label437.Location = New System.Drawing.Point(8, 95)
+        Me.Label437.Location = New System.Drawing.Point(6, 105)
         Me.Label437.Name = "Label437"
         Me.Label437.Size = New System.Drawing.Size(186, 17)
-        Me.Label437.Text = "Analog Control Input"
+        Me.Label437.Text = "ACV Min"
         '
         'Label438
         '
-        Me.Label438.Location = New System.Drawing.Point(8, 23)
+        Me.Label438.Location = New System.Drawing.Point(6, 129)
         Me.Label438.Name = "Label438"
         Me.Label438.Size = New System.Drawing.Size(186, 17)
-        Me.Label438.Text = "AC Load Kwh Ctrl Assert Threshold"
+        Me.Label438.Text = "ACV Max"
         '
         'Label439
         '
-        Me.Label439.Location = New System.Drawing.Point(8, 47)
+        Me.Label439.Location = New System.Drawing.Point(6, 153)
         Me.Label439.Name = "Label439"
         Me.Label439.Size = New System.Drawing.Size(186, 17)
-        Me.Label439.Text = "AC Load Kwh Ctrl Output"
+        Me.Label439.Text = "AC Freq Min"
         '
         'Label440
         '
-        Me.Label440.Location = New System.Drawing.Point(8, 71)
+        Me.Label440.Location = New System.Drawing.Point(6, 177)
         Me.Label440.Name = "Label440"
         Me.Label440.Size = New System.Drawing.Size(186, 17)
-        Me.Label440.Text = "AC Load Kw Ctrl Assert Threshold"
+        Me.Label440.Text = "AC Freq Max"
         '
         'Label441
         '
-        Me.Label441.Location = New System.Drawing.Point(8, 95)
+        Me.Label441.Location = New System.Drawing.Point(6, 201)
         Me.Label441.Name = "Label441"
         Me.Label441.Size = New System.Drawing.Size(186, 17)
-        Me.Label441.Text = "AC Load Kw Ctrl Output"
+        Me.Label441.Text = "Grid Fail Backup Enable"
         '
         'Label442
         '
-        Me.Label442.Location = New System.Drawing.Point(8, 119)
+        Me.Label442.Location = New System.Drawing.Point(6, 225)
         Me.Label442.Name = "Label442"
         Me.Label442.Size = New System.Drawing.Size(186, 17)
-        Me.Label442.Text = "Zero Percent AC Coupled Output"
+        Me.Label442.Text = "Alternative ACV Min"
         '
         'Label443
         '
-        Me.Label443.Location = New System.Drawing.Point(8, 23)
+        Me.Label443.Location = New System.Drawing.Point(6, 249)
         Me.Label443.Name = "Label443"
         Me.Label443.Size = New System.Drawing.Size(186, 17)
-        Me.Label443.Text = "AC Source In Tolerance Output"
+        Me.Label443.Text = "Alternative ACV Max"
         '
         'Label444
         '
-        Me.Label444.Location = New System.Drawing.Point(8, 47)
+        Me.Label444.Location = New System.Drawing.Point(6, 273)
         Me.Label444.Name = "Label444"
         Me.Label444.Size = New System.Drawing.Size(186, 17)
-        Me.Label444.Text = "Backup Select Output"
+        Me.Label444.Text = "Alternative AC Freq Min"
         '
         'Label445
         '
-        Me.Label445.Location = New System.Drawing.Point(8, 23)
+        Me.Label445.Location = New System.Drawing.Point(6, 297)
         Me.Label445.Name = "Label445"
         Me.Label445.Size = New System.Drawing.Size(186, 17)
-        Me.Label445.Text = "Analog Control Input (L 2)"
+        Me.Label445.Text = "Alternative AC Freq Max"
         '
         'Label446
         '
-        Me.Label446.Location = New System.Drawing.Point(8, 47)
+        Me.Label446.Location = New System.Drawing.Point(444, 57)
         Me.Label446.Name = "Label446"
         Me.Label446.Size = New System.Drawing.Size(186, 17)
-        Me.Label446.Text = "Analog Control Assert Level (L 2)"
+        Me.Label446.Text = "ACV Min Connect"
         '
         'Label447
         '
-        Me.Label447.Location = New System.Drawing.Point(8, 71)
+        Me.Label447.Location = New System.Drawing.Point(444, 81)
         Me.Label447.Name = "Label447"
         Me.Label447.Size = New System.Drawing.Size(186, 17)
-        Me.Label447.Text = "Analog Control Deassert Level (L 2)"
+        Me.Label447.Text = "ACV Max Connect"
         '
         'Label448
         '
-        Me.Label448.Location = New System.Drawing.Point(8, 95)
+        Me.Label448.Location = New System.Drawing.Point(444, 105)
         Me.Label448.Name = "Label448"
         Me.Label448.Size = New System.Drawing.Size(186, 17)
-        Me.Label448.Text = "Analog Control Output (L 2)"
+        Me.Label448.Text = "AC Freq Min Connect"
         '
         'Label449
         '
-        Me.Label449.Location = New System.Drawing.Point(8, 23)
+        Me.Label449.Location = New System.Drawing.Point(444, 129)
         Me.Label449.Name = "Label449"
         Me.Label449.Size = New System.Drawing.Size(186, 17)
-        Me.Label449.Text = "AC Load Kwh Ctrl Assert Threshold (L 2)"
+        Me.Label449.Text = "AC Freq Max Connect"
         '
         'Label450
         '
-        Me.Label450.Location = New System.Drawing.Point(8, 47)
+        Me.Label450.Location = New System.Drawing.Point(8, 23)
         Me.Label450.Name = "Label450"
         Me.Label450.Size = New System.Drawing.Size(186, 17)
-        Me.Label450.Text = "AC Load Kwh Ctrl Output (L 2)"
+        Me.Label450.Text = "Analog Control Output"
         '
         'Label451
         '
-        Me.Label451.Location = New System.Drawing.Point(8, 71)
+        Me.Label451.Location = New System.Drawing.Point(8, 47)
         Me.Label451.Name = "Label451"
         Me.Label451.Size = New System.Drawing.Size(186, 17)
-        Me.Label451.Text = "AC Load Kw Ctrl Assert Threshold (L 2)"
+        Me.Label451.Text = "Analog Control Assert Level"
         '
         'Label452
         '
-        Me.Label452.Location = New System.Drawing.Point(8, 95)
+        Me.Label452.Location = New System.Drawing.Point(8, 71)
         Me.Label452.Name = "Label452"
         Me.Label452.Size = New System.Drawing.Size(186, 17)
-        Me.Label452.Text = "AC Load Kw Ctrl Output (L 2)"
+        Me.Label452.Text = "Analog Control Deassert Level"
         '
         'Label453
         '
-        Me.Label453.Location = New System.Drawing.Point(8, 119)
+        Me.Label453.Location = New System.Drawing.Point(8, 95)
         Me.Label453.Name = "Label453"
         Me.Label453.Size = New System.Drawing.Size(186, 17)
-        Me.Label453.Text = "Zero Percent AC Coupled Output (L 2)"
+        Me.Label453.Text = "Analog Control Input"
         '
         'Label454
         '
         Me.Label454.Location = New System.Drawing.Point(8, 23)
         Me.Label454.Name = "Label454"
         Me.Label454.Size = New System.Drawing.Size(186, 17)
-        Me.Label454.Text = "AC Source In Tolerance Output (L 2)"
+        Me.Label454.Text = "AC Load Kwh Ctrl Assert Threshold"
         '
         'Label455
         '
         Me.Label455.Location = New System.Drawing.Point(8, 47)
         Me.Label455.Name = "Label455"
         Me.Label455.Size = New System.Drawing.Size(186, 17)
-        Me.Label455.Text = "Backup Select Output (L 2)"
+        Me.Label455.Text = "AC Load Kwh Ctrl Output"
         '
         'Label456
         '
         Me.Label456.Location = New System.Drawing.Point(8, 71)
         Me.Label456.Name = "Label456"
         Me.Label456.Size = New System.Drawing.Size(186, 17)
-        Me.Label456.Text = "AC Coupled Alarm Output (L 2)"
+        Me.Label456.Text = "AC Load Kw Ctrl Assert Threshold"
         '
         'Label457
         '
-        Me.Label457.Location = New System.Drawing.Point(8, 23)
+        Me.Label457.Location = New System.Drawing.Point(8, 95)
         Me.Label457.Name = "Label457"
         Me.Label457.Size = New System.Drawing.Size(186, 17)
-        Me.Label457.Text = "Analog Control Input (L 3)"
+        Me.Label457.Text = "AC Load Kw Ctrl Output"
         '
         'Label458
         '
-        Me.Label458.Location = New System.Drawing.Point(8, 47)
+        Me.Label458.Location = New System.Drawing.Point(8, 119)
         Me.Label458.Name = "Label458"
         Me.Label458.Size = New System.Drawing.Size(186, 17)
-        Me.Label458.Text = "Analog Control Assert Level (L 3)"
+        Me.Label458.Text = "Zero Percent AC Coupled Output"
         '
         'Label459
         '
-        Me.Label459.Location = New System.Drawing.Point(8, 71)
+        Me.Label459.Location = New System.Drawing.Point(8, 23)
         Me.Label459.Name = "Label459"
         Me.Label459.Size = New System.Drawing.Size(186, 17)
-        Me.Label459.Text = "Analog Control Deassert Level (L 3)"
+        Me.Label459.Text = "AC Source In Tolerance Output"
         '
         'Label460
         '
-        Me.Label460.Location = New System.Drawing.Point(8, 95)
+        Me.Label460.Location = New System.Drawing.Point(8, 47)
         Me.Label460.Name = "Label460"
         Me.Label460.Size = New System.Drawing.Size(186, 17)
-        Me.Label460.Text = "Analog Control Output (L 3)"
+        Me.Label460.Text = "Backup Select Output"
         '
         'Label461
         '
         Me.Label461.Location = New System.Drawing.Point(8, 23)
         Me.Label461.Name = "Label461"
         Me.Label461.Size = New System.Drawing.Size(186, 17)
-        Me.Label461.Text = "AC Load Kwh Ctrl Assert Threshold (L 3)"
+        Me.Label461.Text = "Analog Control Input (L 2)"
         '
         'Label462
         '
         Me.Label462.Location = New System.Drawing.Point(8, 47)
         Me.Label462.Name = "Label462"
         Me.Label462.Size = New System.Drawing.Size(186, 17)
-        Me.Label462.Text = "AC Load Kwh Ctrl Output (L 3)"
+        Me.Label462.Text = "Analog Control Assert Level (L 2)"
         '
         'Label463
         '
         Me.Label463.Location = New System.Drawing.Point(8, 71)
         Me.Label463.Name = "Label463"
         Me.Label463.Size = New System.Drawing.Size(186, 17)
-        Me.Label463.Text = "AC Load Kw Ctrl Assert Threshold (L 3)"
+        Me.Label463.Text = "Analog Control Deassert Level (L 2)"
         '
         'Label464
         '
         Me.Label464.Location = New System.Drawing.Point(8, 95)
         Me.Label464.Name = "Label464"
         Me.Label464.Size = New System.Drawing.Size(186, 17)
-        Me.Label464.Text = "AC Load Kw Ctrl Output (L 3)"
+        Me.Label464.Text = "Analog Control Output (L 2)"
         '
         'Label465
         '
-        Me.Label465.Location = New System.Drawing.Point(8, 119)
+        Me.Label465.Location = New System.Drawing.Point(8, 23)
         Me.Label465.Name = "Label465"
         Me.Label465.Size = New System.Drawing.Size(186, 17)
-        Me.Label465.Text = "Zero Percent AC Coupled Output (L 3)"
+        Me.Label465.Text = "AC Load Kwh Ctrl Assert Threshold (L 2)"
         '
         'Label466
         '
-        Me.Label466.Location = New System.Drawing.Point(8, 23)
+        Me.Label466.Location = New System.Drawing.Point(8, 47)
         Me.Label466.Name = "Label466"
         Me.Label466.Size = New System.Drawing.Size(186, 17)
-        Me.Label466.Text = "AC Source In Tolerance Output (L 3)"
+        Me.Label466.Text = "AC Load Kwh Ctrl Output (L 2)"
         '
         'Label467
         '
-        Me.Label467.Location = New System.Drawing.Point(8, 47)
+        Me.Label467.Location = New System.Drawing.Point(8, 71)
         Me.Label467.Name = "Label467"
         Me.Label467.Size = New System.Drawing.Size(186, 17)
-        Me.Label467.Text = "Backup Select Output (L 3)"
+        Me.Label467.Text = "AC Load Kw Ctrl Assert Threshold (L 2)"
         '
         'Label468
         '
-        Me.Label468.Location = New System.Drawing.Point(8, 71)
+        Me.Label468.Location = New System.Drawing.Point(8, 95)
         Me.Label468.Name = "Label468"
         Me.Label468.Size = New System.Drawing.Size(186, 17)
-        Me.Label468.Text = "AC Coupled Alarm Output (L 3)"
+        Me.Label468.Text = "AC Load Kw Ctrl Output (L 2)"
         '
         'Label469
         '
-        Me.Label469.Location = New System.Drawing.Point(8, 23)
+        Me.Label469.Location = New System.Drawing.Point(8, 119)
         Me.Label469.Name = "Label469"
         Me.Label469.Size = New System.Drawing.Size(186, 17)
-        Me.Label469.Text = "Analog Control Input (L 4)"
+        Me.Label469.Text = "Zero Percent AC Coupled Output (L 2)"
         '
         'Label470
         '
-        Me.Label470.Location = New System.Drawing.Point(8, 47)
+        Me.Label470.Location = New System.Drawing.Point(8, 23)
         Me.Label470.Name = "Label470"
         Me.Label470.Size = New System.Drawing.Size(186, 17)
-        Me.Label470.Text = "Analog Control Assert Level (L 4)"
+        Me.Label470.Text = "AC Source In Tolerance Output (L 2)"
         '
         'Label471
         '
-        Me.Label471.Location = New System.Drawing.Point(8, 71)
+        Me.Label471.Location = New System.Drawing.Point(8, 47)
         Me.Label471.Name = "Label471"
         Me.Label471.Size = New System.Drawing.Size(186, 17)
-        Me.Label471.Text = "Analog Control Deassert Level (L 4)"
+        Me.Label471.Text = "Backup Select Output (L 2)"
         '
         'Label472
         '
-        Me.Label472.Location = New System.Drawing.Point(8, 95)
+        Me.Label472.Location = New System.Drawing.Point(8, 71)
         Me.Label472.Name = "Label472"
         Me.Label472.Size = New System.Drawing.Size(186, 17)
-        Me.Label472.Text = "Analog Control Output (L 4)"
+        Me.Label472.Text = "AC Coupled Alarm Output (L 2)"
         '
         'Label473
         '
         Me.Label473.Location = New System.Drawing.Point(8, 23)
         Me.Label473.Name = "Label473"
         Me.Label473.Size = New System.Drawing.Size(186, 17)
-        Me.Label473.Text = "AC Load Kwh Ctrl Assert Threshold (L 4)"
+        Me.Label473.Text = "Analog Control Input (L 3)"
         '
         'Label474
         '
         Me.Label474.Location = New System.Drawing.Point(8, 47)
         Me.Label474.Name = "Label474"
         Me.Label474.Size = New System.Drawing.Size(186, 17)
-        Me.Label474.Text = "AC Load Kwh Ctrl Output (L 4)"
+        Me.Label474.Text = "Analog Control Assert Level (L 3)"
         '
         'Label475
         '
         Me.Label475.Location = New System.Drawing.Point(8, 71)
         Me.Label475.Name = "Label475"
         Me.Label475.Size = New System.Drawing.Size(186, 17)
-        Me.Label475.Text = "AC Load Kw Ctrl Assert Threshold (L 4)"
+        Me.Label475.Text = "Analog Control Deassert Level (L 3)"
         '
         'Label476
         '
         Me.Label476.Location = New System.Drawing.Point(8, 95)
         Me.Label476.Name = "Label476"
         Me.Label476.Size = New System.Drawing.Size(186, 17)
-        Me.Label476.Text = "AC Load Kw Ctrl Output (L 4)"
+        Me.Label476.Text = "Analog Control Output (L 3)"
         '
         'Label477
         '
-        Me.Label477.Location = New System.Drawing.Point(8, 119)
+        Me.Label477.Location = New System.Drawing.Point(8, 23)
         Me.Label477.Name = "Label477"
         Me.Label477.Size = New System.Drawing.Size(186, 17)
-        Me.Label477.Text = "Zero Percent AC Coupled Output (L 4)"
+        Me.Label477.Text = "AC Load Kwh Ctrl Assert Threshold (L 3)"
         '
         'Label478
         '
-        Me.Label478.Location = New System.Drawing.Point(8, 23)
+        Me.Label478.Location = New System.Drawing.Point(8, 47)
         Me.Label478.Name = "Label478"
         Me.Label478.Size = New System.Drawing.Size(186, 17)
-        Me.Label478.Text = "AC Source In Tolerance Output (L 4)"
+        Me.Label478.Text = "AC Load Kwh Ctrl Output (L 3)"
         '
         'Label479
         '
-        Me.Label479.Location = New System.Drawing.Point(8, 47)
+        Me.Label479.Location = New System.Drawing.Point(8, 71)
         Me.Label479.Name = "Label479"
         Me.Label479.Size = New System.Drawing.Size(186, 17)
-        Me.Label479.Text = "Backup Select Output (L 4)"
+        Me.Label479.Text = "AC Load Kw Ctrl Assert Threshold (L 3)"
         '
         'Label480
         '
-        Me.Label480.Location = New System.Drawing.Point(8, 71)
+        Me.Label480.Location = New System.Drawing.Point(8, 95)
         Me.Label480.Name = "Label480"
         Me.Label480.Size = New System.Drawing.Size(186, 17)
-        Me.Label480.Text = "AC Coupled Alarm Output (L 4)"
+        Me.Label480.Text = "AC Load Kw Ctrl Output (L 3)"
         '
         'Label481
         '
-        Me.Label481.Location = New System.Drawing.Point(6, 9)
+        Me.Label481.Location = New System.Drawing.Point(8, 119)
         Me.Label481.Name = "Label481"
         Me.Label481.Size = New System.Drawing.Size(186, 17)
-        Me.Label481.Text = "Generator Run Output"
+        Me.Label481.Text = "Zero Percent AC Coupled Output (L 3)"
         '
         'Label482
         '
-        Me.Label482.Location = New System.Drawing.Point(6, 33)
+        Me.Label482.Location = New System.Drawing.Point(8, 23)
         Me.Label482.Name = "Label482"
         Me.Label482.Size = New System.Drawing.Size(186, 17)
-        Me.Label482.Text = "Generator Start Output"
+        Me.Label482.Text = "AC Source In Tolerance Output (L 3)"
         '
         'Label483
         '
-        Me.Label483.Location = New System.Drawing.Point(6, 57)
+        Me.Label483.Location = New System.Drawing.Point(8, 47)
         Me.Label483.Name = "Label483"
         Me.Label483.Size = New System.Drawing.Size(186, 17)
-        Me.Label483.Text = "Digital Control Output"
+        Me.Label483.Text = "Backup Select Output (L 3)"
         '
         'Label484
         '
-        Me.Label484.Location = New System.Drawing.Point(6, 81)
+        Me.Label484.Location = New System.Drawing.Point(8, 71)
         Me.Label484.Name = "Label484"
         Me.Label484.Size = New System.Drawing.Size(186, 17)
-        Me.Label484.Text = "Alarm Output"
+        Me.Label484.Text = "AC Coupled Alarm Output (L 3)"
         '
         'Label485
         '
-        Me.Label485.Location = New System.Drawing.Point(6, 105)
+        Me.Label485.Location = New System.Drawing.Point(8, 23)
         Me.Label485.Name = "Label485"
         Me.Label485.Size = New System.Drawing.Size(186, 17)
-        Me.Label485.Text = "Generator Fault Input"
+        Me.Label485.Text = "Analog Control Input (L 4)"
         '
         'Label486
         '
-        Me.Label486.Location = New System.Drawing.Point(6, 129)
+        Me.Label486.Location = New System.Drawing.Point(8, 47)
         Me.Label486.Name = "Label486"
         Me.Label486.Size = New System.Drawing.Size(186, 17)
-        Me.Label486.Text = "Generator Low Fuel Input"
+        Me.Label486.Text = "Analog Control Assert Level (L 4)"
         '
         'Label487
         '
-        Me.Label487.Location = New System.Drawing.Point(6, 153)
+        Me.Label487.Location = New System.Drawing.Point(8, 71)
         Me.Label487.Name = "Label487"
         Me.Label487.Size = New System.Drawing.Size(186, 17)
-        Me.Label487.Text = "Generator No Fuel Input"
+        Me.Label487.Text = "Analog Control Deassert Level (L 4)"
         '
         'Label488
         '
-        Me.Label488.Location = New System.Drawing.Point(6, 177)
+        Me.Label488.Location = New System.Drawing.Point(8, 95)
         Me.Label488.Name = "Label488"
         Me.Label488.Size = New System.Drawing.Size(186, 17)
-        Me.Label488.Text = "Generator Available Input"
+        Me.Label488.Text = "Analog Control Output (L 4)"
         '
         'Label489
         '
-        Me.Label489.Location = New System.Drawing.Point(6, 201)
+        Me.Label489.Location = New System.Drawing.Point(8, 23)
         Me.Label489.Name = "Label489"
         Me.Label489.Size = New System.Drawing.Size(186, 17)
-        Me.Label489.Text = "Digital Control State"
+        Me.Label489.Text = "AC Load Kwh Ctrl Assert Threshold (L 4)"
         '
         'Label490
         '
-        Me.Label490.Location = New System.Drawing.Point(6, 225)
+        Me.Label490.Location = New System.Drawing.Point(8, 47)
         Me.Label490.Name = "Label490"
         Me.Label490.Size = New System.Drawing.Size(186, 17)
-        Me.Label490.Text = "Digital Control Input"
+        Me.Label490.Text = "AC Load Kwh Ctrl Output (L 4)"
         '
         'Label491
         '
-        Me.Label491.Location = New System.Drawing.Point(364, 9)
+        Me.Label491.Location = New System.Drawing.Point(8, 71)
         Me.Label491.Name = "Label491"
         Me.Label491.Size = New System.Drawing.Size(186, 17)
-        Me.Label491.Text = "AC Input Power Level Input"
+        Me.Label491.Text = "AC Load Kw Ctrl Assert Threshold (L 4)"
         '
         'Label492
         '
-        Me.Label492.Location = New System.Drawing.Point(364, 33)
+        Me.Label492.Location = New System.Drawing.Point(8, 95)
         Me.Label492.Name = "Label492"
         Me.Label492.Size = New System.Drawing.Size(186, 17)
-        Me.Label492.Text = "AC Load Hold On"
+        Me.Label492.Text = "AC Load Kw Ctrl Output (L 4)"
         '
         'Label493
         '
-        Me.Label493.Location = New System.Drawing.Point(364, 57)
+        Me.Label493.Location = New System.Drawing.Point(8, 119)
         Me.Label493.Name = "Label493"
         Me.Label493.Size = New System.Drawing.Size(186, 17)
-        Me.Label493.Text = "Generator Fault Input Edge"
+        Me.Label493.Text = "Zero Percent AC Coupled Output (L 4)"
         '
         'Label494
         '
-        Me.Label494.Location = New System.Drawing.Point(364, 81)
+        Me.Label494.Location = New System.Drawing.Point(8, 23)
         Me.Label494.Name = "Label494"
         Me.Label494.Size = New System.Drawing.Size(186, 17)
-        Me.Label494.Text = "Generator Low Fuel Input Edge"
+        Me.Label494.Text = "AC Source In Tolerance Output (L 4)"
         '
         'Label495
         '
-        Me.Label495.Location = New System.Drawing.Point(364, 105)
+        Me.Label495.Location = New System.Drawing.Point(8, 47)
         Me.Label495.Name = "Label495"
         Me.Label495.Size = New System.Drawing.Size(186, 17)
-        Me.Label495.Text = "Generator No Fuel Input Edge"
+        Me.Label495.Text = "Backup Select Output (L 4)"
         '
         'Label496
         '
-        Me.Label496.Location = New System.Drawing.Point(364, 129)
+        Me.Label496.Location = New System.Drawing.Point(8, 71)
         Me.Label496.Name = "Label496"
         Me.Label496.Size = New System.Drawing.Size(186, 17)
-        Me.Label496.Text = "Generator Available Input Edge"
+        Me.Label496.Text = "AC Coupled Alarm Output (L 4)"
         '
         'Label497
         '
-        Me.Label497.Location = New System.Drawing.Point(364, 153)
+        Me.Label497.Location = New System.Drawing.Point(6, 9)
         Me.Label497.Name = "Label497"
         Me.Label497.Size = New System.Drawing.Size(186, 17)
-        Me.Label497.Text = "Digital Control Input Edge"
+        Me.Label497.Text = "Generator Run Output"
         '
         'Label498
         '
-        Me.Label498.Location = New System.Drawing.Point(364, 177)
+        Me.Label498.Location = New System.Drawing.Point(6, 33)
         Me.Label498.Name = "Label498"
         Me.Label498.Size = New System.Drawing.Size(186, 17)
-        Me.Label498.Text = "AC Input Power Level Input Edge"
+        Me.Label498.Text = "Generator Start Output"
         '
         'Label499
         '
-        Me.Label499.Location = New System.Drawing.Point(364, 201)
+        Me.Label499.Location = New System.Drawing.Point(6, 57)
         Me.Label499.Name = "Label499"
         Me.Label499.Size = New System.Drawing.Size(186, 17)
-        Me.Label499.Text = "Generator Remote Start"
+        Me.Label499.Text = "Digital Control Output"
         '
         'Label500
         '
-        Me.Label500.Location = New System.Drawing.Point(364, 225)
+        Me.Label500.Location = New System.Drawing.Point(6, 81)
         Me.Label500.Name = "Label500"
         Me.Label500.Size = New System.Drawing.Size(186, 17)
-        Me.Label500.Text = "Generator Remote Start Edge"
+        Me.Label500.Text = "Alarm Output"
         '
         'Label501
         '
-        Me.Label501.Location = New System.Drawing.Point(722, 105)
+        Me.Label501.Location = New System.Drawing.Point(6, 105)
         Me.Label501.Name = "Label501"
         Me.Label501.Size = New System.Drawing.Size(186, 17)
-        Me.Label501.Text = "Grid Available Input"
+        Me.Label501.Text = "Generator Fault Input"
         '
         'Label502
         '
-        Me.Label502.Location = New System.Drawing.Point(722, 153)
+        Me.Label502.Location = New System.Drawing.Point(6, 129)
         Me.Label502.Name = "Label502"
         Me.Label502.Size = New System.Drawing.Size(186, 17)
-        Me.Label502.Text = "Power Override Input Edge"
+        Me.Label502.Text = "Generator Low Fuel Input"
         '
         'Label503
         '
-        Me.Label503.Location = New System.Drawing.Point(8, 23)
+        Me.Label503.Location = New System.Drawing.Point(6, 153)
         Me.Label503.Name = "Label503"
         Me.Label503.Size = New System.Drawing.Size(186, 17)
-        Me.Label503.Text = "Absorb Output"
+        Me.Label503.Text = "Generator No Fuel Input"
         '
         'Label504
         '
-        Me.Label504.Location = New System.Drawing.Point(8, 47)
+        Me.Label504.Location = New System.Drawing.Point(6, 177)
         Me.Label504.Name = "Label504"
         Me.Label504.Size = New System.Drawing.Size(186, 17)
-        Me.Label504.Text = "Float Output"
+        Me.Label504.Text = "Generator Available Input"
         '
         'Label505
         '
-        Me.Label505.Location = New System.Drawing.Point(8, 23)
+        Me.Label505.Location = New System.Drawing.Point(6, 201)
         Me.Label505.Name = "Label505"
         Me.Label505.Size = New System.Drawing.Size(186, 17)
-        Me.Label505.Text = "Battery Voltage Output"
+        Me.Label505.Text = "Digital Control State"
         '
         'Label506
         '
-        Me.Label506.Location = New System.Drawing.Point(8, 47)
+        Me.Label506.Location = New System.Drawing.Point(6, 225)
         Me.Label506.Name = "Label506"
         Me.Label506.Size = New System.Drawing.Size(186, 17)
-        Me.Label506.Text = "Battery Voltage Assert Level"
+        Me.Label506.Text = "Digital Control Input"
         '
         'Label507
         '
-        Me.Label507.Location = New System.Drawing.Point(8, 71)
+        Me.Label507.Location = New System.Drawing.Point(364, 9)
         Me.Label507.Name = "Label507"
         Me.Label507.Size = New System.Drawing.Size(186, 17)
-        Me.Label507.Text = "Battery Voltage Deassert Level"
+        Me.Label507.Text = "AC Input Power Level Input"
         '
         'Label508
         '
-        Me.Label508.Location = New System.Drawing.Point(8, 95)
+        Me.Label508.Location = New System.Drawing.Point(364, 33)
         Me.Label508.Name = "Label508"
         Me.Label508.Size = New System.Drawing.Size(186, 17)
-        Me.Label508.Text = "So C Output"
+        Me.Label508.Text = "AC Load Hold On"
         '
         'Label509
         '
-        Me.Label509.Location = New System.Drawing.Point(8, 119)
+        Me.Label509.Location = New System.Drawing.Point(364, 57)
         Me.Label509.Name = "Label509"
         Me.Label509.Size = New System.Drawing.Size(186, 17)
-        Me.Label509.Text = "SoC Assert Level"
+        Me.Label509.Text = "Generator Fault Input Edge"
         '
         'Label510
         '
-        Me.Label510.Location = New System.Drawing.Point(8, 143)
+        Me.Label510.Location = New System.Drawing.Point(364, 81)
         Me.Label510.Name = "Label510"
         Me.Label510.Size = New System.Drawing.Size(186, 17)
-        Me.Label510.Text = "SoC Deassert Level"
+        Me.Label510.Text = "Generator Low Fuel Input Edge"
         '
         'Label511
         '
-        Me.Label511.Location = New System.Drawing.Point(8, 167)
+        Me.Label511.Location = New System.Drawing.Point(364, 105)
         Me.Label511.Name = "Label511"
         Me.Label511.Size = New System.Drawing.Size(186, 17)
-        Me.Label511.Text = "High Battery Alert"
+        Me.Label511.Text = "Generator No Fuel Input Edge"
         '
         'Label512
         '
-        Me.Label512.Location = New System.Drawing.Point(8, 23)
+        Me.Label512.Location = New System.Drawing.Point(364, 129)
         Me.Label512.Name = "Label512"
         Me.Label512.Size = New System.Drawing.Size(186, 17)
-        Me.Label512.Text = "Initial Output (L 2)"
+        Me.Label512.Text = "Generator Available Input Edge"
         '
         'Label513
         '
-        Me.Label513.Location = New System.Drawing.Point(8, 47)
+        Me.Label513.Location = New System.Drawing.Point(364, 153)
         Me.Label513.Name = "Label513"
         Me.Label513.Size = New System.Drawing.Size(186, 17)
-        Me.Label513.Text = "Bulk Output (L 2)"
+        Me.Label513.Text = "Digital Control Input Edge"
         '
         'Label514
         '
-        Me.Label514.Location = New System.Drawing.Point(8, 71)
+        Me.Label514.Location = New System.Drawing.Point(364, 177)
         Me.Label514.Name = "Label514"
         Me.Label514.Size = New System.Drawing.Size(186, 17)
-        Me.Label514.Text = "Absorb Output (L 2)"
+        Me.Label514.Text = "AC Input Power Level Input Edge"
         '
         'Label515
         '
-        Me.Label515.Location = New System.Drawing.Point(8, 95)
+        Me.Label515.Location = New System.Drawing.Point(364, 201)
         Me.Label515.Name = "Label515"
         Me.Label515.Size = New System.Drawing.Size(186, 17)
-        Me.Label515.Text = "Float Output (L 2)"
+        Me.Label515.Text = "Generator Remote Start"
         '
         'Label516
         '
-        Me.Label516.Location = New System.Drawing.Point(8, 119)
+        Me.Label516.Location = New System.Drawing.Point(364, 225)
         Me.Label516.Name = "Label516"
         Me.Label516.Size = New System.Drawing.Size(186, 17)
-        Me.Label516.Text = "Equalise Output (L 2)"
+        Me.Label516.Text = "Generator Remote Start Edge"
         '
         'Label517
         '
-        Me.Label517.Location = New System.Drawing.Point(8, 23)
+        Me.Label517.Location = New System.Drawing.Point(722, 105)
         Me.Label517.Name = "Label517"
         Me.Label517.Size = New System.Drawing.Size(186, 17)
-        Me.Label517.Text = "High Battery Alert (L 2)"
+        Me.Label517.Text = "Grid Available Input"
         '
         'Label518
         '
-        Me.Label518.Location = New System.Drawing.Point(8, 47)
+        Me.Label518.Location = New System.Drawing.Point(722, 153)
         Me.Label518.Name = "Label518"
         Me.Label518.Size = New System.Drawing.Size(186, 17)
-        Me.Label518.Text = "Battery Voltage Output (L 2)"
+        Me.Label518.Text = "Power Override Input Edge"
         '
         'Label519
         '
-        Me.Label519.Location = New System.Drawing.Point(8, 71)
+        Me.Label519.Location = New System.Drawing.Point(8, 23)
         Me.Label519.Name = "Label519"
         Me.Label519.Size = New System.Drawing.Size(186, 17)
-        Me.Label519.Text = "Battery Voltage Assert Level (L 2)"
+        Me.Label519.Text = "Absorb Output"
         '
         'Label520
         '
-        Me.Label520.Location = New System.Drawing.Point(8, 95)
+        Me.Label520.Location = New System.Drawing.Point(8, 47)
         Me.Label520.Name = "Label520"
         Me.Label520.Size = New System.Drawing.Size(186, 17)
-        Me.Label520.Text = "Battery Voltage Deassert Level (L 2)"
+        Me.Label520.Text = "Float Output"
         '
         'Label521
         '
-        Me.Label521.Location = New System.Drawing.Point(8, 119)
+        Me.Label521.Location = New System.Drawing.Point(8, 23)
         Me.Label521.Name = "Label521"
         Me.Label521.Size = New System.Drawing.Size(186, 17)
-        Me.Label521.Text = "So C Output (L 2)"
+        Me.Label521.Text = "Battery Voltage Output"
         '
         'Label522
         '
-        Me.Label522.Location = New System.Drawing.Point(8, 143)
+        Me.Label522.Location = New System.Drawing.Point(8, 47)
         Me.Label522.Name = "Label522"
         Me.Label522.Size = New System.Drawing.Size(186, 17)
-        Me.Label522.Text = "SoC Assert Level (L 2)"
+        Me.Label522.Text = "Battery Voltage Assert Level"
         '
         'Label523
         '
-        Me.Label523.Location = New System.Drawing.Point(8, 167)
+        Me.Label523.Location = New System.Drawing.Point(8, 71)
         Me.Label523.Name = "Label523"
         Me.Label523.Size = New System.Drawing.Size(186, 17)
-        Me.Label523.Text = "SoC Deassert Level (L 2)"
+        Me.Label523.Text = "Battery Voltage Deassert Level"
         '
         'Label524
         '
-        Me.Label524.Location = New System.Drawing.Point(8, 23)
+        Me.Label524.Location = New System.Drawing.Point(8, 95)
         Me.Label524.Name = "Label524"
         Me.Label524.Size = New System.Drawing.Size(186, 17)
-        Me.Label524.Text = "Initial Output (L 3)"
+        Me.Label524.Text = "So C Output"
         '
         'Label525
         '
-        Me.Label525.Location = New System.Drawing.Point(8, 47)
+        Me.Label525.Location = New System.Drawing.Point(8, 119)
         Me.Label525.Name = "Label525"
         Me.Label525.Size = New System.Drawing.Size(186, 17)
-        Me.Label525.Text = "Bulk Output (L 3)"
+        Me.Label525.Text = "SoC Assert Level"
         '
         'Label526
         '
-        Me.Label526.Location = New System.Drawing.Point(8, 71)
+        Me.Label526.Location = New System.Drawing.Point(8, 143)
         Me.Label526.Name = "Label526"
         Me.Label526.Size = New System.Drawing.Size(186, 17)
-        Me.Label526.Text = "Absorb Output (L 3)"
+        Me.Label526.Text = "SoC Deassert Level"
         '
         'Label527
         '
-        Me.Label527.Location = New System.Drawing.Point(8, 95)
+        Me.Label527.Location = New System.Drawing.Point(8, 167)
         Me.Label527.Name = "Label527"
         Me.Label527.Size = New System.Drawing.Size(186, 17)
-        Me.Label527.Text = "Float Output (L 3)"
+        Me.Label527.Text = "High Battery Alert"
         '
         'Label528
         '
-        Me.Label528.Location = New System.Drawing.Point(8, 119)
+        Me.Label528.Location = New System.Drawing.Point(8, 23)
         Me.Label528.Name = "Label528"
         Me.Label528.Size = New System.Drawing.Size(186, 17)
-        Me.Label528.Text = "Equalise Output (L 3)"
+        Me.Label528.Text = "Initial Output (L 2)"
         '
         'Label529
         '
-        Me.Label529.Location = New System.Drawing.Point(8, 23)
+        Me.Label529.Location = New System.Drawing.Point(8, 47)
         Me.Label529.Name = "Label529"
         Me.Label529.Size = New System.Drawing.Size(186, 17)
-        Me.Label529.Text = "High Battery Alert (L 3)"
+        Me.Label529.Text = "Bulk Output (L 2)"
         '
         'Label530
         '
-        Me.Label530.Location = New System.Drawing.Point(8, 47)
+        Me.Label530.Location = New System.Drawing.Point(8, 71)
         Me.Label530.Name = "Label530"
         Me.Label530.Size = New System.Drawing.Size(186, 17)
-        Me.Label530.Text = "Battery Voltage Output (L 3)"
+        Me.Label530.Text = "Absorb Output (L 2)"
         '
         'Label531
         '
-        Me.Label531.Location = New System.Drawing.Point(8, 71)
+        Me.Label531.Location = New System.Drawing.Point(8, 95)
         Me.Label531.Name = "Label531"
         Me.Label531.Size = New System.Drawing.Size(186, 17)
-        Me.Label531.Text = "Battery Voltage Assert Level (L 3)"
+        Me.Label531.Text = "Float Output (L 2)"
         '
         'Label532
         '
-        Me.Label532.Location = New System.Drawing.Point(8, 95)
+        Me.Label532.Location = New System.Drawing.Point(8, 119)
         Me.Label532.Name = "Label532"
         Me.Label532.Size = New System.Drawing.Size(186, 17)
-        Me.Label532.Text = "Battery Voltage Deassert Level (L 3)"
+        Me.Label532.Text = "Equalise Output (L 2)"
         '
         'Label533
         '
-        Me.Label533.Location = New System.Drawing.Point(8, 119)
+        Me.Label533.Location = New System.Drawing.Point(8, 23)
         Me.Label533.Name = "Label533"
         Me.Label533.Size = New System.Drawing.Size(186, 17)
-        Me.Label533.Text = "So C Output (L 3)"
+        Me.Label533.Text = "High Battery Alert (L 2)"
         '
         'Label534
         '
-        Me.Label534.Location = New System.Drawing.Point(8, 143)
+        Me.Label534.Location = New System.Drawing.Point(8, 47)
         Me.Label534.Name = "Label534"
         Me.Label534.Size = New System.Drawing.Size(186, 17)
-        Me.Label534.Text = "SoC Assert Level (L 3)"
+        Me.Label534.Text = "Battery Voltage Output (L 2)"
         '
         'Label535
         '
-        Me.Label535.Location = New System.Drawing.Point(8, 167)
+        Me.Label535.Location = New System.Drawing.Point(8, 71)
         Me.Label535.Name = "Label535"
         Me.Label535.Size = New System.Drawing.Size(186, 17)
-        Me.Label535.Text = "SoC Deassert Level (L 3)"
+        Me.Label535.Text = "Battery Voltage Assert Level (L 2)"
         '
         'Label536
         '
-        Me.Label536.Location = New System.Drawing.Point(8, 23)
+        Me.Label536.Location = New System.Drawing.Point(8, 95)
         Me.Label536.Name = "Label536"
         Me.Label536.Size = New System.Drawing.Size(186, 17)
-        Me.Label536.Text = "Initial Output (L 4)"
+        Me.Label536.Text = "Battery Voltage Deassert Level (L 2)"
         '
         'Label537
         '
-        Me.Label537.Location = New System.Drawing.Point(8, 47)
+        Me.Label537.Location = New System.Drawing.Point(8, 119)
         Me.Label537.Name = "Label537"
         Me.Label537.Size = New System.Drawing.Size(186, 17)
-        Me.Label537.Text = "Bulk Output (L 4)"
+        Me.Label537.Text = "So C Output (L 2)"
         '
         'Label538
         '
-        Me.Label538.Location = New System.Drawing.Point(8, 71)
+        Me.Label538.Location = New System.Drawing.Point(8, 143)
         Me.Label538.Name = "Label538"
         Me.Label538.Size = New System.Drawing.Size(186, 17)
-        Me.Label538.Text = "Absorb Output (L 4)"
+        Me.Label538.Text = "SoC Assert Level (L 2)"
         '
         'Label539
         '
-        Me.Label539.Location = New System.Drawing.Point(8, 95)
+        Me.Label539.Location = New System.Drawing.Point(8, 167)
         Me.Label539.Name = "Label539"
         Me.Label539.Size = New System.Drawing.Size(186, 17)
-        Me.Label539.Text = "Float Output (L 4)"
+        Me.Label539.Text = "SoC Deassert Level (L 2)"
         '
         'Label540
         '
-        Me.Label540.Location = New System.Drawing.Point(8, 119)
+        Me.Label540.Location = New System.Drawing.Point(8, 23)
         Me.Label540.Name = "Label540"
         Me.Label540.Size = New System.Drawing.Size(186, 17)
-        Me.Label540.Text = "Equalise Output (L 4)"
+        Me.Label540.Text = "Initial Output (L 3)"
         '
         'Label541
         '
-        Me.Label541.Location = New System.Drawing.Point(8, 23)
+        Me.Label541.Location = New System.Drawing.Point(8, 47)
         Me.Label541.Name = "Label541"
         Me.Label541.Size = New System.Drawing.Size(186, 17)
-        Me.Label541.Text = "High Battery Alert (L 4)"
+        Me.Label541.Text = "Bulk Output (L 3)"
         '
         'Label542
         '
-        Me.Label542.Location = New System.Drawing.Point(8, 47)
+        Me.Label542.Location = New System.Drawing.Point(8, 71)
         Me.Label542.Name = "Label542"
         Me.Label542.Size = New System.Drawing.Size(186, 17)
-        Me.Label542.Text = "Battery Voltage Output (L 4)"
+        Me.Label542.Text = "Absorb Output (L 3)"
         '
         'Label543
         '
-        Me.Label543.Location = New System.Drawing.Point(8, 71)
+        Me.Label543.Location = New System.Drawing.Point(8, 95)
         Me.Label543.Name = "Label543"
         Me.Label543.Size = New System.Drawing.Size(186, 17)
-        Me.Label543.Text = "Battery Voltage Assert Level (L 4)"
+        Me.Label543.Text = "Float Output (L 3)"
         '
         'Label544
         '
-        Me.Label544.Location = New System.Drawing.Point(8, 95)
+        Me.Label544.Location = New System.Drawing.Point(8, 119)
         Me.Label544.Name = "Label544"
         Me.Label544.Size = New System.Drawing.Size(186, 17)
-        Me.Label544.Text = "Battery Voltage Deassert Level (L 4)"
+        Me.Label544.Text = "Equalise Output (L 3)"
         '
         'Label545
         '
-        Me.Label545.Location = New System.Drawing.Point(8, 119)
+        Me.Label545.Location = New System.Drawing.Point(8, 23)
         Me.Label545.Name = "Label545"
         Me.Label545.Size = New System.Drawing.Size(186, 17)
-        Me.Label545.Text = "So C Output (L 4)"
+        Me.Label545.Text = "High Battery Alert (L 3)"
         '
         'Label546
         '
-        Me.Label546.Location = New System.Drawing.Point(8, 143)
+        Me.Label546.Location = New System.Drawing.Point(8, 47)
         Me.Label546.Name = "Label546"
         Me.Label546.Size = New System.Drawing.Size(186, 17)
-        Me.Label546.Text = "SoC Assert Level (L 4)"
+        Me.Label546.Text = "Battery Voltage Output (L 3)"
         '
         'Label547
         '
-        Me.Label547.Location = New System.Drawing.Point(8, 167)
+        Me.Label547.Location = New System.Drawing.Point(8, 71)
         Me.Label547.Name = "Label547"
         Me.Label547.Size = New System.Drawing.Size(186, 17)
-        Me.Label547.Text = "SoC Deassert Level (L 4)"
+        Me.Label547.Text = "Battery Voltage Assert Level (L 3)"
         '
         'Label548
         '
-        Me.Label548.Location = New System.Drawing.Point(6, 9)
+        Me.Label548.Location = New System.Drawing.Point(8, 95)
         Me.Label548.Name = "Label548"
         Me.Label548.Size = New System.Drawing.Size(186, 17)
-        Me.Label548.Text = "Float Return Input"
+        Me.Label548.Text = "Battery Voltage Deassert Level (L 3)"
         '
         'Label549
         '
-        Me.Label549.Location = New System.Drawing.Point(6, 33)
+        Me.Label549.Location = New System.Drawing.Point(8, 119)
         Me.Label549.Name = "Label549"
         Me.Label549.Size = New System.Drawing.Size(186, 17)
-        Me.Label549.Text = "Float Return Input Edge"
+        Me.Label549.Text = "So C Output (L 3)"
         '
         'Label550
         '
-        Me.Label550.Location = New System.Drawing.Point(6, 57)
+        Me.Label550.Location = New System.Drawing.Point(8, 143)
         Me.Label550.Name = "Label550"
         Me.Label550.Size = New System.Drawing.Size(186, 17)
-        Me.Label550.Text = "Low Battery Shdwn Overrride"
+        Me.Label550.Text = "SoC Assert Level (L 3)"
         '
         'Label551
         '
-        Me.Label551.Location = New System.Drawing.Point(6, 81)
+        Me.Label551.Location = New System.Drawing.Point(8, 167)
         Me.Label551.Name = "Label551"
         Me.Label551.Size = New System.Drawing.Size(186, 17)
-        Me.Label551.Text = "Low Battery Shdwn Overrride Edge"
+        Me.Label551.Text = "SoC Deassert Level (L 3)"
         '
         'Label552
         '
-        Me.Label552.Location = New System.Drawing.Point(722, 57)
+        Me.Label552.Location = New System.Drawing.Point(8, 23)
         Me.Label552.Name = "Label552"
         Me.Label552.Size = New System.Drawing.Size(186, 17)
-        Me.Label552.Text = "Charger Lockout Input"
+        Me.Label552.Text = "Initial Output (L 4)"
         '
         'Label553
         '
-        Me.Label553.Location = New System.Drawing.Point(722, 81)
+        Me.Label553.Location = New System.Drawing.Point(8, 47)
         Me.Label553.Name = "Label553"
         Me.Label553.Size = New System.Drawing.Size(186, 17)
-        Me.Label553.Text = "Charger Lockout Input Edge"
+        Me.Label553.Text = "Bulk Output (L 4)"
         '
         'Label554
         '
-        Me.Label554.Location = New System.Drawing.Point(8, 23)
+        Me.Label554.Location = New System.Drawing.Point(8, 71)
         Me.Label554.Name = "Label554"
         Me.Label554.Size = New System.Drawing.Size(186, 17)
-        Me.Label554.Text = "Timed Assert Output"
+        Me.Label554.Text = "Absorb Output (L 4)"
         '
         'Label555
         '
-        Me.Label555.Location = New System.Drawing.Point(8, 47)
+        Me.Label555.Location = New System.Drawing.Point(8, 95)
         Me.Label555.Name = "Label555"
         Me.Label555.Size = New System.Drawing.Size(186, 17)
-        Me.Label555.Text = "Time Schedule 1"
+        Me.Label555.Text = "Float Output (L 4)"
         '
         'Label556
         '
-        Me.Label556.Location = New System.Drawing.Point(8, 71)
+        Me.Label556.Location = New System.Drawing.Point(8, 119)
         Me.Label556.Name = "Label556"
         Me.Label556.Size = New System.Drawing.Size(186, 17)
-        Me.Label556.Text = "Time Schedule 1 Day"
+        Me.Label556.Text = "Equalise Output (L 4)"
         '
         'Label557
         '
-        Me.Label557.Location = New System.Drawing.Point(8, 95)
+        Me.Label557.Location = New System.Drawing.Point(8, 23)
         Me.Label557.Name = "Label557"
         Me.Label557.Size = New System.Drawing.Size(186, 17)
-        Me.Label557.Text = "Time Schedule 1 Assert Time"
+        Me.Label557.Text = "High Battery Alert (L 4)"
         '
         'Label558
         '
-        Me.Label558.Location = New System.Drawing.Point(8, 119)
+        Me.Label558.Location = New System.Drawing.Point(8, 47)
         Me.Label558.Name = "Label558"
         Me.Label558.Size = New System.Drawing.Size(186, 17)
-        Me.Label558.Text = "Time Schedule 1 Deassert Time"
+        Me.Label558.Text = "Battery Voltage Output (L 4)"
         '
         'Label559
         '
-        Me.Label559.Location = New System.Drawing.Point(8, 143)
+        Me.Label559.Location = New System.Drawing.Point(8, 71)
         Me.Label559.Name = "Label559"
         Me.Label559.Size = New System.Drawing.Size(186, 17)
-        Me.Label559.Text = "Time Schedule 2"
+        Me.Label559.Text = "Battery Voltage Assert Level (L 4)"
         '
         'Label560
         '
-        Me.Label560.Location = New System.Drawing.Point(8, 167)
+        Me.Label560.Location = New System.Drawing.Point(8, 95)
         Me.Label560.Name = "Label560"
         Me.Label560.Size = New System.Drawing.Size(186, 17)
-        Me.Label560.Text = "Time Schedule 2 Day"
+        Me.Label560.Text = "Battery Voltage Deassert Level (L 4)"
         '
         'Label561
         '
-        Me.Label561.Location = New System.Drawing.Point(8, 191)
+        Me.Label561.Location = New System.Drawing.Point(8, 119)
         Me.Label561.Name = "Label561"
         Me.Label561.Size = New System.Drawing.Size(186, 17)
-        Me.Label561.Text = "Time Schedule 2 Assert Time"
+        Me.Label561.Text = "So C Output (L 4)"
         '
         'Label562
         '
-        Me.Label562.Location = New System.Drawing.Point(8, 215)
+        Me.Label562.Location = New System.Drawing.Point(8, 143)
         Me.Label562.Name = "Label562"
         Me.Label562.Size = New System.Drawing.Size(186, 17)
-        Me.Label562.Text = "Time Schedule 2 Deassert Time"
+        Me.Label562.Text = "SoC Assert Level (L 4)"
         '
         'Label563
         '
-        Me.Label563.Location = New System.Drawing.Point(8, 239)
+        Me.Label563.Location = New System.Drawing.Point(8, 167)
         Me.Label563.Name = "Label563"
         Me.Label563.Size = New System.Drawing.Size(186, 17)
-        Me.Label563.Text = "Time Schedule 3"
+        Me.Label563.Text = "SoC Deassert Level (L 4)"
         '
         'Label564
         '
-        Me.Label564.Location = New System.Drawing.Point(8, 263)
+        Me.Label564.Location = New System.Drawing.Point(6, 9)
         Me.Label564.Name = "Label564"
         Me.Label564.Size = New System.Drawing.Size(186, 17)
-        Me.Label564.Text = "Time Schedule 3 Day"
+        Me.Label564.Text = "Float Return Input"
         '
         'Label565
         '
-        Me.Label565.Location = New System.Drawing.Point(8, 287)
+        Me.Label565.Location = New System.Drawing.Point(6, 33)
         Me.Label565.Name = "Label565"
         Me.Label565.Size = New System.Drawing.Size(186, 17)
-        Me.Label565.Text = "Time Schedule 3 Assert Time"
+        Me.Label565.Text = "Float Return Input Edge"
         '
         'Label566
         '
-        Me.Label566.Location = New System.Drawing.Point(8, 311)
+        Me.Label566.Location = New System.Drawing.Point(6, 57)
         Me.Label566.Name = "Label566"
         Me.Label566.Size = New System.Drawing.Size(186, 17)
-        Me.Label566.Text = "Time Schedule 3 Deassert Time"
+        Me.Label566.Text = "Low Battery Shdwn Overrride"
         '
         'Label567
         '
-        Me.Label567.Location = New System.Drawing.Point(8, 335)
+        Me.Label567.Location = New System.Drawing.Point(6, 81)
         Me.Label567.Name = "Label567"
         Me.Label567.Size = New System.Drawing.Size(186, 17)
-        Me.Label567.Text = "Time Schedule 4"
+        Me.Label567.Text = "Low Battery Shdwn Overrride Edge"
         '
         'Label568
         '
-        Me.Label568.Location = New System.Drawing.Point(8, 359)
+        Me.Label568.Location = New System.Drawing.Point(722, 57)
         Me.Label568.Name = "Label568"
         Me.Label568.Size = New System.Drawing.Size(186, 17)
-        Me.Label568.Text = "Time Schedule 4 Day"
+        Me.Label568.Text = "Charger Lockout Input"
         '
         'Label569
         '
-        Me.Label569.Location = New System.Drawing.Point(8, 383)
+        Me.Label569.Location = New System.Drawing.Point(722, 81)
         Me.Label569.Name = "Label569"
         Me.Label569.Size = New System.Drawing.Size(186, 17)
-        Me.Label569.Text = "Time Schedule 4 Assert Time"
+        Me.Label569.Text = "Charger Lockout Input Edge"
         '
         'Label570
         '
-        Me.Label570.Location = New System.Drawing.Point(8, 407)
+        Me.Label570.Location = New System.Drawing.Point(8, 23)
         Me.Label570.Name = "Label570"
         Me.Label570.Size = New System.Drawing.Size(186, 17)
-        Me.Label570.Text = "Time Schedule 4 Deassert Time"
+        Me.Label570.Text = "Timed Assert Output"
         '
         'Label571
         '
-        Me.Label571.Location = New System.Drawing.Point(8, 23)
+        Me.Label571.Location = New System.Drawing.Point(8, 47)
         Me.Label571.Name = "Label571"
         Me.Label571.Size = New System.Drawing.Size(186, 17)
-        Me.Label571.Text = "Timed Assert Output (L 2)"
+        Me.Label571.Text = "Time Schedule 1"
         '
         'Label572
         '
-        Me.Label572.Location = New System.Drawing.Point(8, 47)
+        Me.Label572.Location = New System.Drawing.Point(8, 71)
         Me.Label572.Name = "Label572"
         Me.Label572.Size = New System.Drawing.Size(186, 17)
-        Me.Label572.Text = "Time Schedule 1 (L 2)"
+        Me.Label572.Text = "Time Schedule 1 Day"
         '
         'Label573
         '
-        Me.Label573.Location = New System.Drawing.Point(8, 71)
+        Me.Label573.Location = New System.Drawing.Point(8, 95)
         Me.Label573.Name = "Label573"
         Me.Label573.Size = New System.Drawing.Size(186, 17)
-        Me.Label573.Text = "Time Schedule 1 Day (L 2)"
+        Me.Label573.Text = "Time Schedule 1 Assert Time"
         '
         'Label574
         '
-        Me.Label574.Location = New System.Drawing.Point(8, 95)
+        Me.Label574.Location = New System.Drawing.Point(8, 119)
         Me.Label574.Name = "Label574"
         Me.Label574.Size = New System.Drawing.Size(186, 17)
-        Me.Label574.Text = "Time Schedule 1 Assert Time (L 2)"
+        Me.Label574.Text = "Time Schedule 1 Deassert Time"
         '
         'Label575
         '
-        Me.Label575.Location = New System.Drawing.Point(8, 119)
+        Me.Label575.Location = New System.Drawing.Point(8, 143)
         Me.Label575.Name = "Label575"
         Me.Label575.Size = New System.Drawing.Size(186, 17)
-        Me.Label575.Text = "Time Schedule 1 Deassert Time (L 2)"
+        Me.Label575.Text = "Time Schedule 2"
         '
         'Label576
         '
-        Me.Label576.Location = New System.Drawing.Point(8, 143)
+        Me.Label576.Location = New System.Drawing.Point(8, 167)
         Me.Label576.Name = "Label576"
         Me.Label576.Size = New System.Drawing.Size(186, 17)
-        Me.Label576.Text = "Time Schedule 2 (L 2)"
+        Me.Label576.Text = "Time Schedule 2 Day"
         '
         'Label577
         '
-        Me.Label577.Location = New System.Drawing.Point(8, 167)
+        Me.Label577.Location = New System.Drawing.Point(8, 191)
         Me.Label577.Name = "Label577"
         Me.Label577.Size = New System.Drawing.Size(186, 17)
-        Me.Label577.Text = "Time Schedule 2 Day (L 2)"
+        Me.Label577.Text = "Time Schedule 2 Assert Time"
         '
         'Label578
         '
-        Me.Label578.Location = New System.Drawing.Point(8, 191)
+        Me.Label578.Location = New System.Drawing.Point(8, 215)
         Me.Label578.Name = "Label578"
         Me.Label578.Size = New System.Drawing.Size(186, 17)
-        Me.Label578.Text = "Time Schedule 2 Assert Time (L 2)"
+        Me.Label578.Text = "Time Schedule 2 Deassert Time"
         '
         'Label579
         '
-        Me.Label579.Location = New System.Drawing.Point(8, 215)
+        Me.Label579.Location = New System.Drawing.Point(8, 239)
         Me.Label579.Name = "Label579"
         Me.Label579.Size = New System.Drawing.Size(186, 17)
-        Me.Label579.Text = "Time Schedule 2 Deassert Time (L 2)"
+        Me.Label579.Text = "Time Schedule 3"
         '
         'Label580
         '
-        Me.Label580.Location = New System.Drawing.Point(8, 239)
+        Me.Label580.Location = New System.Drawing.Point(8, 263)
         Me.Label580.Name = "Label580"
         Me.Label580.Size = New System.Drawing.Size(186, 17)
-        Me.Label580.Text = "Time Schedule 3 (L 2)"
+        Me.Label580.Text = "Time Schedule 3 Day"
         '
         'Label581
         '
-        Me.Label581.Location = New System.Drawing.Point(8, 263)
+        Me.Label581.Location = New System.Drawing.Point(8, 287)
         Me.Label581.Name = "Label581"
         Me.Label581.Size = New System.Drawing.Size(186, 17)
-        Me.Label581.Text = "Time Schedule 3 Day (L 2)"
+        Me.Label581.Text = "Time Schedule 3 Assert Time"
         '
         'Label582
         '
-        Me.Label582.Location = New System.Drawing.Point(8, 287)
+        Me.Label582.Location = New System.Drawing.Point(8, 311)
         Me.Label582.Name = "Label582"
         Me.Label582.Size = New System.Drawing.Size(186, 17)
-        Me.Label582.Text = "Time Schedule 3 Assert Time (L 2)"
+        Me.Label582.Text = "Time Schedule 3 Deassert Time"
         '
         'Label583
         '
-        Me.Label583.Location = New System.Drawing.Point(8, 311)
+        Me.Label583.Location = New System.Drawing.Point(8, 335)
         Me.Label583.Name = "Label583"
         Me.Label583.Size = New System.Drawing.Size(186, 17)
-        Me.Label583.Text = "Time Schedule 3 Deassert Time (L 2)"
+        Me.Label583.Text = "Time Schedule 4"
         '
         'Label584
         '
-        Me.Label584.Location = New System.Drawing.Point(8, 335)
+        Me.Label584.Location = New System.Drawing.Point(8, 359)
         Me.Label584.Name = "Label584"
         Me.Label584.Size = New System.Drawing.Size(186, 17)
-        Me.Label584.Text = "Time Schedule 4 (L 2)"
+        Me.Label584.Text = "Time Schedule 4 Day"
         '
         'Label585
         '
-        Me.Label585.Location = New System.Drawing.Point(8, 359)
+        Me.Label585.Location = New System.Drawing.Point(8, 383)
         Me.Label585.Name = "Label585"
         Me.Label585.Size = New System.Drawing.Size(186, 17)
-        Me.Label585.Text = "Time Schedule 4 Day (L 2)"
+        Me.Label585.Text = "Time Schedule 4 Assert Time"
         '
         'Label586
         '
-        Me.Label586.Location = New System.Drawing.Point(8, 383)
+        Me.Label586.Location = New System.Drawing.Point(8, 407)
         Me.Label586.Name = "Label586"
         Me.Label586.Size = New System.Drawing.Size(186, 17)
-        Me.Label586.Text = "Time Schedule 4 Assert Time (L 2)"
+        Me.Label586.Text = "Time Schedule 4 Deassert Time"
         '
         'Label587
         '
-        Me.Label587.Location = New System.Drawing.Point(8, 407)
+        Me.Label587.Location = New System.Drawing.Point(8, 23)
         Me.Label587.Name = "Label587"
         Me.Label587.Size = New System.Drawing.Size(186, 17)
-        Me.Label587.Text = "Time Schedule 4 Deassert Time (L 2)"
+        Me.Label587.Text = "Timed Assert Output (L 2)"
         '
         'Label588
         '
-        Me.Label588.Location = New System.Drawing.Point(8, 23)
+        Me.Label588.Location = New System.Drawing.Point(8, 47)
         Me.Label588.Name = "Label588"
         Me.Label588.Size = New System.Drawing.Size(186, 17)
-        Me.Label588.Text = "Timed Assert Output (L 3)"
+        Me.Label588.Text = "Time Schedule 1 (L 2)"
         '
         'Label589
         '
-        Me.Label589.Location = New System.Drawing.Point(8, 47)
+        Me.Label589.Location = New System.Drawing.Point(8, 71)
         Me.Label589.Name = "Label589"
         Me.Label589.Size = New System.Drawing.Size(186, 17)
-        Me.Label589.Text = "Time Schedule 1 (L 3)"
+        Me.Label589.Text = "Time Schedule 1 Day (L 2)"
         '
         'Label590
         '
-        Me.Label590.Location = New System.Drawing.Point(8, 71)
+        Me.Label590.Location = New System.Drawing.Point(8, 95)
         Me.Label590.Name = "Label590"
         Me.Label590.Size = New System.Drawing.Size(186, 17)
-        Me.Label590.Text = "Time Schedule 1 Day (L 3)"
+        Me.Label590.Text = "Time Schedule 1 Assert Time (L 2)"
         '
         'Label591
         '
-        Me.Label591.Location = New System.Drawing.Point(8, 95)
+        Me.Label591.Location = New System.Drawing.Point(8, 119)
         Me.Label591.Name = "Label591"
         Me.Label591.Size = New System.Drawing.Size(186, 17)
-        Me.Label591.Text = "Time Schedule 1 Assert Time (L 3)"
+        Me.Label591.Text = "Time Schedule 1 Deassert Time (L 2)"
         '
         'Label592
         '
-        Me.Label592.Location = New System.Drawing.Point(8, 119)
+        Me.Label592.Location = New System.Drawing.Point(8, 143)
         Me.Label592.Name = "Label592"
         Me.Label592.Size = New System.Drawing.Size(186, 17)
-        Me.Label592.Text = "Time Schedule 1 Deassert Time (L 3)"
+        Me.Label592.Text = "Time Schedule 2 (L 2)"
         '
         'Label593
         '
-        Me.Label593.Location = New System.Drawing.Point(8, 143)
+        Me.Label593.Location = New System.Drawing.Point(8, 167)
         Me.Label593.Name = "Label593"
         Me.Label593.Size = New System.Drawing.Size(186, 17)
-        Me.Label593.Text = "Time Schedule 2 (L 3)"
+        Me.Label593.Text = "Time Schedule 2 Day (L 2)"
         '
         'Label594
         '
-        Me.Label594.Location = New System.Drawing.Point(8, 167)
+        Me.Label594.Location = New System.Drawing.Point(8, 191)
         Me.Label594.Name = "Label594"
         Me.Label594.Size = New System.Drawing.Size(186, 17)
-        Me.Label594.Text = "Time Schedule 2 Day (L 3)"
+        Me.Label594.Text = "Time Schedule 2 Assert Time (L 2)"
         '
         'Label595
         '
-        Me.Label595.Location = New System.Drawing.Point(8, 191)
+        Me.Label595.Location = New System.Drawing.Point(8, 215)
         Me.Label595.Name = "Label595"
         Me.Label595.Size = New System.Drawing.Size(186, 17)
-        Me.Label595.Text = "Time Schedule 2 Assert Time (L 3)"
+        Me.Label595.Text = "Time Schedule 2 Deassert Time (L 2)"
         '
         'Label596
         '
-        Me.Label596.Location = New System.Drawing.Point(8, 215)
+        Me.Label596.Location = New System.Drawing.Point(8, 239)
         Me.Label596.Name = "Label596"
         Me.Label596.Size = New System.Drawing.Size(186, 17)
-        Me.Label596.Text = "Time Schedule 2 Deassert Time (L 3)"
+        Me.Label596.Text = "Time Schedule 3 (L 2)"
         '
         'Label597
         '
-        Me.Label597.Location = New System.Drawing.Point(8, 239)
+        Me.Label597.Location = New System.Drawing.Point(8, 263)
         Me.Label597.Name = "Label597"
         Me.Label597.Size = New System.Drawing.Size(186, 17)
-        Me.Label597.Text = "Time Schedule 3 (L 3)"
+        Me.Label597.Text = "Time Schedule 3 Day (L 2)"
         '
         'Label598
         '
-        Me.Label598.Location = New System.Drawing.Point(8, 263)
+        Me.Label598.Location = New System.Drawing.Point(8, 287)
         Me.Label598.Name = "Label598"
         Me.Label598.Size = New System.Drawing.Size(186, 17)
-        Me.Label598.Text = "Time Schedule 3 Day (L 3)"
+        Me.Label598.Text = "Time Schedule 3 Assert Time (L 2)"
         '
         'Label599
         '
-        Me.Label599.Location = New System.Drawing.Point(8, 287)
+        Me.Label599.Location = New System.Drawing.Point(8, 311)
         Me.Label599.Name = "Label599"
         Me.Label599.Size = New System.Drawing.Size(186, 17)
-        Me.Label599.Text = "Time Schedule 3 Assert Time (L 3)"
+        Me.Label599.Text = "Time Schedule 3 Deassert Time (L 2)"
         '
         'Label600
         '
-        Me.Label600.Location = New System.Drawing.Point(8, 311)
+        Me.Label600.Location = New System.Drawing.Point(8, 335)
         Me.Label600.Name = "Label600"
         Me.Label600.Size = New System.Drawing.Size(186, 17)
-        Me.Label600.Text = "Time Schedule 3 Deassert Time (L 3)"
+        Me.Label600.Text = "Time Schedule 4 (L 2)"
         '
         'Label601
         '
-        Me.Label601.Location = New System.Drawing.Point(8, 335)
+        Me.Label601.Location = New System.Drawing.Point(8, 359)
         Me.Label601.Name = "Label601"
         Me.Label601.Size = New System.Drawing.Size(186, 17)
-        Me.Label601.Text = "Time Schedule 4 (L 3)"
+        Me.Label601.Text = "Time Schedule 4 Day (L 2)"
         '
         'Label602
         '
-        Me.Label602.Location = New System.Drawing.Point(8, 359)
+        Me.Label602.Location = New System.Drawing.Point(8, 383)
         Me.Label602.Name = "Label602"
         Me.Label602.Size = New System.Drawing.Size(186, 17)
-        Me.Label602.Text = "Time Schedule 4 Day (L 3)"
+        Me.Label602.Text = "Time Schedule 4 Assert Time (L 2)"
         '
         'Label603
         '
-        Me.Label603.Location = New System.Drawing.Point(8, 383)
+        Me.Label603.Location = New System.Drawing.Point(8, 407)
         Me.Label603.Name = "Label603"
         Me.Label603.Size = New System.Drawing.Size(186, 17)
-        Me.Label603.Text = "Time Schedule 4 Assert Time (L 3)"
+        Me.Label603.Text = "Time Schedule 4 Deassert Time (L 2)"
         '
         'Label604
         '
-        Me.Label604.Location = New System.Drawing.Point(8, 407)
+        Me.Label604.Location = New System.Drawing.Point(8, 23)
         Me.Label604.Name = "Label604"
         Me.Label604.Size = New System.Drawing.Size(186, 17)
-        Me.Label604.Text = "Time Schedule 4 Deassert Time (L 3)"
+        Me.Label604.Text = "Timed Assert Output (L 3)"
         '
         'Label605
         '
-        Me.Label605.Location = New System.Drawing.Point(8, 23)
+        Me.Label605.Location = New System.Drawing.Point(8, 47)
         Me.Label605.Name = "Label605"
         Me.Label605.Size = New System.Drawing.Size(186, 17)
-        Me.Label605.Text = "Timed Assert Output (L 4)"
+        Me.Label605.Text = "Time Schedule 1 (L 3)"
         '
         'Label606
         '
-        Me.Label606.Location = New System.Drawing.Point(8, 47)
+        Me.Label606.Location = New System.Drawing.Point(8, 71)
         Me.Label606.Name = "Label606"
         Me.Label606.Size = New System.Drawing.Size(186, 17)
-        Me.Label606.Text = "Time Schedule 1 (L 4)"
+        Me.Label606.Text = "Time Schedule 1 Day (L 3)"
         '
         'Label607
         '
-        Me.Label607.Location = New System.Drawing.Point(8, 71)
+        Me.Label607.Location = New System.Drawing.Point(8, 95)
         Me.Label607.Name = "Label607"
         Me.Label607.Size = New System.Drawing.Size(186, 17)
-        Me.Label607.Text = "Time Schedule 1 Day (L 4)"
+        Me.Label607.Text = "Time Schedule 1 Assert Time (L 3)"
         '
         'Label608
         '
-        Me.Label608.Location = New System.Drawing.Point(8, 95)
+        Me.Label608.Location = New System.Drawing.Point(8, 119)
         Me.Label608.Name = "Label608"
         Me.Label608.Size = New System.Drawing.Size(186, 17)
-        Me.Label608.Text = "Time Schedule 1 Assert Time (L 4)"
+        Me.Label608.Text = "Time Schedule 1 Deassert Time (L 3)"
         '
         'Label609
         '
-        Me.Label609.Location = New System.Drawing.Point(8, 119)
+        Me.Label609.Location = New System.Drawing.Point(8, 143)
         Me.Label609.Name = "Label609"
         Me.Label609.Size = New System.Drawing.Size(186, 17)
-        Me.Label609.Text = "Time Schedule 1 Deassert Time (L 4)"
+        Me.Label609.Text = "Time Schedule 2 (L 3)"
         '
         'Label610
         '
-        Me.Label610.Location = New System.Drawing.Point(8, 143)
+        Me.Label610.Location = New System.Drawing.Point(8, 167)
         Me.Label610.Name = "Label610"
         Me.Label610.Size = New System.Drawing.Size(186, 17)
-        Me.Label610.Text = "Time Schedule 2 (L 4)"
+        Me.Label610.Text = "Time Schedule 2 Day (L 3)"
         '
         'Label611
         '
-        Me.Label611.Location = New System.Drawing.Point(8, 167)
+        Me.Label611.Location = New System.Drawing.Point(8, 191)
         Me.Label611.Name = "Label611"
         Me.Label611.Size = New System.Drawing.Size(186, 17)
-        Me.Label611.Text = "Time Schedule 2 Day (L 4)"
+        Me.Label611.Text = "Time Schedule 2 Assert Time (L 3)"
         '
         'Label612
         '
-        Me.Label612.Location = New System.Drawing.Point(8, 191)
+        Me.Label612.Location = New System.Drawing.Point(8, 215)
         Me.Label612.Name = "Label612"
         Me.Label612.Size = New System.Drawing.Size(186, 17)
-        Me.Label612.Text = "Time Schedule 2 Assert Time (L 4)"
+        Me.Label612.Text = "Time Schedule 2 Deassert Time (L 3)"
         '
         'Label613
         '
-        Me.Label613.Location = New System.Drawing.Point(8, 215)
+        Me.Label613.Location = New System.Drawing.Point(8, 239)
         Me.Label613.Name = "Label613"
         Me.Label613.Size = New System.Drawing.Size(186, 17)
-        Me.Label613.Text = "Time Schedule 2 Deassert Time (L 4)"
+        Me.Label613.Text = "Time Schedule 3 (L 3)"
         '
         'Label614
         '
-        Me.Label614.Location = New System.Drawing.Point(8, 239)
+        Me.Label614.Location = New System.Drawing.Point(8, 263)
         Me.Label614.Name = "Label614"
         Me.Label614.Size = New System.Drawing.Size(186, 17)
-        Me.Label614.Text = "Time Schedule 3 (L 4)"
+        Me.Label614.Text = "Time Schedule 3 Day (L 3)"
         '
         'Label615
         '
-        Me.Label615.Location = New System.Drawing.Point(8, 263)
+        Me.Label615.Location = New System.Drawing.Point(8, 287)
         Me.Label615.Name = "Label615"
         Me.Label615.Size = New System.Drawing.Size(186, 17)
-        Me.Label615.Text = "Time Schedule 3 Day (L 4)"
+        Me.Label615.Text = "Time Schedule 3 Assert Time (L 3)"
         '
         'Label616
         '
-        Me.Label616.Location = New System.Drawing.Point(8, 287)
+        Me.Label616.Location = New System.Drawing.Point(8, 311)
         Me.Label616.Name = "Label616"
         Me.Label616.Size = New System.Drawing.Size(186, 17)
-        Me.Label616.Text = "Time Schedule 3 Assert Time (L 4)"
+        Me.Label616.Text = "Time Schedule 3 Deassert Time (L 3)"
         '
         'Label617
         '
-        Me.Label617.Location = New System.Drawing.Point(8, 311)
+        Me.Label617.Location = New System.Drawing.Point(8, 335)
         Me.Label617.Name = "Label617"
         Me.Label617.Size = New System.Drawing.Size(186, 17)
-        Me.Label617.Text = "Time Schedule 3 Deassert Time (L 4)"
+        Me.Label617.Text = "Time Schedule 4 (L 3)"
         '
         'Label618
         '
-        Me.Label618.Location = New System.Drawing.Point(8, 335)
+        Me.Label618.Location = New System.Drawing.Point(8, 359)
         Me.Label618.Name = "Label618"
         Me.Label618.Size = New System.Drawing.Size(186, 17)
-        Me.Label618.Text = "Time Schedule 4 (L 4)"
+        Me.Label618.Text = "Time Schedule 4 Day (L 3)"
         '
         'Label619
         '
-        Me.Label619.Location = New System.Drawing.Point(8, 359)
+        Me.Label619.Location = New System.Drawing.Point(8, 383)
         Me.Label619.Name = "Label619"
         Me.Label619.Size = New System.Drawing.Size(186, 17)
-        Me.Label619.Text = "Time Schedule 4 Day (L 4)"
+        Me.Label619.Text = "Time Schedule 4 Assert Time (L 3)"
         '
         'Label620
         '
-        Me.Label620.Location = New System.Drawing.Point(8, 383)
+        Me.Label620.Location = New System.Drawing.Point(8, 407)
         Me.Label620.Name = "Label620"
         Me.Label620.Size = New System.Drawing.Size(186, 17)
-        Me.Label620.Text = "Time Schedule 4 Assert Time (L 4)"
+        Me.Label620.Text = "Time Schedule 4 Deassert Time (L 3)"
         '
         'Label621
         '
-        Me.Label621.Location = New System.Drawing.Point(8, 407)
+        Me.Label621.Location = New System.Drawing.Point(8, 23)
         Me.Label621.Name = "Label621"
         Me.Label621.Size = New System.Drawing.Size(186, 17)
-        Me.Label621.Text = "Time Schedule 4 Deassert Time (L 4)"
+        Me.Label621.Text = "Timed Assert Output (L 4)"
         '
         'Label622
         '
-        Me.Label622.Location = New System.Drawing.Point(6, 9)
+        Me.Label622.Location = New System.Drawing.Point(8, 47)
         Me.Label622.Name = "Label622"
         Me.Label622.Size = New System.Drawing.Size(186, 17)
-        Me.Label622.Text = "Shutdown Time Schedule 1"
+        Me.Label622.Text = "Time Schedule 1 (L 4)"
         '
         'Label623
         '
-        Me.Label623.Location = New System.Drawing.Point(6, 33)
+        Me.Label623.Location = New System.Drawing.Point(8, 71)
         Me.Label623.Name = "Label623"
         Me.Label623.Size = New System.Drawing.Size(186, 17)
-        Me.Label623.Text = "Shutdown Time Schedule 1 Day"
+        Me.Label623.Text = "Time Schedule 1 Day (L 4)"
         '
         'Label624
         '
-        Me.Label624.Location = New System.Drawing.Point(6, 57)
+        Me.Label624.Location = New System.Drawing.Point(8, 95)
         Me.Label624.Name = "Label624"
         Me.Label624.Size = New System.Drawing.Size(186, 17)
-        Me.Label624.Text = "Shutdown Time Schedule 1 Start Time"
+        Me.Label624.Text = "Time Schedule 1 Assert Time (L 4)"
         '
         'Label625
         '
-        Me.Label625.Location = New System.Drawing.Point(6, 81)
+        Me.Label625.Location = New System.Drawing.Point(8, 119)
         Me.Label625.Name = "Label625"
         Me.Label625.Size = New System.Drawing.Size(186, 17)
-        Me.Label625.Text = "Shutdown Time Schedule 1 Stop Time"
+        Me.Label625.Text = "Time Schedule 1 Deassert Time (L 4)"
         '
         'Label626
         '
-        Me.Label626.Location = New System.Drawing.Point(6, 105)
+        Me.Label626.Location = New System.Drawing.Point(8, 143)
         Me.Label626.Name = "Label626"
         Me.Label626.Size = New System.Drawing.Size(186, 17)
-        Me.Label626.Text = "Shutdown Time Schedule 2"
+        Me.Label626.Text = "Time Schedule 2 (L 4)"
         '
         'Label627
         '
-        Me.Label627.Location = New System.Drawing.Point(364, 9)
+        Me.Label627.Location = New System.Drawing.Point(8, 167)
         Me.Label627.Name = "Label627"
         Me.Label627.Size = New System.Drawing.Size(186, 17)
-        Me.Label627.Text = "Shutdown Time Schedule 2 Day"
+        Me.Label627.Text = "Time Schedule 2 Day (L 4)"
         '
         'Label628
         '
-        Me.Label628.Location = New System.Drawing.Point(364, 33)
+        Me.Label628.Location = New System.Drawing.Point(8, 191)
         Me.Label628.Name = "Label628"
         Me.Label628.Size = New System.Drawing.Size(186, 17)
-        Me.Label628.Text = "Shutdown Time Schedule 2 Start Time"
+        Me.Label628.Text = "Time Schedule 2 Assert Time (L 4)"
         '
         'Label629
         '
-        Me.Label629.Location = New System.Drawing.Point(364, 57)
+        Me.Label629.Location = New System.Drawing.Point(8, 215)
         Me.Label629.Name = "Label629"
         Me.Label629.Size = New System.Drawing.Size(186, 17)
-        Me.Label629.Text = "Shutdown Time Schedule 2 Stop Time"
+        Me.Label629.Text = "Time Schedule 2 Deassert Time (L 4)"
         '
         'Label630
         '
-        Me.Label630.Location = New System.Drawing.Point(364, 81)
+        Me.Label630.Location = New System.Drawing.Point(8, 239)
         Me.Label630.Name = "Label630"
         Me.Label630.Size = New System.Drawing.Size(186, 17)
-        Me.Label630.Text = "Shutdown Time Schedule 3"
+        Me.Label630.Text = "Time Schedule 3 (L 4)"
         '
         'Label631
         '
-        Me.Label631.Location = New System.Drawing.Point(364, 105)
+        Me.Label631.Location = New System.Drawing.Point(8, 263)
         Me.Label631.Name = "Label631"
         Me.Label631.Size = New System.Drawing.Size(186, 17)
-        Me.Label631.Text = "Shutdown Time Schedule 3 Day"
+        Me.Label631.Text = "Time Schedule 3 Day (L 4)"
         '
         'Label632
         '
-        Me.Label632.Location = New System.Drawing.Point(722, 9)
+        Me.Label632.Location = New System.Drawing.Point(8, 287)
         Me.Label632.Name = "Label632"
         Me.Label632.Size = New System.Drawing.Size(186, 17)
-        Me.Label632.Text = "Shutdown Time Schedule 3 Start Time"
+        Me.Label632.Text = "Time Schedule 3 Assert Time (L 4)"
         '
         'Label633
         '
-        Me.Label633.Location = New System.Drawing.Point(722, 33)
+        Me.Label633.Location = New System.Drawing.Point(8, 311)
         Me.Label633.Name = "Label633"
         Me.Label633.Size = New System.Drawing.Size(186, 17)
-        Me.Label633.Text = "Shutdown Time Schedule 3 Stop Time"
+        Me.Label633.Text = "Time Schedule 3 Deassert Time (L 4)"
         '
         'Label634
         '
-        Me.Label634.Location = New System.Drawing.Point(722, 57)
+        Me.Label634.Location = New System.Drawing.Point(8, 335)
         Me.Label634.Name = "Label634"
         Me.Label634.Size = New System.Drawing.Size(186, 17)
-        Me.Label634.Text = "Shutdown Time Schedule 4"
+        Me.Label634.Text = "Time Schedule 4 (L 4)"
         '
         'Label635
         '
-        Me.Label635.Location = New System.Drawing.Point(722, 81)
+        Me.Label635.Location = New System.Drawing.Point(8, 359)
         Me.Label635.Name = "Label635"
         Me.Label635.Size = New System.Drawing.Size(186, 17)
-        Me.Label635.Text = "Shutdown Time Schedule 4 Day"
+        Me.Label635.Text = "Time Schedule 4 Day (L 4)"
         '
         'Label636
         '
-        Me.Label636.Location = New System.Drawing.Point(722, 105)
+        Me.Label636.Location = New System.Drawing.Point(8, 383)
         Me.Label636.Name = "Label636"
         Me.Label636.Size = New System.Drawing.Size(186, 17)
-        Me.Label636.Text = "Shutdown Time Schedule 4 Start Time"
+        Me.Label636.Text = "Time Schedule 4 Assert Time (L 4)"
         '
         'Label637
         '
-        Me.Label637.Location = New System.Drawing.Point(722, 129)
+        Me.Label637.Location = New System.Drawing.Point(8, 407)
         Me.Label637.Name = "Label637"
         Me.Label637.Size = New System.Drawing.Size(186, 17)
-        Me.Label637.Text = "Shutdown Time Schedule 4 Stop Time"
+        Me.Label637.Text = "Time Schedule 4 Deassert Time (L 4)"
         '
         'Label638
         '
@@ -35736,70 +35785,70 @@ Partial Class fclsMain
         CType(Me.picbACInputPreview, System.ComponentModel.ISupportInitialize).EndInit()
         Me.pnlDisplayDataInQuickViewTab.ResumeLayout(False)
         Me.pnlFrontPanelEmulator.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabSystem.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabSystem.PerformLayout()
-        Me.gbPhaseColumn2_TabShunts.ResumeLayout(False)
-        Me.gbPhaseColumn2_TabShunts.PerformLayout()
-        Me.gbPhaseColumn4_TabShunts.ResumeLayout(False)
-        Me.gbPhaseColumn4_TabShunts.PerformLayout()
-        Me.gbPhaseColumn1_tabMultiPhaseData.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabMultiPhaseData.PerformLayout()
-        Me.gbPhaseColumn4_tabAC_Source.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabAC_Source.PerformLayout()
-        Me.gbPhaseColumn1_tabIoBattery.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabIoBattery.PerformLayout()
+        Me.gbPhaseColumn3_TabShunts.ResumeLayout(False)
+        Me.gbPhaseColumn3_TabShunts.PerformLayout()
+        Me.gbPhaseColumn3_tabMultiPhaseData.ResumeLayout(False)
+        Me.gbPhaseColumn3_tabMultiPhaseData.PerformLayout()
         Me.gbPhaseColumn4_tabIoSchedule.ResumeLayout(False)
         Me.gbPhaseColumn4_tabIoSchedule.PerformLayout()
         Me.gbPhaseColumn2_tabMultiPhaseData.ResumeLayout(False)
         Me.gbPhaseColumn2_tabMultiPhaseData.PerformLayout()
-        Me.gbPhaseColumn2_tabAC_Source.ResumeLayout(False)
-        Me.gbPhaseColumn2_tabAC_Source.PerformLayout()
-        Me.gbPhaseColumn4_tabInverter.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabInverter.PerformLayout()
-        Me.gbPhaseColumn4_tabIoBattery.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabIoBattery.PerformLayout()
-        Me.gbPhaseColumn2_tabIoControl.ResumeLayout(False)
-        Me.gbPhaseColumn2_tabIoControl.PerformLayout()
-        Me.gbPhaseColumn1_tabIoControl.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabIoControl.PerformLayout()
-        Me.gbPhaseColumn3_tabInverter.ResumeLayout(False)
-        Me.gbPhaseColumn3_tabInverter.PerformLayout()
-        Me.gbPhaseColumn3_tabAC_Source.ResumeLayout(False)
-        Me.gbPhaseColumn3_tabAC_Source.PerformLayout()
-        Me.gbPhaseColumn2_tabInverter.ResumeLayout(False)
-        Me.gbPhaseColumn2_tabInverter.PerformLayout()
         Me.gbPhaseColumn1_TabShunts.ResumeLayout(False)
         Me.gbPhaseColumn1_TabShunts.PerformLayout()
-        Me.gbPhaseColumn4_tabSystem.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabSystem.PerformLayout()
-        Me.gbPhaseColumn3_tabIoBattery.ResumeLayout(False)
-        Me.gbPhaseColumn3_tabIoBattery.PerformLayout()
-        Me.gbPhaseColumn4_tabMultiPhaseData.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabMultiPhaseData.PerformLayout()
-        Me.gbPhaseColumn1_tabAC_Source.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabAC_Source.PerformLayout()
-        Me.gbPhaseColumn3_tabIoSchedule.ResumeLayout(False)
-        Me.gbPhaseColumn3_tabIoSchedule.PerformLayout()
-        Me.gbPhaseColumn3_TabShunts.ResumeLayout(False)
-        Me.gbPhaseColumn3_TabShunts.PerformLayout()
-        Me.gbPhaseColumn1_tabInverter.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabInverter.PerformLayout()
+        Me.gbPhaseColumn1_tabIoBattery.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabIoBattery.PerformLayout()
         Me.gbPhaseColumn2_tabIoSchedule.ResumeLayout(False)
         Me.gbPhaseColumn2_tabIoSchedule.PerformLayout()
-        Me.gbPhaseColumn2_tabIoBattery.ResumeLayout(False)
-        Me.gbPhaseColumn2_tabIoBattery.PerformLayout()
-        Me.gbPhaseColumn4_tabIoControl.ResumeLayout(False)
-        Me.gbPhaseColumn4_tabIoControl.PerformLayout()
         Me.gbPhaseColumn3_tabIoControl.ResumeLayout(False)
         Me.gbPhaseColumn3_tabIoControl.PerformLayout()
-        Me.gbPhaseColumn2_tabSystem.ResumeLayout(False)
-        Me.gbPhaseColumn2_tabSystem.PerformLayout()
-        Me.gbPhaseColumn1_tabIoSchedule.ResumeLayout(False)
-        Me.gbPhaseColumn1_tabIoSchedule.PerformLayout()
+        Me.gbPhaseColumn2_tabIoBattery.ResumeLayout(False)
+        Me.gbPhaseColumn2_tabIoBattery.PerformLayout()
+        Me.gbPhaseColumn4_tabInverter.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabInverter.PerformLayout()
+        Me.gbPhaseColumn4_tabMultiPhaseData.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabMultiPhaseData.PerformLayout()
+        Me.gbPhaseColumn1_tabInverter.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabInverter.PerformLayout()
+        Me.gbPhaseColumn1_tabMultiPhaseData.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabMultiPhaseData.PerformLayout()
+        Me.gbPhaseColumn3_tabIoSchedule.ResumeLayout(False)
+        Me.gbPhaseColumn3_tabIoSchedule.PerformLayout()
+        Me.gbPhaseColumn1_tabIoControl.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabIoControl.PerformLayout()
+        Me.gbPhaseColumn4_TabShunts.ResumeLayout(False)
+        Me.gbPhaseColumn4_TabShunts.PerformLayout()
+        Me.gbPhaseColumn2_tabInverter.ResumeLayout(False)
+        Me.gbPhaseColumn2_tabInverter.PerformLayout()
         Me.gbPhaseColumn3_tabSystem.ResumeLayout(False)
         Me.gbPhaseColumn3_tabSystem.PerformLayout()
-        Me.gbPhaseColumn3_tabMultiPhaseData.ResumeLayout(False)
-        Me.gbPhaseColumn3_tabMultiPhaseData.PerformLayout()
+        Me.gbPhaseColumn4_tabACSourceMain.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabACSourceMain.PerformLayout()
+        Me.gbPhaseColumn1_tabACSourceMain.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabACSourceMain.PerformLayout()
+        Me.gbPhaseColumn1_tabSystem.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabSystem.PerformLayout()
+        Me.gbPhaseColumn2_tabIoControl.ResumeLayout(False)
+        Me.gbPhaseColumn2_tabIoControl.PerformLayout()
+        Me.gbPhaseColumn3_tabInverter.ResumeLayout(False)
+        Me.gbPhaseColumn3_tabInverter.PerformLayout()
+        Me.gbPhaseColumn4_tabSystem.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabSystem.PerformLayout()
+        Me.gbPhaseColumn4_tabIoControl.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabIoControl.PerformLayout()
+        Me.gbPhaseColumn3_tabIoBattery.ResumeLayout(False)
+        Me.gbPhaseColumn3_tabIoBattery.PerformLayout()
+        Me.gbPhaseColumn2_tabACSourceMain.ResumeLayout(False)
+        Me.gbPhaseColumn2_tabACSourceMain.PerformLayout()
+        Me.gbPhaseColumn2_TabShunts.ResumeLayout(False)
+        Me.gbPhaseColumn2_TabShunts.PerformLayout()
+        Me.gbPhaseColumn2_tabSystem.ResumeLayout(False)
+        Me.gbPhaseColumn2_tabSystem.PerformLayout()
+        Me.gbPhaseColumn4_tabIoBattery.ResumeLayout(False)
+        Me.gbPhaseColumn4_tabIoBattery.PerformLayout()
+        Me.gbPhaseColumn3_tabACSourceMain.ResumeLayout(False)
+        Me.gbPhaseColumn3_tabACSourceMain.PerformLayout()
+        Me.gbPhaseColumn1_tabIoSchedule.ResumeLayout(False)
+        Me.gbPhaseColumn1_tabIoSchedule.PerformLayout()
         Me.gbShunt2.ResumeLayout(False)
         Me.gbShunt2.PerformLayout()
         Me.gbShunt1.ResumeLayout(False)
@@ -36140,6 +36189,8 @@ Partial Class fclsMain
         Me.tabIoBattery.PerformLayout()
         Me.tabIoControl.ResumeLayout(False)
         Me.tabIoControl.PerformLayout()
+        Me.tabACSourceMain.ResumeLayout(False)
+        Me.tabACSourceMain.PerformLayout()
         Me.tabUnExposedSettings.ResumeLayout(False)
         Me.tabUnExposedSettings.PerformLayout()
         Me.tabSystemSchedule.ResumeLayout(False)
@@ -36187,6 +36238,7 @@ Partial Class fclsMain
         Me.DataViewTabControl.ResumeLayout(False)
         Me.tabcontrolSystemSchedule.ResumeLayout(False)
         Me.tabcontIO.ResumeLayout(False)
+        Me.tabcontACSource.ResumeLayout(False)
         Me.tabcontSettings.ResumeLayout(False)
         Me.SiteTabControl.ResumeLayout(False)
         Me.MainTabControl.ResumeLayout(False)
@@ -36221,6 +36273,8 @@ Partial Class fclsMain
     Friend WithEvents TabShunts As System.Windows.Forms.TabPage
     Friend WithEvents tabSystemSchedule As System.Windows.Forms.TabPage
     Friend WithEvents tabUnExposedSettings As System.Windows.Forms.TabPage
+    Friend WithEvents tabcontACSource As System.Windows.Forms.TabControl
+    Friend WithEvents tabACSourceMain As System.Windows.Forms.TabPage
     Friend WithEvents tabcontIO As System.Windows.Forms.TabControl
     Friend WithEvents tabIoControl As System.Windows.Forms.TabPage
     Friend WithEvents tabIoBattery As System.Windows.Forms.TabPage
@@ -38408,38 +38462,38 @@ Partial Class fclsMain
     Friend WithEvents gbTimedAssertOutput As System.Windows.Forms.GroupBox
     Friend WithEvents gbShunt1 As System.Windows.Forms.GroupBox
     Friend WithEvents gbShunt2 As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_tabMultiPhaseData As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_tabSystem As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn1_tabIoSchedule As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn2_tabSystem As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_tabIoControl As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_tabIoControl As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn2_tabIoBattery As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn2_tabIoSchedule As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_tabInverter As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_TabShunts As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_tabIoSchedule As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_tabAC_Source As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_tabMultiPhaseData As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_tabIoBattery As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_tabSystem As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_TabShunts As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn2_tabInverter As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_tabAC_Source As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn3_tabInverter As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_tabIoControl As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn2_tabIoControl As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_tabACSourceMain As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn4_tabIoBattery As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn2_tabSystem As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn2_TabShunts As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn2_tabACSourceMain As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_tabIoBattery As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_tabIoControl As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_tabSystem As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_tabInverter As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn2_tabIoControl As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_tabSystem As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_tabACSourceMain As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_tabACSourceMain As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_tabSystem As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn2_tabInverter As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_TabShunts As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_tabIoControl As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_tabIoSchedule As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_tabMultiPhaseData As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_tabInverter As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn4_tabMultiPhaseData As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn4_tabInverter As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn2_tabAC_Source As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn2_tabIoBattery As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_tabIoControl As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn2_tabIoSchedule As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_tabIoBattery As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn1_TabShunts As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn2_tabMultiPhaseData As System.Windows.Forms.GroupBox
     Friend WithEvents gbPhaseColumn4_tabIoSchedule As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_tabIoBattery As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_tabAC_Source As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_tabMultiPhaseData As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn4_TabShunts As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn2_TabShunts As System.Windows.Forms.GroupBox
-    Friend WithEvents gbPhaseColumn1_tabSystem As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_tabMultiPhaseData As System.Windows.Forms.GroupBox
+    Friend WithEvents gbPhaseColumn3_TabShunts As System.Windows.Forms.GroupBox
     Friend WithEvents mnuConfigNew As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuConfigOpen As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuConfigSave As System.Windows.Forms.ToolStripMenuItem

@@ -139,6 +139,13 @@ Partial Public Class fclsMain
         End If
     End Sub
 
+    ''' <summary>An emulated button shows greyed out while it cannot be pressed.</summary>
+    Private Sub picbBUTTON_EnabledChanged(ByVal sender As Object, ByVal e As EventArgs) Handles picbBUTTON_Generator.EnabledChanged, picbBUTTON_OutputMode.EnabledChanged, picbBUTTON_AlarmSilence.EnabledChanged
+        picbBUTTON_Generator.Image = If(picbBUTTON_Generator.Enabled, bmpGenUp_Btn, bmpGenGreyedOut_Btn)
+        picbBUTTON_OutputMode.Image = If(picbBUTTON_OutputMode.Enabled, bmpOutModeUp_Btn, bmpOutModeGreyedOut_Btn)
+        picbBUTTON_AlarmSilence.Image = If(picbBUTTON_AlarmSilence.Enabled, bmpAlarmUp_Btn, bmpAlarmGreyedOut_Btn)
+    End Sub
+
     ''' <summary>
     ''' An audible cue; the frequency and length of the Windows beep cannot be set here, so this
     ''' is the system's default sound.
