@@ -4744,10 +4744,10 @@ Partial Class fclsMain
         Me.tabInverter.Controls.Add(Me.lblEnableIOCS_PrimarySource)
         Me.tabInverter.Controls.Add(Me.lblMultiplePhase)
         Me.tabInverter.Controls.Add(Me.tbConfigFilePathInConfig)
-        Me.tabInverter.Controls.Add(Me.gbPhaseColumn2_tabInverter)
         Me.tabInverter.Controls.Add(Me.gbPhaseColumn3_tabInverter)
-        Me.tabInverter.Controls.Add(Me.gbPhaseColumn4_tabInverter)
+        Me.tabInverter.Controls.Add(Me.gbPhaseColumn2_tabInverter)
         Me.tabInverter.Controls.Add(Me.gbPhaseColumn1_tabInverter)
+        Me.tabInverter.Controls.Add(Me.gbPhaseColumn4_tabInverter)
         Me.tabInverter.Controls.Add(Me.Label163)
         Me.tabInverter.Controls.Add(Me.Label164)
         Me.tabInverter.Controls.Add(Me.Label165)
@@ -5294,10 +5294,10 @@ Partial Class fclsMain
         Me.tabSystem.Controls.Add(Me.lblAcCoupledFrequencyRampLimit)
         Me.tabSystem.Controls.Add(Me.lblAcCoupledFrequencyRampLimitRange)
         Me.tabSystem.Controls.Add(Me.lblEnableIOCS_VoltVar)
-        Me.tabSystem.Controls.Add(Me.gbPhaseColumn3_tabSystem)
-        Me.tabSystem.Controls.Add(Me.gbPhaseColumn1_tabSystem)
         Me.tabSystem.Controls.Add(Me.gbPhaseColumn2_tabSystem)
         Me.tabSystem.Controls.Add(Me.gbPhaseColumn4_tabSystem)
+        Me.tabSystem.Controls.Add(Me.gbPhaseColumn1_tabSystem)
+        Me.tabSystem.Controls.Add(Me.gbPhaseColumn3_tabSystem)
         Me.tabSystem.Controls.Add(Me.Label381)
         Me.tabSystem.Controls.Add(Me.Label382)
         Me.tabSystem.Controls.Add(Me.Label383)
@@ -5348,10 +5348,10 @@ Partial Class fclsMain
         '
         'TabShunts
         '
-        Me.TabShunts.Controls.Add(Me.gbPhaseColumn1_TabShunts)
-        Me.TabShunts.Controls.Add(Me.gbPhaseColumn4_TabShunts)
-        Me.TabShunts.Controls.Add(Me.gbPhaseColumn3_TabShunts)
         Me.TabShunts.Controls.Add(Me.gbPhaseColumn2_TabShunts)
+        Me.TabShunts.Controls.Add(Me.gbPhaseColumn4_TabShunts)
+        Me.TabShunts.Controls.Add(Me.gbPhaseColumn1_TabShunts)
+        Me.TabShunts.Controls.Add(Me.gbPhaseColumn3_TabShunts)
         Me.TabShunts.AutoScroll = True
         Me.TabShunts.Location = New System.Drawing.Point(4, 22)
         Me.TabShunts.Name = "TabShunts"
@@ -5454,9 +5454,9 @@ Partial Class fclsMain
         Me.tabACSourceMain.Controls.Add(Me.tbACFreqMaxConnect)
         Me.tabACSourceMain.Controls.Add(Me.lblAcCoupledPowerReductionFromAcSource)
         Me.tabACSourceMain.Controls.Add(Me.lblAcCoupledPowerReductionFromAcSourceRange)
-        Me.tabACSourceMain.Controls.Add(Me.gbPhaseColumn1_tabACSourceMain)
-        Me.tabACSourceMain.Controls.Add(Me.gbPhaseColumn2_tabACSourceMain)
         Me.tabACSourceMain.Controls.Add(Me.gbPhaseColumn3_tabACSourceMain)
+        Me.tabACSourceMain.Controls.Add(Me.gbPhaseColumn2_tabACSourceMain)
+        Me.tabACSourceMain.Controls.Add(Me.gbPhaseColumn1_tabACSourceMain)
         Me.tabACSourceMain.Controls.Add(Me.gbPhaseColumn4_tabACSourceMain)
         Me.tabACSourceMain.Controls.Add(Me.Label435)
         Me.tabACSourceMain.Controls.Add(Me.Label436)
@@ -5531,10 +5531,10 @@ Partial Class fclsMain
         Me.tabIoControl.Controls.Add(Me.lblInverterLockoutInput)
         Me.tabIoControl.Controls.Add(Me.lblInverterLockoutInputEdge)
         Me.tabIoControl.Controls.Add(Me.pnlWiringDiagramPictureConfig)
-        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn2_tabIoControl)
-        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn3_tabIoControl)
-        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn1_tabIoControl)
         Me.tabIoControl.Controls.Add(Me.gbPhaseColumn4_tabIoControl)
+        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn2_tabIoControl)
+        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn1_tabIoControl)
+        Me.tabIoControl.Controls.Add(Me.gbPhaseColumn3_tabIoControl)
         Me.tabIoControl.Controls.Add(Me.Label497)
         Me.tabIoControl.Controls.Add(Me.Label498)
         Me.tabIoControl.Controls.Add(Me.Label499)
@@ -5590,10 +5590,10 @@ Partial Class fclsMain
         Me.tabIoBattery.Controls.Add(Me.lblBulkInputEdge)
         Me.tabIoBattery.Controls.Add(Me.lblAbsorbInputEdge)
         Me.tabIoBattery.Controls.Add(Me.lblEqualiseInputEdge)
-        Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn1_tabIoBattery)
-        Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn3_tabIoBattery)
         Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn4_tabIoBattery)
+        Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn3_tabIoBattery)
         Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn2_tabIoBattery)
+        Me.tabIoBattery.Controls.Add(Me.gbPhaseColumn1_tabIoBattery)
         Me.tabIoBattery.Controls.Add(Me.Label564)
         Me.tabIoBattery.Controls.Add(Me.Label565)
         Me.tabIoBattery.Controls.Add(Me.Label566)
@@ -5611,10 +5611,10 @@ Partial Class fclsMain
         '
         'tabIoSchedule
         '
-        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn3_tabIoSchedule)
-        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn4_tabIoSchedule)
-        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn2_tabIoSchedule)
         Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn1_tabIoSchedule)
+        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn3_tabIoSchedule)
+        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn2_tabIoSchedule)
+        Me.tabIoSchedule.Controls.Add(Me.gbPhaseColumn4_tabIoSchedule)
         Me.tabIoSchedule.AutoScroll = True
         Me.tabIoSchedule.Location = New System.Drawing.Point(4, 22)
         Me.tabIoSchedule.Name = "tabIoSchedule"
@@ -6540,10 +6540,10 @@ Partial Class fclsMain
         Me.tabMultiPhaseData.Controls.Add(Me.tbMultiAcOutStatus)
         Me.tabMultiPhaseData.Controls.Add(Me.tbMultiInputAcHz)
         Me.tabMultiPhaseData.Controls.Add(Me.tbMultiInvFreq)
-        Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn3_tabMultiPhaseData)
         Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn1_tabMultiPhaseData)
         Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn4_tabMultiPhaseData)
         Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn2_tabMultiPhaseData)
+        Me.tabMultiPhaseData.Controls.Add(Me.gbPhaseColumn3_tabMultiPhaseData)
         Me.tabMultiPhaseData.Controls.Add(Me.Label1178)
         Me.tabMultiPhaseData.Controls.Add(Me.Label1179)
         Me.tabMultiPhaseData.Controls.Add(Me.Label1180)
@@ -15800,7 +15800,7 @@ Partial Class fclsMain
         '
         'lblDCkWhDateofReset
         '
-        Me.lblDCkWhDateofReset.Text = "D Ck Wh Dateof Reset"
+        Me.lblDCkWhDateofReset.Text = "DC kWh Dateof Reset"
         Me.lblDCkWhDateofReset.AutoEllipsis = True
         Me.lblDCkWhDateofReset.Location = New System.Drawing.Point(6, 317)
         Me.lblDCkWhDateofReset.Name = "lblDCkWhDateofReset"
@@ -15886,7 +15886,7 @@ Partial Class fclsMain
         '
         'lblInverterDCkWhResetableDateofReset
         '
-        Me.lblInverterDCkWhResetableDateofReset.Text = "Inverter D Ck Wh Resetable Dateof Reset"
+        Me.lblInverterDCkWhResetableDateofReset.Text = "Inverter DC kWh Resetable Dateof Reset"
         Me.lblInverterDCkWhResetableDateofReset.AutoEllipsis = True
         Me.lblInverterDCkWhResetableDateofReset.Location = New System.Drawing.Point(6, 340)
         Me.lblInverterDCkWhResetableDateofReset.Name = "lblInverterDCkWhResetableDateofReset"
@@ -16151,7 +16151,7 @@ Partial Class fclsMain
         '
         'lblBattInkWhDateofReset
         '
-        Me.lblBattInkWhDateofReset.Text = "Battery Ink Wh Dateof Reset"
+        Me.lblBattInkWhDateofReset.Text = "Battery In kWh Dateof Reset"
         Me.lblBattInkWhDateofReset.AutoEllipsis = True
         Me.lblBattInkWhDateofReset.Location = New System.Drawing.Point(6, 409)
         Me.lblBattInkWhDateofReset.Name = "lblBattInkWhDateofReset"
@@ -16167,7 +16167,7 @@ Partial Class fclsMain
         '
         'lblBattOutkWhDateofReset
         '
-        Me.lblBattOutkWhDateofReset.Text = "Battery Outk Wh Dateof Reset"
+        Me.lblBattOutkWhDateofReset.Text = "Battery Out kWh Dateof Reset"
         Me.lblBattOutkWhDateofReset.AutoEllipsis = True
         Me.lblBattOutkWhDateofReset.Location = New System.Drawing.Point(6, 432)
         Me.lblBattOutkWhDateofReset.Name = "lblBattOutkWhDateofReset"
@@ -16330,7 +16330,7 @@ Partial Class fclsMain
         '
         'lblACLoadkWhDateofReset
         '
-        Me.lblACLoadkWhDateofReset.Text = "AC Loadk Wh Dateof Reset"
+        Me.lblACLoadkWhDateofReset.Text = "AC Load kWh Dateof Reset"
         Me.lblACLoadkWhDateofReset.AutoEllipsis = True
         Me.lblACLoadkWhDateofReset.Location = New System.Drawing.Point(6, 138)
         Me.lblACLoadkWhDateofReset.Name = "lblACLoadkWhDateofReset"
@@ -16423,7 +16423,7 @@ Partial Class fclsMain
         '
         'lblACInputkWhDateofReset
         '
-        Me.lblACInputkWhDateofReset.Text = "AC Inputk Wh Dateof Reset"
+        Me.lblACInputkWhDateofReset.Text = "AC Input kWh Dateof Reset"
         Me.lblACInputkWhDateofReset.AutoEllipsis = True
         Me.lblACInputkWhDateofReset.Location = New System.Drawing.Point(6, 161)
         Me.lblACInputkWhDateofReset.Name = "lblACInputkWhDateofReset"
@@ -16609,7 +16609,7 @@ Partial Class fclsMain
         '
         'lblACExportkWhDateofReset
         '
-        Me.lblACExportkWhDateofReset.Text = "AC Exportk Wh Dateof Reset"
+        Me.lblACExportkWhDateofReset.Text = "AC Export kWh Dateof Reset"
         Me.lblACExportkWhDateofReset.AutoEllipsis = True
         Me.lblACExportkWhDateofReset.Location = New System.Drawing.Point(278, 161)
         Me.lblACExportkWhDateofReset.Name = "lblACExportkWhDateofReset"
@@ -16702,7 +16702,7 @@ Partial Class fclsMain
         '
         'lblACSolarKacokWhDateofReset
         '
-        Me.lblACSolarKacokWhDateofReset.Text = "AC Solar Kacok Wh Dateof Reset"
+        Me.lblACSolarKacokWhDateofReset.Text = "AC Solar AC Coupled kWh Dateof Reset"
         Me.lblACSolarKacokWhDateofReset.AutoEllipsis = True
         Me.lblACSolarKacokWhDateofReset.Location = New System.Drawing.Point(550, 138)
         Me.lblACSolarKacokWhDateofReset.Name = "lblACSolarKacokWhDateofReset"
@@ -26203,113 +26203,65 @@ Partial Class fclsMain
         Me.gbShunt2.Size = New System.Drawing.Size(442, 100)
         Me.gbShunt2.TabIndex = 1
         '
-        'gbPhaseColumn1_tabIoBattery
+        'gbPhaseColumn1_tabIoSchedule
         '
-        Me.gbPhaseColumn1_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs)
-        Me.gbPhaseColumn1_tabIoBattery.Controls.Add(Me.gbBatteryOutput)
-        Me.gbPhaseColumn1_tabIoBattery.Text = "L1"
-        Me.gbPhaseColumn1_tabIoBattery.Location = New System.Drawing.Point(6, 130)
-        Me.gbPhaseColumn1_tabIoBattery.Name = "gbPhaseColumn1_tabIoBattery"
-        Me.gbPhaseColumn1_tabIoBattery.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn1_tabIoBattery.TabIndex = 22
+        Me.gbPhaseColumn1_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput)
+        Me.gbPhaseColumn1_tabIoSchedule.Text = "L1"
+        Me.gbPhaseColumn1_tabIoSchedule.Location = New System.Drawing.Point(6, 6)
+        Me.gbPhaseColumn1_tabIoSchedule.Name = "gbPhaseColumn1_tabIoSchedule"
+        Me.gbPhaseColumn1_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
+        Me.gbPhaseColumn1_tabIoSchedule.TabIndex = 0
         '
-        'gbPhaseColumn3_tabMultiPhaseData
+        'gbPhaseColumn3_tabACSourceMain
         '
-        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L3)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L3)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.Label1174)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.Label1175)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Text = "L3"
-        Me.gbPhaseColumn3_tabMultiPhaseData.Location = New System.Drawing.Point(666, 463)
-        Me.gbPhaseColumn3_tabMultiPhaseData.Name = "gbPhaseColumn3_tabMultiPhaseData"
-        Me.gbPhaseColumn3_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
-        Me.gbPhaseColumn3_tabMultiPhaseData.TabIndex = 56
+        Me.gbPhaseColumn3_tabACSourceMain.Controls.Add(Me.cbRemoteAcInputContactor_L3)
+        Me.gbPhaseColumn3_tabACSourceMain.Controls.Add(Me.lblRemoteAcInputContactor_L3)
+        Me.gbPhaseColumn3_tabACSourceMain.Controls.Add(Me.Label433)
+        Me.gbPhaseColumn3_tabACSourceMain.Text = "L3"
+        Me.gbPhaseColumn3_tabACSourceMain.Location = New System.Drawing.Point(746, 394)
+        Me.gbPhaseColumn3_tabACSourceMain.Name = "gbPhaseColumn3_tabACSourceMain"
+        Me.gbPhaseColumn3_tabACSourceMain.Size = New System.Drawing.Size(362, 52)
+        Me.gbPhaseColumn3_tabACSourceMain.TabIndex = 59
         '
-        'gbPhaseColumn2_tabIoControl
+        'gbPhaseColumn4_tabIoBattery
         '
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput_L2)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.cbBackupSelectOutput_L2)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput_L2)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.gbAnalogControl_L2)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.gbACLoadOutputs_L2)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.lblAcSourceInToleranceOutput_L2)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.lblBackupSelectOutput_L2)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label470)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label471)
-        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label472)
-        Me.gbPhaseColumn2_tabIoControl.Text = "L2"
-        Me.gbPhaseColumn2_tabIoControl.Location = New System.Drawing.Point(392, 250)
-        Me.gbPhaseColumn2_tabIoControl.Name = "gbPhaseColumn2_tabIoControl"
-        Me.gbPhaseColumn2_tabIoControl.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn2_tabIoControl.TabIndex = 37
+        Me.gbPhaseColumn4_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L4)
+        Me.gbPhaseColumn4_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L4)
+        Me.gbPhaseColumn4_tabIoBattery.Text = "L4"
+        Me.gbPhaseColumn4_tabIoBattery.Location = New System.Drawing.Point(1164, 130)
+        Me.gbPhaseColumn4_tabIoBattery.Name = "gbPhaseColumn4_tabIoBattery"
+        Me.gbPhaseColumn4_tabIoBattery.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn4_tabIoBattery.TabIndex = 22
         '
-        'gbPhaseColumn2_tabInverter
+        'gbPhaseColumn2_tabSystem
         '
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L2)
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbPort2Baudrate_L2)
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L2)
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label154)
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label155)
-        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label156)
-        Me.gbPhaseColumn2_tabInverter.Text = "L2"
-        Me.gbPhaseColumn2_tabInverter.Location = New System.Drawing.Point(376, 610)
-        Me.gbPhaseColumn2_tabInverter.Name = "gbPhaseColumn2_tabInverter"
-        Me.gbPhaseColumn2_tabInverter.Size = New System.Drawing.Size(362, 100)
-        Me.gbPhaseColumn2_tabInverter.TabIndex = 43
+        Me.gbPhaseColumn2_tabSystem.Controls.Add(Me.gbStringInverter_L2)
+        Me.gbPhaseColumn2_tabSystem.Text = "L2"
+        Me.gbPhaseColumn2_tabSystem.Location = New System.Drawing.Point(392, 1037)
+        Me.gbPhaseColumn2_tabSystem.Name = "gbPhaseColumn2_tabSystem"
+        Me.gbPhaseColumn2_tabSystem.Size = New System.Drawing.Size(378, 132)
+        Me.gbPhaseColumn2_tabSystem.TabIndex = 82
         '
-        'gbPhaseColumn1_TabShunts
+        'gbPhaseColumn2_TabShunts
         '
-        Me.gbPhaseColumn1_TabShunts.Controls.Add(Me.gbShunt1)
-        Me.gbPhaseColumn1_TabShunts.Controls.Add(Me.gbShunt2)
-        Me.gbPhaseColumn1_TabShunts.Text = "L1"
-        Me.gbPhaseColumn1_TabShunts.Location = New System.Drawing.Point(6, 6)
-        Me.gbPhaseColumn1_TabShunts.Name = "gbPhaseColumn1_TabShunts"
-        Me.gbPhaseColumn1_TabShunts.Size = New System.Drawing.Size(458, 236)
-        Me.gbPhaseColumn1_TabShunts.TabIndex = 0
+        Me.gbPhaseColumn2_TabShunts.Controls.Add(Me.gbShunt1_L2)
+        Me.gbPhaseColumn2_TabShunts.Controls.Add(Me.gbShunt2_L2)
+        Me.gbPhaseColumn2_TabShunts.Text = "L2"
+        Me.gbPhaseColumn2_TabShunts.Location = New System.Drawing.Point(472, 6)
+        Me.gbPhaseColumn2_TabShunts.Name = "gbPhaseColumn2_TabShunts"
+        Me.gbPhaseColumn2_TabShunts.Size = New System.Drawing.Size(378, 236)
+        Me.gbPhaseColumn2_TabShunts.TabIndex = 0
         '
-        'gbPhaseColumn3_tabIoSchedule
+        'gbPhaseColumn2_tabACSourceMain
         '
-        Me.gbPhaseColumn3_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L3)
-        Me.gbPhaseColumn3_tabIoSchedule.Text = "L3"
-        Me.gbPhaseColumn3_tabIoSchedule.Location = New System.Drawing.Point(778, 6)
-        Me.gbPhaseColumn3_tabIoSchedule.Name = "gbPhaseColumn3_tabIoSchedule"
-        Me.gbPhaseColumn3_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
-        Me.gbPhaseColumn3_tabIoSchedule.TabIndex = 0
-        '
-        'gbPhaseColumn3_tabSystem
-        '
-        Me.gbPhaseColumn3_tabSystem.Controls.Add(Me.gbStringInverter_L3)
-        Me.gbPhaseColumn3_tabSystem.Text = "L3"
-        Me.gbPhaseColumn3_tabSystem.Location = New System.Drawing.Point(778, 1037)
-        Me.gbPhaseColumn3_tabSystem.Name = "gbPhaseColumn3_tabSystem"
-        Me.gbPhaseColumn3_tabSystem.Size = New System.Drawing.Size(378, 132)
-        Me.gbPhaseColumn3_tabSystem.TabIndex = 82
-        '
-        'gbPhaseColumn1_tabMultiPhaseData
-        '
-        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L1)
-        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L1)
-        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.Label1170)
-        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.Label1171)
-        Me.gbPhaseColumn1_tabMultiPhaseData.Text = "L1"
-        Me.gbPhaseColumn1_tabMultiPhaseData.Location = New System.Drawing.Point(6, 463)
-        Me.gbPhaseColumn1_tabMultiPhaseData.Name = "gbPhaseColumn1_tabMultiPhaseData"
-        Me.gbPhaseColumn1_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
-        Me.gbPhaseColumn1_tabMultiPhaseData.TabIndex = 57
-        '
-        'gbPhaseColumn3_tabInverter
-        '
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L3)
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbPort2Baudrate_L3)
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L3)
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label157)
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label158)
-        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label159)
-        Me.gbPhaseColumn3_tabInverter.Text = "L3"
-        Me.gbPhaseColumn3_tabInverter.Location = New System.Drawing.Point(746, 610)
-        Me.gbPhaseColumn3_tabInverter.Name = "gbPhaseColumn3_tabInverter"
-        Me.gbPhaseColumn3_tabInverter.Size = New System.Drawing.Size(362, 100)
-        Me.gbPhaseColumn3_tabInverter.TabIndex = 44
+        Me.gbPhaseColumn2_tabACSourceMain.Controls.Add(Me.cbRemoteAcInputContactor_L2)
+        Me.gbPhaseColumn2_tabACSourceMain.Controls.Add(Me.lblRemoteAcInputContactor_L2)
+        Me.gbPhaseColumn2_tabACSourceMain.Controls.Add(Me.Label432)
+        Me.gbPhaseColumn2_tabACSourceMain.Text = "L2"
+        Me.gbPhaseColumn2_tabACSourceMain.Location = New System.Drawing.Point(376, 394)
+        Me.gbPhaseColumn2_tabACSourceMain.Name = "gbPhaseColumn2_tabACSourceMain"
+        Me.gbPhaseColumn2_tabACSourceMain.Size = New System.Drawing.Size(362, 52)
+        Me.gbPhaseColumn2_tabACSourceMain.TabIndex = 60
         '
         'gbPhaseColumn3_tabIoBattery
         '
@@ -26320,186 +26272,6 @@ Partial Class fclsMain
         Me.gbPhaseColumn3_tabIoBattery.Name = "gbPhaseColumn3_tabIoBattery"
         Me.gbPhaseColumn3_tabIoBattery.Size = New System.Drawing.Size(378, 380)
         Me.gbPhaseColumn3_tabIoBattery.TabIndex = 23
-        '
-        'gbPhaseColumn1_tabSystem
-        '
-        Me.gbPhaseColumn1_tabSystem.Controls.Add(Me.gbStringInverter)
-        Me.gbPhaseColumn1_tabSystem.Text = "L1"
-        Me.gbPhaseColumn1_tabSystem.Location = New System.Drawing.Point(6, 1037)
-        Me.gbPhaseColumn1_tabSystem.Name = "gbPhaseColumn1_tabSystem"
-        Me.gbPhaseColumn1_tabSystem.Size = New System.Drawing.Size(378, 132)
-        Me.gbPhaseColumn1_tabSystem.TabIndex = 83
-        '
-        'gbPhaseColumn4_tabIoSchedule
-        '
-        Me.gbPhaseColumn4_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L4)
-        Me.gbPhaseColumn4_tabIoSchedule.Text = "L4"
-        Me.gbPhaseColumn4_tabIoSchedule.Location = New System.Drawing.Point(1164, 6)
-        Me.gbPhaseColumn4_tabIoSchedule.Name = "gbPhaseColumn4_tabIoSchedule"
-        Me.gbPhaseColumn4_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
-        Me.gbPhaseColumn4_tabIoSchedule.TabIndex = 1
-        '
-        'gbPhaseColumn4_TabShunts
-        '
-        Me.gbPhaseColumn4_TabShunts.Controls.Add(Me.gbShunt1_L4)
-        Me.gbPhaseColumn4_TabShunts.Controls.Add(Me.gbShunt2_L4)
-        Me.gbPhaseColumn4_TabShunts.Text = "L4"
-        Me.gbPhaseColumn4_TabShunts.Location = New System.Drawing.Point(1244, 6)
-        Me.gbPhaseColumn4_TabShunts.Name = "gbPhaseColumn4_TabShunts"
-        Me.gbPhaseColumn4_TabShunts.Size = New System.Drawing.Size(378, 236)
-        Me.gbPhaseColumn4_TabShunts.TabIndex = 1
-        '
-        'gbPhaseColumn2_tabIoSchedule
-        '
-        Me.gbPhaseColumn2_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L2)
-        Me.gbPhaseColumn2_tabIoSchedule.Text = "L2"
-        Me.gbPhaseColumn2_tabIoSchedule.Location = New System.Drawing.Point(392, 6)
-        Me.gbPhaseColumn2_tabIoSchedule.Name = "gbPhaseColumn2_tabIoSchedule"
-        Me.gbPhaseColumn2_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
-        Me.gbPhaseColumn2_tabIoSchedule.TabIndex = 2
-        '
-        'gbPhaseColumn2_tabSystem
-        '
-        Me.gbPhaseColumn2_tabSystem.Controls.Add(Me.gbStringInverter_L2)
-        Me.gbPhaseColumn2_tabSystem.Text = "L2"
-        Me.gbPhaseColumn2_tabSystem.Location = New System.Drawing.Point(392, 1037)
-        Me.gbPhaseColumn2_tabSystem.Name = "gbPhaseColumn2_tabSystem"
-        Me.gbPhaseColumn2_tabSystem.Size = New System.Drawing.Size(378, 132)
-        Me.gbPhaseColumn2_tabSystem.TabIndex = 84
-        '
-        'gbPhaseColumn4_tabIoBattery
-        '
-        Me.gbPhaseColumn4_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L4)
-        Me.gbPhaseColumn4_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L4)
-        Me.gbPhaseColumn4_tabIoBattery.Text = "L4"
-        Me.gbPhaseColumn4_tabIoBattery.Location = New System.Drawing.Point(1164, 130)
-        Me.gbPhaseColumn4_tabIoBattery.Name = "gbPhaseColumn4_tabIoBattery"
-        Me.gbPhaseColumn4_tabIoBattery.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn4_tabIoBattery.TabIndex = 24
-        '
-        'gbPhaseColumn4_tabSystem
-        '
-        Me.gbPhaseColumn4_tabSystem.Controls.Add(Me.gbStringInverter_L4)
-        Me.gbPhaseColumn4_tabSystem.Text = "L4"
-        Me.gbPhaseColumn4_tabSystem.Location = New System.Drawing.Point(1164, 1037)
-        Me.gbPhaseColumn4_tabSystem.Name = "gbPhaseColumn4_tabSystem"
-        Me.gbPhaseColumn4_tabSystem.Size = New System.Drawing.Size(378, 132)
-        Me.gbPhaseColumn4_tabSystem.TabIndex = 85
-        '
-        'gbPhaseColumn4_tabMultiPhaseData
-        '
-        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L4)
-        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L4)
-        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.Label1176)
-        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.Label1177)
-        Me.gbPhaseColumn4_tabMultiPhaseData.Text = "L4"
-        Me.gbPhaseColumn4_tabMultiPhaseData.Location = New System.Drawing.Point(996, 463)
-        Me.gbPhaseColumn4_tabMultiPhaseData.Name = "gbPhaseColumn4_tabMultiPhaseData"
-        Me.gbPhaseColumn4_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
-        Me.gbPhaseColumn4_tabMultiPhaseData.TabIndex = 58
-        '
-        'gbPhaseColumn3_TabShunts
-        '
-        Me.gbPhaseColumn3_TabShunts.Controls.Add(Me.gbShunt1_L3)
-        Me.gbPhaseColumn3_TabShunts.Controls.Add(Me.gbShunt2_L3)
-        Me.gbPhaseColumn3_TabShunts.Text = "L3"
-        Me.gbPhaseColumn3_TabShunts.Location = New System.Drawing.Point(858, 6)
-        Me.gbPhaseColumn3_TabShunts.Name = "gbPhaseColumn3_TabShunts"
-        Me.gbPhaseColumn3_TabShunts.Size = New System.Drawing.Size(378, 236)
-        Me.gbPhaseColumn3_TabShunts.TabIndex = 2
-        '
-        'gbPhaseColumn4_tabInverter
-        '
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L4)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbPort2Baudrate_L4)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L4)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label160)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label161)
-        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label162)
-        Me.gbPhaseColumn4_tabInverter.Text = "L4"
-        Me.gbPhaseColumn4_tabInverter.Location = New System.Drawing.Point(1116, 610)
-        Me.gbPhaseColumn4_tabInverter.Name = "gbPhaseColumn4_tabInverter"
-        Me.gbPhaseColumn4_tabInverter.Size = New System.Drawing.Size(362, 100)
-        Me.gbPhaseColumn4_tabInverter.TabIndex = 45
-        '
-        'gbPhaseColumn2_TabShunts
-        '
-        Me.gbPhaseColumn2_TabShunts.Controls.Add(Me.gbShunt1_L2)
-        Me.gbPhaseColumn2_TabShunts.Controls.Add(Me.gbShunt2_L2)
-        Me.gbPhaseColumn2_TabShunts.Text = "L2"
-        Me.gbPhaseColumn2_TabShunts.Location = New System.Drawing.Point(472, 6)
-        Me.gbPhaseColumn2_TabShunts.Name = "gbPhaseColumn2_TabShunts"
-        Me.gbPhaseColumn2_TabShunts.Size = New System.Drawing.Size(378, 236)
-        Me.gbPhaseColumn2_TabShunts.TabIndex = 3
-        '
-        'gbPhaseColumn1_tabIoSchedule
-        '
-        Me.gbPhaseColumn1_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput)
-        Me.gbPhaseColumn1_tabIoSchedule.Text = "L1"
-        Me.gbPhaseColumn1_tabIoSchedule.Location = New System.Drawing.Point(6, 6)
-        Me.gbPhaseColumn1_tabIoSchedule.Name = "gbPhaseColumn1_tabIoSchedule"
-        Me.gbPhaseColumn1_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
-        Me.gbPhaseColumn1_tabIoSchedule.TabIndex = 3
-        '
-        'gbPhaseColumn2_tabMultiPhaseData
-        '
-        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L2)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L2)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.Label1172)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.Label1173)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Text = "L2"
-        Me.gbPhaseColumn2_tabMultiPhaseData.Location = New System.Drawing.Point(336, 463)
-        Me.gbPhaseColumn2_tabMultiPhaseData.Name = "gbPhaseColumn2_tabMultiPhaseData"
-        Me.gbPhaseColumn2_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
-        Me.gbPhaseColumn2_tabMultiPhaseData.TabIndex = 59
-        '
-        'gbPhaseColumn1_tabInverter
-        '
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbPort2DTRDCD)
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbPort2Baudrate)
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L1)
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label151)
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label152)
-        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label153)
-        Me.gbPhaseColumn1_tabInverter.Text = "L1"
-        Me.gbPhaseColumn1_tabInverter.Location = New System.Drawing.Point(6, 610)
-        Me.gbPhaseColumn1_tabInverter.Name = "gbPhaseColumn1_tabInverter"
-        Me.gbPhaseColumn1_tabInverter.Size = New System.Drawing.Size(362, 100)
-        Me.gbPhaseColumn1_tabInverter.TabIndex = 46
-        '
-        'gbPhaseColumn3_tabIoControl
-        '
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbBackupSelectOutput_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.gbAnalogControl_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.gbACLoadOutputs_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.lblAcSourceInToleranceOutput_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.lblBackupSelectOutput_L3)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label482)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label483)
-        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label484)
-        Me.gbPhaseColumn3_tabIoControl.Text = "L3"
-        Me.gbPhaseColumn3_tabIoControl.Location = New System.Drawing.Point(778, 250)
-        Me.gbPhaseColumn3_tabIoControl.Name = "gbPhaseColumn3_tabIoControl"
-        Me.gbPhaseColumn3_tabIoControl.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn3_tabIoControl.TabIndex = 38
-        '
-        'gbPhaseColumn1_tabIoControl
-        '
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbBackupSelectOutput)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.lblAcCoupledAlarmOutput)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.gbAnalogControl)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.gbACLoadOutputs)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.Label459)
-        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.Label460)
-        Me.gbPhaseColumn1_tabIoControl.Text = "L1"
-        Me.gbPhaseColumn1_tabIoControl.Location = New System.Drawing.Point(6, 250)
-        Me.gbPhaseColumn1_tabIoControl.Name = "gbPhaseColumn1_tabIoControl"
-        Me.gbPhaseColumn1_tabIoControl.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn1_tabIoControl.TabIndex = 39
         '
         'gbPhaseColumn4_tabIoControl
         '
@@ -26517,39 +26289,57 @@ Partial Class fclsMain
         Me.gbPhaseColumn4_tabIoControl.Location = New System.Drawing.Point(1164, 250)
         Me.gbPhaseColumn4_tabIoControl.Name = "gbPhaseColumn4_tabIoControl"
         Me.gbPhaseColumn4_tabIoControl.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn4_tabIoControl.TabIndex = 40
+        Me.gbPhaseColumn4_tabIoControl.TabIndex = 37
         '
-        'gbPhaseColumn2_tabIoBattery
+        'gbPhaseColumn4_tabSystem
         '
-        Me.gbPhaseColumn2_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L2)
-        Me.gbPhaseColumn2_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L2)
-        Me.gbPhaseColumn2_tabIoBattery.Text = "L2"
-        Me.gbPhaseColumn2_tabIoBattery.Location = New System.Drawing.Point(392, 130)
-        Me.gbPhaseColumn2_tabIoBattery.Name = "gbPhaseColumn2_tabIoBattery"
-        Me.gbPhaseColumn2_tabIoBattery.Size = New System.Drawing.Size(378, 380)
-        Me.gbPhaseColumn2_tabIoBattery.TabIndex = 25
+        Me.gbPhaseColumn4_tabSystem.Controls.Add(Me.gbStringInverter_L4)
+        Me.gbPhaseColumn4_tabSystem.Text = "L4"
+        Me.gbPhaseColumn4_tabSystem.Location = New System.Drawing.Point(1164, 1037)
+        Me.gbPhaseColumn4_tabSystem.Name = "gbPhaseColumn4_tabSystem"
+        Me.gbPhaseColumn4_tabSystem.Size = New System.Drawing.Size(378, 132)
+        Me.gbPhaseColumn4_tabSystem.TabIndex = 83
         '
-        'gbPhaseColumn3_tabACSourceMain
+        'gbPhaseColumn3_tabInverter
         '
-        Me.gbPhaseColumn3_tabACSourceMain.Controls.Add(Me.cbRemoteAcInputContactor_L3)
-        Me.gbPhaseColumn3_tabACSourceMain.Controls.Add(Me.lblRemoteAcInputContactor_L3)
-        Me.gbPhaseColumn3_tabACSourceMain.Controls.Add(Me.Label433)
-        Me.gbPhaseColumn3_tabACSourceMain.Text = "L3"
-        Me.gbPhaseColumn3_tabACSourceMain.Location = New System.Drawing.Point(746, 394)
-        Me.gbPhaseColumn3_tabACSourceMain.Name = "gbPhaseColumn3_tabACSourceMain"
-        Me.gbPhaseColumn3_tabACSourceMain.Size = New System.Drawing.Size(362, 52)
-        Me.gbPhaseColumn3_tabACSourceMain.TabIndex = 59
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L3)
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbPort2Baudrate_L3)
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L3)
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label157)
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label158)
+        Me.gbPhaseColumn3_tabInverter.Controls.Add(Me.Label159)
+        Me.gbPhaseColumn3_tabInverter.Text = "L3"
+        Me.gbPhaseColumn3_tabInverter.Location = New System.Drawing.Point(746, 610)
+        Me.gbPhaseColumn3_tabInverter.Name = "gbPhaseColumn3_tabInverter"
+        Me.gbPhaseColumn3_tabInverter.Size = New System.Drawing.Size(362, 100)
+        Me.gbPhaseColumn3_tabInverter.TabIndex = 43
         '
-        'gbPhaseColumn2_tabACSourceMain
+        'gbPhaseColumn2_tabIoControl
         '
-        Me.gbPhaseColumn2_tabACSourceMain.Controls.Add(Me.cbRemoteAcInputContactor_L2)
-        Me.gbPhaseColumn2_tabACSourceMain.Controls.Add(Me.lblRemoteAcInputContactor_L2)
-        Me.gbPhaseColumn2_tabACSourceMain.Controls.Add(Me.Label432)
-        Me.gbPhaseColumn2_tabACSourceMain.Text = "L2"
-        Me.gbPhaseColumn2_tabACSourceMain.Location = New System.Drawing.Point(376, 394)
-        Me.gbPhaseColumn2_tabACSourceMain.Name = "gbPhaseColumn2_tabACSourceMain"
-        Me.gbPhaseColumn2_tabACSourceMain.Size = New System.Drawing.Size(362, 52)
-        Me.gbPhaseColumn2_tabACSourceMain.TabIndex = 60
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput_L2)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.cbBackupSelectOutput_L2)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput_L2)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.gbAnalogControl_L2)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.gbACLoadOutputs_L2)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.lblAcSourceInToleranceOutput_L2)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.lblBackupSelectOutput_L2)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label470)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label471)
+        Me.gbPhaseColumn2_tabIoControl.Controls.Add(Me.Label472)
+        Me.gbPhaseColumn2_tabIoControl.Text = "L2"
+        Me.gbPhaseColumn2_tabIoControl.Location = New System.Drawing.Point(392, 250)
+        Me.gbPhaseColumn2_tabIoControl.Name = "gbPhaseColumn2_tabIoControl"
+        Me.gbPhaseColumn2_tabIoControl.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn2_tabIoControl.TabIndex = 38
+        '
+        'gbPhaseColumn1_tabSystem
+        '
+        Me.gbPhaseColumn1_tabSystem.Controls.Add(Me.gbStringInverter)
+        Me.gbPhaseColumn1_tabSystem.Text = "L1"
+        Me.gbPhaseColumn1_tabSystem.Location = New System.Drawing.Point(6, 1037)
+        Me.gbPhaseColumn1_tabSystem.Name = "gbPhaseColumn1_tabSystem"
+        Me.gbPhaseColumn1_tabSystem.Size = New System.Drawing.Size(378, 132)
+        Me.gbPhaseColumn1_tabSystem.TabIndex = 84
         '
         'gbPhaseColumn1_tabACSourceMain
         '
@@ -26571,6 +26361,216 @@ Partial Class fclsMain
         Me.gbPhaseColumn4_tabACSourceMain.Name = "gbPhaseColumn4_tabACSourceMain"
         Me.gbPhaseColumn4_tabACSourceMain.Size = New System.Drawing.Size(362, 52)
         Me.gbPhaseColumn4_tabACSourceMain.TabIndex = 62
+        '
+        'gbPhaseColumn3_tabSystem
+        '
+        Me.gbPhaseColumn3_tabSystem.Controls.Add(Me.gbStringInverter_L3)
+        Me.gbPhaseColumn3_tabSystem.Text = "L3"
+        Me.gbPhaseColumn3_tabSystem.Location = New System.Drawing.Point(778, 1037)
+        Me.gbPhaseColumn3_tabSystem.Name = "gbPhaseColumn3_tabSystem"
+        Me.gbPhaseColumn3_tabSystem.Size = New System.Drawing.Size(378, 132)
+        Me.gbPhaseColumn3_tabSystem.TabIndex = 85
+        '
+        'gbPhaseColumn2_tabInverter
+        '
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L2)
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbPort2Baudrate_L2)
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L2)
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label154)
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label155)
+        Me.gbPhaseColumn2_tabInverter.Controls.Add(Me.Label156)
+        Me.gbPhaseColumn2_tabInverter.Text = "L2"
+        Me.gbPhaseColumn2_tabInverter.Location = New System.Drawing.Point(376, 610)
+        Me.gbPhaseColumn2_tabInverter.Name = "gbPhaseColumn2_tabInverter"
+        Me.gbPhaseColumn2_tabInverter.Size = New System.Drawing.Size(362, 100)
+        Me.gbPhaseColumn2_tabInverter.TabIndex = 44
+        '
+        'gbPhaseColumn4_TabShunts
+        '
+        Me.gbPhaseColumn4_TabShunts.Controls.Add(Me.gbShunt1_L4)
+        Me.gbPhaseColumn4_TabShunts.Controls.Add(Me.gbShunt2_L4)
+        Me.gbPhaseColumn4_TabShunts.Text = "L4"
+        Me.gbPhaseColumn4_TabShunts.Location = New System.Drawing.Point(1244, 6)
+        Me.gbPhaseColumn4_TabShunts.Name = "gbPhaseColumn4_TabShunts"
+        Me.gbPhaseColumn4_TabShunts.Size = New System.Drawing.Size(378, 236)
+        Me.gbPhaseColumn4_TabShunts.TabIndex = 1
+        '
+        'gbPhaseColumn1_tabIoControl
+        '
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbBackupSelectOutput)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.lblAcCoupledAlarmOutput)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.gbAnalogControl)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.gbACLoadOutputs)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.Label459)
+        Me.gbPhaseColumn1_tabIoControl.Controls.Add(Me.Label460)
+        Me.gbPhaseColumn1_tabIoControl.Text = "L1"
+        Me.gbPhaseColumn1_tabIoControl.Location = New System.Drawing.Point(6, 250)
+        Me.gbPhaseColumn1_tabIoControl.Name = "gbPhaseColumn1_tabIoControl"
+        Me.gbPhaseColumn1_tabIoControl.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn1_tabIoControl.TabIndex = 39
+        '
+        'gbPhaseColumn3_tabIoSchedule
+        '
+        Me.gbPhaseColumn3_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L3)
+        Me.gbPhaseColumn3_tabIoSchedule.Text = "L3"
+        Me.gbPhaseColumn3_tabIoSchedule.Location = New System.Drawing.Point(778, 6)
+        Me.gbPhaseColumn3_tabIoSchedule.Name = "gbPhaseColumn3_tabIoSchedule"
+        Me.gbPhaseColumn3_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
+        Me.gbPhaseColumn3_tabIoSchedule.TabIndex = 1
+        '
+        'gbPhaseColumn1_tabMultiPhaseData
+        '
+        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L1)
+        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L1)
+        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.Label1170)
+        Me.gbPhaseColumn1_tabMultiPhaseData.Controls.Add(Me.Label1171)
+        Me.gbPhaseColumn1_tabMultiPhaseData.Text = "L1"
+        Me.gbPhaseColumn1_tabMultiPhaseData.Location = New System.Drawing.Point(6, 463)
+        Me.gbPhaseColumn1_tabMultiPhaseData.Name = "gbPhaseColumn1_tabMultiPhaseData"
+        Me.gbPhaseColumn1_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
+        Me.gbPhaseColumn1_tabMultiPhaseData.TabIndex = 56
+        '
+        'gbPhaseColumn1_tabInverter
+        '
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbPort2DTRDCD)
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbPort2Baudrate)
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L1)
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label151)
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label152)
+        Me.gbPhaseColumn1_tabInverter.Controls.Add(Me.Label153)
+        Me.gbPhaseColumn1_tabInverter.Text = "L1"
+        Me.gbPhaseColumn1_tabInverter.Location = New System.Drawing.Point(6, 610)
+        Me.gbPhaseColumn1_tabInverter.Name = "gbPhaseColumn1_tabInverter"
+        Me.gbPhaseColumn1_tabInverter.Size = New System.Drawing.Size(362, 100)
+        Me.gbPhaseColumn1_tabInverter.TabIndex = 45
+        '
+        'gbPhaseColumn4_tabMultiPhaseData
+        '
+        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L4)
+        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L4)
+        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.Label1176)
+        Me.gbPhaseColumn4_tabMultiPhaseData.Controls.Add(Me.Label1177)
+        Me.gbPhaseColumn4_tabMultiPhaseData.Text = "L4"
+        Me.gbPhaseColumn4_tabMultiPhaseData.Location = New System.Drawing.Point(996, 463)
+        Me.gbPhaseColumn4_tabMultiPhaseData.Name = "gbPhaseColumn4_tabMultiPhaseData"
+        Me.gbPhaseColumn4_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
+        Me.gbPhaseColumn4_tabMultiPhaseData.TabIndex = 57
+        '
+        'gbPhaseColumn4_tabInverter
+        '
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbAdvancedMultiPhasePhase_L4)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbPort2Baudrate_L4)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.cbPort2DTRDCD_L4)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label160)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label161)
+        Me.gbPhaseColumn4_tabInverter.Controls.Add(Me.Label162)
+        Me.gbPhaseColumn4_tabInverter.Text = "L4"
+        Me.gbPhaseColumn4_tabInverter.Location = New System.Drawing.Point(1116, 610)
+        Me.gbPhaseColumn4_tabInverter.Name = "gbPhaseColumn4_tabInverter"
+        Me.gbPhaseColumn4_tabInverter.Size = New System.Drawing.Size(362, 100)
+        Me.gbPhaseColumn4_tabInverter.TabIndex = 46
+        '
+        'gbPhaseColumn2_tabIoBattery
+        '
+        Me.gbPhaseColumn2_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs_L2)
+        Me.gbPhaseColumn2_tabIoBattery.Controls.Add(Me.gbBatteryOutput_L2)
+        Me.gbPhaseColumn2_tabIoBattery.Text = "L2"
+        Me.gbPhaseColumn2_tabIoBattery.Location = New System.Drawing.Point(392, 130)
+        Me.gbPhaseColumn2_tabIoBattery.Name = "gbPhaseColumn2_tabIoBattery"
+        Me.gbPhaseColumn2_tabIoBattery.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn2_tabIoBattery.TabIndex = 24
+        '
+        'gbPhaseColumn3_tabIoControl
+        '
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbAcSourceInToleranceOutput_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbBackupSelectOutput_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.cbAcCoupledAlarmOutput_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.gbAnalogControl_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.gbACLoadOutputs_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.lblAcSourceInToleranceOutput_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.lblBackupSelectOutput_L3)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label482)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label483)
+        Me.gbPhaseColumn3_tabIoControl.Controls.Add(Me.Label484)
+        Me.gbPhaseColumn3_tabIoControl.Text = "L3"
+        Me.gbPhaseColumn3_tabIoControl.Location = New System.Drawing.Point(778, 250)
+        Me.gbPhaseColumn3_tabIoControl.Name = "gbPhaseColumn3_tabIoControl"
+        Me.gbPhaseColumn3_tabIoControl.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn3_tabIoControl.TabIndex = 40
+        '
+        'gbPhaseColumn2_tabIoSchedule
+        '
+        Me.gbPhaseColumn2_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L2)
+        Me.gbPhaseColumn2_tabIoSchedule.Text = "L2"
+        Me.gbPhaseColumn2_tabIoSchedule.Location = New System.Drawing.Point(392, 6)
+        Me.gbPhaseColumn2_tabIoSchedule.Name = "gbPhaseColumn2_tabIoSchedule"
+        Me.gbPhaseColumn2_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
+        Me.gbPhaseColumn2_tabIoSchedule.TabIndex = 2
+        '
+        'gbPhaseColumn1_tabIoBattery
+        '
+        Me.gbPhaseColumn1_tabIoBattery.Controls.Add(Me.gbBatteryChargerOutputs)
+        Me.gbPhaseColumn1_tabIoBattery.Controls.Add(Me.gbBatteryOutput)
+        Me.gbPhaseColumn1_tabIoBattery.Text = "L1"
+        Me.gbPhaseColumn1_tabIoBattery.Location = New System.Drawing.Point(6, 130)
+        Me.gbPhaseColumn1_tabIoBattery.Name = "gbPhaseColumn1_tabIoBattery"
+        Me.gbPhaseColumn1_tabIoBattery.Size = New System.Drawing.Size(378, 380)
+        Me.gbPhaseColumn1_tabIoBattery.TabIndex = 25
+        '
+        'gbPhaseColumn1_TabShunts
+        '
+        Me.gbPhaseColumn1_TabShunts.Controls.Add(Me.gbShunt1)
+        Me.gbPhaseColumn1_TabShunts.Controls.Add(Me.gbShunt2)
+        Me.gbPhaseColumn1_TabShunts.Text = "L1"
+        Me.gbPhaseColumn1_TabShunts.Location = New System.Drawing.Point(6, 6)
+        Me.gbPhaseColumn1_TabShunts.Name = "gbPhaseColumn1_TabShunts"
+        Me.gbPhaseColumn1_TabShunts.Size = New System.Drawing.Size(458, 236)
+        Me.gbPhaseColumn1_TabShunts.TabIndex = 2
+        '
+        'gbPhaseColumn2_tabMultiPhaseData
+        '
+        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L2)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L2)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.Label1172)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Controls.Add(Me.Label1173)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Text = "L2"
+        Me.gbPhaseColumn2_tabMultiPhaseData.Location = New System.Drawing.Point(336, 463)
+        Me.gbPhaseColumn2_tabMultiPhaseData.Name = "gbPhaseColumn2_tabMultiPhaseData"
+        Me.gbPhaseColumn2_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
+        Me.gbPhaseColumn2_tabMultiPhaseData.TabIndex = 58
+        '
+        'gbPhaseColumn4_tabIoSchedule
+        '
+        Me.gbPhaseColumn4_tabIoSchedule.Controls.Add(Me.gbTimedAssertOutput_L4)
+        Me.gbPhaseColumn4_tabIoSchedule.Text = "L4"
+        Me.gbPhaseColumn4_tabIoSchedule.Location = New System.Drawing.Point(1164, 6)
+        Me.gbPhaseColumn4_tabIoSchedule.Name = "gbPhaseColumn4_tabIoSchedule"
+        Me.gbPhaseColumn4_tabIoSchedule.Size = New System.Drawing.Size(378, 468)
+        Me.gbPhaseColumn4_tabIoSchedule.TabIndex = 3
+        '
+        'gbPhaseColumn3_tabMultiPhaseData
+        '
+        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseLoadAcVolts_L3)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.tbMultiPhaseAcSourceVolts_L3)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.Label1174)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Controls.Add(Me.Label1175)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Text = "L3"
+        Me.gbPhaseColumn3_tabMultiPhaseData.Location = New System.Drawing.Point(666, 463)
+        Me.gbPhaseColumn3_tabMultiPhaseData.Name = "gbPhaseColumn3_tabMultiPhaseData"
+        Me.gbPhaseColumn3_tabMultiPhaseData.Size = New System.Drawing.Size(322, 74)
+        Me.gbPhaseColumn3_tabMultiPhaseData.TabIndex = 59
+        '
+        'gbPhaseColumn3_TabShunts
+        '
+        Me.gbPhaseColumn3_TabShunts.Controls.Add(Me.gbShunt1_L3)
+        Me.gbPhaseColumn3_TabShunts.Controls.Add(Me.gbShunt2_L3)
+        Me.gbPhaseColumn3_TabShunts.Text = "L3"
+        Me.gbPhaseColumn3_TabShunts.Location = New System.Drawing.Point(858, 6)
+        Me.gbPhaseColumn3_TabShunts.Name = "gbPhaseColumn3_TabShunts"
+        Me.gbPhaseColumn3_TabShunts.Size = New System.Drawing.Size(378, 236)
+        Me.gbPhaseColumn3_TabShunts.TabIndex = 3
         '
         'Label1
         '
@@ -29773,14 +29773,14 @@ Partial Class fclsMain
         Me.Label454.Location = New System.Drawing.Point(8, 23)
         Me.Label454.Name = "Label454"
         Me.Label454.Size = New System.Drawing.Size(186, 17)
-        Me.Label454.Text = "AC Load Kwh Ctrl Assert Threshold"
+        Me.Label454.Text = "AC Load kWh Ctrl Assert Threshold"
         '
         'Label455
         '
         Me.Label455.Location = New System.Drawing.Point(8, 47)
         Me.Label455.Name = "Label455"
         Me.Label455.Size = New System.Drawing.Size(186, 17)
-        Me.Label455.Text = "AC Load Kwh Ctrl Output"
+        Me.Label455.Text = "AC Load kWh Ctrl Output"
         '
         'Label456
         '
@@ -29850,14 +29850,14 @@ Partial Class fclsMain
         Me.Label465.Location = New System.Drawing.Point(8, 23)
         Me.Label465.Name = "Label465"
         Me.Label465.Size = New System.Drawing.Size(186, 17)
-        Me.Label465.Text = "AC Load Kwh Ctrl Assert Threshold (L 2)"
+        Me.Label465.Text = "AC Load kWh Ctrl Assert Threshold (L 2)"
         '
         'Label466
         '
         Me.Label466.Location = New System.Drawing.Point(8, 47)
         Me.Label466.Name = "Label466"
         Me.Label466.Size = New System.Drawing.Size(186, 17)
-        Me.Label466.Text = "AC Load Kwh Ctrl Output (L 2)"
+        Me.Label466.Text = "AC Load kWh Ctrl Output (L 2)"
         '
         'Label467
         '
@@ -29934,14 +29934,14 @@ Partial Class fclsMain
         Me.Label477.Location = New System.Drawing.Point(8, 23)
         Me.Label477.Name = "Label477"
         Me.Label477.Size = New System.Drawing.Size(186, 17)
-        Me.Label477.Text = "AC Load Kwh Ctrl Assert Threshold (L 3)"
+        Me.Label477.Text = "AC Load kWh Ctrl Assert Threshold (L 3)"
         '
         'Label478
         '
         Me.Label478.Location = New System.Drawing.Point(8, 47)
         Me.Label478.Name = "Label478"
         Me.Label478.Size = New System.Drawing.Size(186, 17)
-        Me.Label478.Text = "AC Load Kwh Ctrl Output (L 3)"
+        Me.Label478.Text = "AC Load kWh Ctrl Output (L 3)"
         '
         'Label479
         '
@@ -30018,14 +30018,14 @@ Partial Class fclsMain
         Me.Label489.Location = New System.Drawing.Point(8, 23)
         Me.Label489.Name = "Label489"
         Me.Label489.Size = New System.Drawing.Size(186, 17)
-        Me.Label489.Text = "AC Load Kwh Ctrl Assert Threshold (L 4)"
+        Me.Label489.Text = "AC Load kWh Ctrl Assert Threshold (L 4)"
         '
         'Label490
         '
         Me.Label490.Location = New System.Drawing.Point(8, 47)
         Me.Label490.Name = "Label490"
         Me.Label490.Size = New System.Drawing.Size(186, 17)
-        Me.Label490.Text = "AC Load Kwh Ctrl Output (L 4)"
+        Me.Label490.Text = "AC Load kWh Ctrl Output (L 4)"
         '
         'Label491
         '
@@ -32909,28 +32909,28 @@ Partial Class fclsMain
         Me.Label902.Location = New System.Drawing.Point(6, 9)
         Me.Label902.Name = "Label902"
         Me.Label902.Size = New System.Drawing.Size(186, 17)
-        Me.Label902.Text = "D Ck Wh In Today"
+        Me.Label902.Text = "DC kWh In Today"
         '
         'Label903
         '
         Me.Label903.Location = New System.Drawing.Point(6, 32)
         Me.Label903.Name = "Label903"
         Me.Label903.Size = New System.Drawing.Size(186, 17)
-        Me.Label903.Text = "D Ck Wh Out Today"
+        Me.Label903.Text = "DC kWh Out Today"
         '
         'Label904
         '
         Me.Label904.Location = New System.Drawing.Point(6, 55)
         Me.Label904.Name = "Label904"
         Me.Label904.Size = New System.Drawing.Size(186, 17)
-        Me.Label904.Text = "D Ck Wh NET Today"
+        Me.Label904.Text = "DC kWh NET Today"
         '
         'Label905
         '
         Me.Label905.Location = New System.Drawing.Point(6, 78)
         Me.Label905.Name = "Label905"
         Me.Label905.Size = New System.Drawing.Size(186, 17)
-        Me.Label905.Text = "Inverter D Ck Wh Accumulated"
+        Me.Label905.Text = "Inverter DC kWh Accumulated"
         '
         'Label906
         '
@@ -32951,21 +32951,21 @@ Partial Class fclsMain
         Me.Label908.Location = New System.Drawing.Point(6, 147)
         Me.Label908.Name = "Label908"
         Me.Label908.Size = New System.Drawing.Size(186, 17)
-        Me.Label908.Text = "Battery Ink Wh Accumulated"
+        Me.Label908.Text = "Battery In kWh Accumulated"
         '
         'Label909
         '
         Me.Label909.Location = New System.Drawing.Point(6, 170)
         Me.Label909.Name = "Label909"
         Me.Label909.Size = New System.Drawing.Size(186, 17)
-        Me.Label909.Text = "Battery Outk Wh Accumulated"
+        Me.Label909.Text = "Battery Out kWh Accumulated"
         '
         'Label910
         '
         Me.Label910.Location = New System.Drawing.Point(324, 9)
         Me.Label910.Name = "Label910"
         Me.Label910.Size = New System.Drawing.Size(186, 17)
-        Me.Label910.Text = "Battery Netk Wh"
+        Me.Label910.Text = "Battery Net kWh"
         '
         'Label911
         '
@@ -32986,14 +32986,14 @@ Partial Class fclsMain
         Me.Label913.Location = New System.Drawing.Point(324, 78)
         Me.Label913.Name = "Label913"
         Me.Label913.Size = New System.Drawing.Size(186, 17)
-        Me.Label913.Text = "AC Loadk Wh Accumulated"
+        Me.Label913.Text = "AC Load kWh Accumulated"
         '
         'Label914
         '
         Me.Label914.Location = New System.Drawing.Point(324, 101)
         Me.Label914.Name = "Label914"
         Me.Label914.Size = New System.Drawing.Size(186, 17)
-        Me.Label914.Text = "AC Inputk Wh Accumulated"
+        Me.Label914.Text = "AC Input kWh Accumulated"
         '
         'Label915
         '
@@ -33145,7 +33145,7 @@ Partial Class fclsMain
         Me.Label934.Location = New System.Drawing.Point(6, 29)
         Me.Label934.Name = "Label934"
         Me.Label934.Size = New System.Drawing.Size(186, 17)
-        Me.Label934.Text = "Inverter D Ck Wh"
+        Me.Label934.Text = "Inverter DC kWh"
         '
         'Label935
         '
@@ -33180,14 +33180,14 @@ Partial Class fclsMain
         Me.Label939.Location = New System.Drawing.Point(6, 139)
         Me.Label939.Name = "Label939"
         Me.Label939.Size = New System.Drawing.Size(186, 17)
-        Me.Label939.Text = "Battery Ink Wh"
+        Me.Label939.Text = "Battery In kWh"
         '
         'Label940
         '
         Me.Label940.Location = New System.Drawing.Point(6, 161)
         Me.Label940.Name = "Label940"
         Me.Label940.Size = New System.Drawing.Size(186, 17)
-        Me.Label940.Text = "Battery Outk Wh"
+        Me.Label940.Text = "Battery Out kWh"
         '
         'Label941
         '
@@ -33215,21 +33215,21 @@ Partial Class fclsMain
         Me.Label944.Location = New System.Drawing.Point(6, 251)
         Me.Label944.Name = "Label944"
         Me.Label944.Size = New System.Drawing.Size(186, 17)
-        Me.Label944.Text = "D Ck Wh In"
+        Me.Label944.Text = "DC kWh In"
         '
         'Label945
         '
         Me.Label945.Location = New System.Drawing.Point(6, 274)
         Me.Label945.Name = "Label945"
         Me.Label945.Size = New System.Drawing.Size(186, 17)
-        Me.Label945.Text = "D Ck Wh Out"
+        Me.Label945.Text = "DC kWh Out"
         '
         'Label946
         '
         Me.Label946.Location = New System.Drawing.Point(6, 297)
         Me.Label946.Name = "Label946"
         Me.Label946.Size = New System.Drawing.Size(186, 17)
-        Me.Label946.Text = "D Ck Wh NET"
+        Me.Label946.Text = "DC kWh NET"
         '
         'Label947
         '
@@ -33332,14 +33332,14 @@ Partial Class fclsMain
         Me.Label959.Location = New System.Drawing.Point(6, 29)
         Me.Label959.Name = "Label959"
         Me.Label959.Size = New System.Drawing.Size(186, 17)
-        Me.Label959.Text = "AC Loadk Wh"
+        Me.Label959.Text = "AC Load kWh"
         '
         'Label960
         '
         Me.Label960.Location = New System.Drawing.Point(6, 51)
         Me.Label960.Name = "Label960"
         Me.Label960.Size = New System.Drawing.Size(186, 17)
-        Me.Label960.Text = "AC Inputk Wh"
+        Me.Label960.Text = "AC Input kWh"
         '
         'Label961
         '
@@ -33353,14 +33353,14 @@ Partial Class fclsMain
         Me.Label962.Location = New System.Drawing.Point(6, 95)
         Me.Label962.Name = "Label962"
         Me.Label962.Size = New System.Drawing.Size(186, 17)
-        Me.Label962.Text = "AC Exportk Wh"
+        Me.Label962.Text = "AC Export kWh"
         '
         'Label963
         '
         Me.Label963.Location = New System.Drawing.Point(6, 117)
         Me.Label963.Name = "Label963"
         Me.Label963.Size = New System.Drawing.Size(186, 17)
-        Me.Label963.Text = "AC Solar Kacok Wh"
+        Me.Label963.Text = "AC Solar AC Coupled kWh"
         '
         'Label964
         '

@@ -3,12 +3,18 @@ Imports BELRAREX
 
 ''' <summary>Site and configuration files through mSite and mConfig as the main window joins them.</summary>
 Public Class SiteConfigFileTests
+    Implements IDisposable
 
     Private ReadOnly Main As fclsMain = MainWindow.Started()
     Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "belrarex-" & Guid.NewGuid.ToString("N"))
 
     Public Sub New()
         Directory.CreateDirectory(Path.Combine(Folder, "Farm"))
+    End Sub
+
+    ''' <summary>The files go, so the next start of the program does not find them as the last site.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Folder, True)
     End Sub
 
     <Fact>
