@@ -84,7 +84,7 @@ Partial Public Class fclsMain
         If LinkIsOpen Then
             If FlushFirst Then TXBuffer.FlushTxBuffer(3000)
             TXBuffer.Clear()
-            TXBuffer.AddWriteRequestToEnd(AddBelraRexDisconnectingComms1, CUShort(SP_PROComportWeAreTalkingTo), enFrom.Write_BelraRexDisconecting)
+            TXBuffer.AddWriteRequestToEnd(If(SP_PROComportWeAreTalkingTo = 2, AddBelraRexDisconnectingComms2, AddBelraRexDisconnectingComms1), 1US, enFrom.Write_BelraRexDisconecting)
             TXBuffer.FlushTxBuffer(1000)
         End If
         ChangeConnectionStatus(enConnectionStatus.Disconnecting)
