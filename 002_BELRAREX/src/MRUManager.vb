@@ -60,7 +60,9 @@ Public Class MRUManager
             ParentMenuItem.DropDownItems.Add("-")
 
 
-            ' Populate the menu with the recently used items (files)
+            ' Populate the menu with the recently used items (files). The key is opened again on
+            ' each pass, because RemoveRecentFile rewrites it through a handle of its own.
+            RegKey = Registry.CurrentUser.OpenSubKey(SubKeyName, True)
             ValueNames = RegKey.GetValueNames()
             For Each keyValue In ValueNames
                 Try

@@ -70,6 +70,44 @@ Public Class SiteConfigFileTests
     End Sub
 
     <Fact>
+    Public Sub OlderConfigVersionIsMergedSectionBySection()
+        Dim Template(,) As String = DefaultSettingsTemplate.DefaultConfigurationFile
+        Dim Rows As Integer = Template.GetLength(0)
+        ' The older file lacks the last application setting, so its battery section starts a row earlier.
+        Dim Old(Rows - 2, 1) As String
+        For Row As Integer = 0 To Rows - 2
+            Dim From As Integer = If(Row < 356, Row, Row + 1)
+            Old(Row, 0) = Template(From, 0)
+            Old(Row, 1) = If(From < 3, Template(From, 1), "")
+        Next
+        Old(5, 1) = "2"
+        Old(357, 1) = "77"
+        Dim Merged(,) As String = mConfig.MergeDefaultConfigSettingsFromFileToArray(CType(Template.Clone(), String(,)), Old)
+        Assert.Equal("2", Merged(5, 1))
+        Assert.Equal("77", Merged(358, 1))
+        Assert.Equal(Template(356, 1), Merged(356, 1))
+    End Sub
+
+    <Fact>
+    Public Sub RecentListDropsSitesThatAreGone()
+        Dim Key As String = "Software\BELRAREX.Tests\" & Guid.NewGuid.ToString("N")
+        Dim Kept As String = Path.Combine(Folder, "Farm", "Farm.SPLS")
+        File.WriteAllText(Kept, "")
+        Using Mru As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(Key & "\MRU")
+            Mru.SetValue("0", Path.Combine(Folder, "Gone.SPLS") & ";Gone")
+            Mru.SetValue("1", Kept & ";Farm")
+        End Using
+        Try
+            Dim Menu As New System.Windows.Forms.ToolStripMenuItem("Site")
+            Dim Recent As New MRUManager(Menu, Key, Nothing)
+            Assert.Equal(Kept, Recent.fnGetFileNameAndPathFromRegistry("&0: Farm"))
+            Assert.Equal(1, Menu.DropDownItems.Cast(Of System.Windows.Forms.ToolStripItem).Count(Function(Item) Item.Text = "&0: Farm"))
+        Finally
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(Key, False)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub UsableConfigNameSkipsNamesThatAreTaken()
         File.WriteAllText(Path.Combine(Folder, "New Config1.SPLC"), "")
         Assert.Equal("New Config2.SPLC", Main.GenerateUsableConfigName(Folder, "New Config1.SPLC"))
