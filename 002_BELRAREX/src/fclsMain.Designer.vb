@@ -1436,8 +1436,8 @@ Partial Class fclsMain
         Me.nudVoltVarLowVoltageStop = New System.Windows.Forms.NumericUpDown()
         Me.nudVoltWattVoltageStart = New System.Windows.Forms.NumericUpDown()
         Me.nudVoltWattVoltageStop = New System.Windows.Forms.NumericUpDown()
-        Me.picbACInputPreview = New System.Windows.Forms.PictureBox()
-        Me.picbBatteryPreview = New System.Windows.Forms.PictureBox()
+        Me.picbACInputPreview = New BELRAREX.SitePictureBox()
+        Me.picbBatteryPreview = New BELRAREX.SitePictureBox()
         Me.picbBUTTON_AlarmSilence = New System.Windows.Forms.PictureBox()
         Me.picbBUTTON_Generator = New System.Windows.Forms.PictureBox()
         Me.picbBUTTON_OutputMode = New System.Windows.Forms.PictureBox()
@@ -1535,9 +1535,9 @@ Partial Class fclsMain
         Me.picBmsStatus7 = New System.Windows.Forms.PictureBox()
         Me.picBmsStatus8 = New System.Windows.Forms.PictureBox()
         Me.picBmsStatus9 = New System.Windows.Forms.PictureBox()
-        Me.picbShunt1Preview = New System.Windows.Forms.PictureBox()
-        Me.picbShunt2Preview = New System.Windows.Forms.PictureBox()
-        Me.picbSiteImagePreview = New System.Windows.Forms.PictureBox()
+        Me.picbShunt1Preview = New BELRAREX.SitePictureBox()
+        Me.picbShunt2Preview = New BELRAREX.SitePictureBox()
+        Me.picbSiteImagePreview = New BELRAREX.SitePictureBox()
         Me.picServiceWarning = New System.Windows.Forms.PictureBox()
         Me.pnlDisplayDataInQuickViewTab = New System.Windows.Forms.Panel()
         Me.pnlFrontPanelEmulator = New System.Windows.Forms.Panel()
@@ -37661,8 +37661,8 @@ Partial Class fclsMain
     Friend WithEvents nudVoltVarLowVoltageStop As System.Windows.Forms.NumericUpDown
     Friend WithEvents nudVoltWattVoltageStart As System.Windows.Forms.NumericUpDown
     Friend WithEvents nudVoltWattVoltageStop As System.Windows.Forms.NumericUpDown
-    Friend WithEvents picbACInputPreview As System.Windows.Forms.PictureBox
-    Friend WithEvents picbBatteryPreview As System.Windows.Forms.PictureBox
+    Friend WithEvents picbACInputPreview As BELRAREX.SitePictureBox
+    Friend WithEvents picbBatteryPreview As BELRAREX.SitePictureBox
     Friend WithEvents picbBUTTON_AlarmSilence As System.Windows.Forms.PictureBox
     Friend WithEvents picbBUTTON_Generator As System.Windows.Forms.PictureBox
     Friend WithEvents picbBUTTON_OutputMode As System.Windows.Forms.PictureBox
@@ -37760,9 +37760,9 @@ Partial Class fclsMain
     Friend WithEvents picBmsStatus7 As System.Windows.Forms.PictureBox
     Friend WithEvents picBmsStatus8 As System.Windows.Forms.PictureBox
     Friend WithEvents picBmsStatus9 As System.Windows.Forms.PictureBox
-    Friend WithEvents picbShunt1Preview As System.Windows.Forms.PictureBox
-    Friend WithEvents picbShunt2Preview As System.Windows.Forms.PictureBox
-    Friend WithEvents picbSiteImagePreview As System.Windows.Forms.PictureBox
+    Friend WithEvents picbShunt1Preview As BELRAREX.SitePictureBox
+    Friend WithEvents picbShunt2Preview As BELRAREX.SitePictureBox
+    Friend WithEvents picbSiteImagePreview As BELRAREX.SitePictureBox
     Friend WithEvents picServiceWarning As System.Windows.Forms.PictureBox
     Friend WithEvents pnlDisplayDataInQuickViewTab As System.Windows.Forms.Panel
     Friend WithEvents pnlFrontPanelEmulator As System.Windows.Forms.Panel
