@@ -10,7 +10,8 @@ Partial Public Class fclsMain
     ''' mSite.subUpdateSiteWithCommRateSettingsForConnectionType); the device list for USB; number
     ''' and init string for Modem; address and port for Network; user and password for the relay
     ''' types, with the relay's device list only once it holds devices. The widgets can be edited
-    ''' only while cbConnectionType can, which mSite.SetState ties to the link state.
+    ''' in the link states where mSite.SetState lets cbConnectionType be edited (read from the state,
+    ''' as the connect progress box disables the whole window while it shows).
     ''' </summary>
     Friend Sub UpdateConnectionSettings()
         Dim ConnectionType As enConnectionType = GetCurrentConnectionType()
@@ -19,7 +20,7 @@ Partial Public Class fclsMain
         Dim UsesModem As Boolean = (ConnectionType = enConnectionType.Modem)
         Dim UsesNetwork As Boolean = (ConnectionType = enConnectionType.Network)
         Dim UsesRelay As Boolean = (ConnectionType = enConnectionType.SelectLive Or ConnectionType = enConnectionType.SelectLive2 Or ConnectionType = enConnectionType.SelectLive2UAT)
-        Dim Editable As Boolean = cbConnectionType.Enabled
+        Dim Editable As Boolean = (ConnectionStatus = enConnectionStatus.Disconnected Or ConnectionStatus = enConnectionStatus.Connected_BusyDownloading)
 
         cbComPort.Visible = UsesComPort
         Label108.Visible = UsesComPort

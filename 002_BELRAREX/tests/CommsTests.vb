@@ -76,6 +76,7 @@ Public Class CommsTests
         Main.subConnectToInverterFromFileMenu(mGLOBALS.enConnectionPurpose.Normal)
         Assert.Equal(mGLOBALS.enConnectionStatus.Disconnected, mGLOBALS.ConnectionStatus)
         Assert.Equal("&Connect", Main.mnuConnect.Text)
+        Assert.True(Main.Enabled And Main.tbIPAddress.Enabled And Main.tbIPPort.Enabled, "the address can be mended")
     End Sub
 
     ''' <summary>
