@@ -60,9 +60,7 @@ Public Class MRUManager
             ParentMenuItem.DropDownItems.Add("-")
 
 
-            ' Populate the menu with the recently used items (files). The key is opened again on
-            ' each pass, because RemoveRecentFile rewrites it through a handle of its own.
-            RegKey = Registry.CurrentUser.OpenSubKey(SubKeyName, True)
+            ' Populate the menu with the recently used items (files)
             ValueNames = RegKey.GetValueNames()
             For Each keyValue In ValueNames
                 Try
@@ -100,6 +98,9 @@ Public Class MRUManager
                 Catch
                 End Try
             Next
+            ' RemoveRecentFile rewrote the key through a handle of its own, so the next pass opens
+            ' it again.
+            If Success Then RegKey = Registry.CurrentUser.OpenSubKey(SubKeyName, True)
         Loop
         ' Added after the loop so the closing separator and Clear list appear only once.
         ParentMenuItem.DropDownItems.Add("-")
