@@ -2280,6 +2280,14 @@ Partial Class fclsMain
         Me.mnuView = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuDownload = New System.Windows.Forms.ToolStripMenuItem()
         Me.mnuHelp = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuFirmwareUpdate = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuProgramRemoteModem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuDownloadCustom = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuHelpContents = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuHelpOnHelp = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuEasyStartGuide = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuCommsPerformance = New System.Windows.Forms.ToolStripMenuItem()
+        Me.mnuAbout = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
         Me.StatusStrip1 = New System.Windows.Forms.StatusStrip()
         Me.tsslConnectionStatus = New System.Windows.Forms.ToolStripStatusLabel()
@@ -4169,7 +4177,7 @@ Partial Class fclsMain
         '
         'mnuFile
         '
-        Me.mnuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuConnect, Me.GetConfigurationToolStripMenuItem, Me.SetConfigurationToolStripMenuItem, Me.mnuFileToolStripSeparator, Me.mnuExit})
+        Me.mnuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuConnect, Me.GetConfigurationToolStripMenuItem, Me.SetConfigurationToolStripMenuItem, Me.mnuFirmwareUpdate, Me.mnuProgramRemoteModem, Me.mnuFileToolStripSeparator, Me.mnuExit})
         Me.mnuFile.Name = "mnuFile"
         Me.mnuFile.Text = "&File"
         '
@@ -4301,7 +4309,7 @@ Partial Class fclsMain
         '
         'mnuDownload
         '
-        Me.mnuDownload.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuDownloadLastWeek, Me.mnuDownloadLastMonth})
+        Me.mnuDownload.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuDownloadCustom, Me.mnuDownloadLastWeek, Me.mnuDownloadLastMonth})
         Me.mnuDownload.Name = "mnuDownload"
         Me.mnuDownload.Text = "&Download"
         '
@@ -4317,7 +4325,7 @@ Partial Class fclsMain
         '
         'mnuHelp
         '
-        Me.mnuHelp.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuHelpToggleFactoryModeTabs})
+        Me.mnuHelp.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuHelpContents, Me.mnuHelpOnHelp, Me.mnuEasyStartGuide, Me.mnuCommsPerformance, Me.mnuHelpToggleFactoryModeTabs, Me.mnuAbout})
         Me.mnuHelp.Name = "mnuHelp"
         Me.mnuHelp.Text = "&Help"
         '
@@ -4326,6 +4334,46 @@ Partial Class fclsMain
         Me.mnuHelpToggleFactoryModeTabs.Name = "mnuHelpToggleFactoryModeTabs"
         Me.mnuHelpToggleFactoryModeTabs.Text = "Toggle Factory Mode Tabs"
         '
+        '
+        'mnuFirmwareUpdate
+        '
+        Me.mnuFirmwareUpdate.Name = "mnuFirmwareUpdate"
+        Me.mnuFirmwareUpdate.Text = "&Firmware Update..."
+        '
+        'mnuProgramRemoteModem
+        '
+        Me.mnuProgramRemoteModem.Name = "mnuProgramRemoteModem"
+        Me.mnuProgramRemoteModem.Text = "Program Remote &Modem..."
+        '
+        'mnuDownloadCustom
+        '
+        Me.mnuDownloadCustom.Name = "mnuDownloadCustom"
+        Me.mnuDownloadCustom.Text = "&Custom Download..."
+        '
+        'mnuHelpContents
+        '
+        Me.mnuHelpContents.Name = "mnuHelpContents"
+        Me.mnuHelpContents.Text = "&Help"
+        '
+        'mnuHelpOnHelp
+        '
+        Me.mnuHelpOnHelp.Name = "mnuHelpOnHelp"
+        Me.mnuHelpOnHelp.Text = "Help on &Help"
+        '
+        'mnuEasyStartGuide
+        '
+        Me.mnuEasyStartGuide.Name = "mnuEasyStartGuide"
+        Me.mnuEasyStartGuide.Text = "&Easy Start Guide..."
+        '
+        'mnuCommsPerformance
+        '
+        Me.mnuCommsPerformance.Name = "mnuCommsPerformance"
+        Me.mnuCommsPerformance.Text = "Communications System &Performance..."
+        '
+        'mnuAbout
+        '
+        Me.mnuAbout.Name = "mnuAbout"
+        Me.mnuAbout.Text = "&About"
         'StatusStrip1
         '
         Me.StatusStrip1.Location = New System.Drawing.Point(0, 799)
@@ -38505,6 +38553,14 @@ Partial Class fclsMain
     Friend WithEvents mnuView As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuDownload As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFirmwareUpdate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuProgramRemoteModem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDownloadCustom As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpContents As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelpOnHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEasyStartGuide As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCommsPerformance As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAbout As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
     Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
     Friend WithEvents tsslConnectionStatus As System.Windows.Forms.ToolStripStatusLabel

@@ -14,7 +14,7 @@ Imports System.Net.Sockets
 Imports System.Text
 Imports System.Threading
 
-Public Class DeviceServer
+Partial Public Class DeviceServer
 
     ''' <summary>Clock read by the program: 7 words, each a BCD byte in the low byte: seconds,
     ''' minutes, hours, day of week (0 = Sunday, plain number), day, century bit 7 | month, year
@@ -148,6 +148,12 @@ Public Class DeviceServer
         Return ((w >> 4) And &HF) * 10 + (w And &HF)
     End Function
 
+    ''' <summary>What a write of n words at address sets going, after they are stored (called
+    ''' with Registers locked). Each job of the unit that reacts to a write hooks in here.</summary>
+    Private Sub AfterWriteLocked(address As UInteger, n As Integer)
+        If address <= ClockWriteAddress AndAlso address + CUInt(n) >= ClockWriteAddress + 7UI Then TakeClockWrite()
+    End Sub
+
     ''' <summary>After a write covering the clock write words, moves ClockOffset to match.</summary>
     Private Sub TakeClockWrite()
         Try
@@ -258,7 +264,7 @@ Public Class DeviceServer
                     For i = 0 To n - 1
                         Registers(address + CUInt(i)) = CUShort(frame(8 + 2 * i) Or (CInt(frame(9 + 2 * i)) << 8))
                     Next
-                    If address <= ClockWriteAddress AndAlso address + CUInt(n) >= ClockWriteAddress + 7UI Then TakeClockWrite()
+                    AfterWriteLocked(address, n)
                 End SyncLock
                 reply = frame
             End If
