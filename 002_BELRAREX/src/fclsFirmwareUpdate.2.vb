@@ -8,7 +8,7 @@ Imports BELRAREX.mLowLevelDataManipulation
 Partial Public Class fclsFirmwareUpdate
     Inherits System.Windows.Forms.Form
 
-    Private Sub fclsFirmwareUpdate_Load(sender As System.Object, e As System.EventArgs)
+    Private Sub fclsFirmwareUpdate_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         lblFirmwareFileName.Text = ""
         lblFirmwareStatus.Text = "" ' SL-747 : Remove all select firmware messages
         ConnectedToZmodemOnlyFirmware = False
@@ -142,7 +142,7 @@ Partial Public Class fclsFirmwareUpdate
 
 
     ' ======================================================================================================
-    Private Sub fclsFirmwareUpdate_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub fclsFirmwareUpdate_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         SlowDownPacingWithModemAndFirmwareUpdate = False
 
         ' The changed configuration is reloaded only when the connection has dropped.
@@ -455,10 +455,10 @@ Partial Public Class fclsFirmwareUpdate
         If InverterCommsCardAttached < 1 Or SelectHistoricalBinaries Then ' (Changed from != to < because FF features in RC160 have reaqueaned the !=
             ' Do NOT Search for a version of Split, or Unified firmware that matches target SIS
             For Each strResourceName In SplitFirmwareResourceNames
-                ' Mid is 1-based, so this reads from the ninth character after the
-                ' "SP_PRO_V12_25_" prefix. Val takes the leading digits there and gives 0 when
-                ' none are found.
-                TestSisValue = Val(Mid(strResourceName, "SP_PRO_V12_25_".Length + 9))
+                ' Mid is 1-based, so this reads from the first character after the
+                ' "SP_PRO_V12_25_" prefix, wherever the name has it. Val takes the leading digits
+                ' there and gives 0 when none are found.
+                TestSisValue = Val(Mid(strResourceName, InStr(strResourceName, "SP_PRO_V12_25_") + "SP_PRO_V12_25_".Length))
                 ' A target of 0 could never share a bit in the And test below, so it is raised to
                 ' 4 before testing.
                 If Target_SIS_Value = 0 Then Target_SIS_Value = 4 ' Pre RC157 this must have been left unattended. Until PIN screen is completely implemented for ALL SPPROs, a zero SIS should be allowed to be upgraded to at least 4.
@@ -466,7 +466,7 @@ Partial Public Class fclsFirmwareUpdate
                 ' SIS. For example, a name value of 6 with a target of 4 gives 6 And 4 = 4, which
                 ' matches, while a target of 1 gives 0, which does not. The first match in the
                 ' resource list wins.
-                If (CInt(Val(Mid(strResourceName, "SP_PRO_V12_25_".Length + 9))) And Target_SIS_Value) > 0 Then
+                If (CInt(TestSisValue) And Target_SIS_Value) > 0 Then
                     ' TargetFirmware is suitable for target SIS selected
                     TargetFirmware = strResourceName ' Put here because this check comes first
                     Exit For

@@ -61,11 +61,11 @@ Partial Public Class fclsFirmwareUpdate
             For Each CandidateResourceName As String In SplitFirmwareResourceNames
                 Dim StringInverterFWtypeFromResourceName As Integer
 
-                ' Mid is 1-based, so the type mask is read from character 23 onward (14 + 9),
-                ' after the fixed-length name prefix, and Val stops at the first non-digit. For
-                ' example, if the text from character 23 begins "5_", the mask is 5, which matches
-                ' Powador (1) and Fronius (4).
-                StringInverterFWtypeFromResourceName = CInt(Val(Mid(CandidateResourceName, "SP_PRO_V12_25_".Length + 9)))
+                ' Mid is 1-based, so the type mask is read from the first character after the
+                ' name prefix (the manifest name puts the namespace before it), and Val stops at
+                ' the first non-digit. For example, if the text there begins "5_", the mask is 5,
+                ' which matches Powador (1) and Fronius (4).
+                StringInverterFWtypeFromResourceName = CInt(Val(Mid(CandidateResourceName, InStr(CandidateResourceName, "SP_PRO_V12_25_") + "SP_PRO_V12_25_".Length)))
 
                 If (StringInverterFWtypeFromResourceName And StringInverterToSupportInLoadedFirmware) > 0 Then
                     ' Only the first split resource whose mask shares a bit with the chosen string
@@ -88,7 +88,7 @@ Partial Public Class fclsFirmwareUpdate
                     For Each CandidateResourceName As String In SplitFirmwareResourceNames
                         Dim StringInverterFWtypeFromResourceName As Integer
 
-                        StringInverterFWtypeFromResourceName = CInt(Val(Mid(CandidateResourceName, "SP_PRO_V12_25_".Length + 9)))
+                        StringInverterFWtypeFromResourceName = CInt(Val(Mid(CandidateResourceName, InStr(CandidateResourceName, "SP_PRO_V12_25_") + "SP_PRO_V12_25_".Length)))
                         If (StringInverterFWtypeFromResourceName And 1) > 0 Then
                             rbPowador.Enabled = True
                         End If

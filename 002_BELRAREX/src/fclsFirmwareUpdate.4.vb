@@ -40,11 +40,11 @@ Partial Public Class fclsFirmwareUpdate
 #Region "Programming Modes"
 
     ''' <summary>
-    ''' File.Exists with a relative path checks the current working directory, which need not be the
-    ''' program folder.
+    ''' The ZModem library is looked for where it was loaded from (it is built into the program),
+    ''' not by a name in the current working directory.
     ''' </summary>
     Private Sub btnProgramZmodem_Click(sender As Object, e As EventArgs) Handles btnProgramZmodem.Click
-        If Not File.Exists("ZModem.dll") Then
+        If Not File.Exists(GetType(ZModem.ZModemSender).Assembly.Location) Then
             MessageBox.Show("ZModem.dll is missing." & vbCrLf & "Please reinstall BELRAREX.", "BELRAREX", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If

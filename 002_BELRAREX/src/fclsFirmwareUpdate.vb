@@ -178,15 +178,22 @@ Partial Public Class fclsFirmwareUpdate
     Const ERROR_FAILED_LENGTH As String = " Firmware is invalid."
     Const ERROR_FAILED_OPEN As String = " Firmware file failed to open."
 
-    Private TimespanToInstallFirmware_SPPRO As TimeSpan
-    Private TimespanToInstallFirmware_ACC As TimeSpan
-    Private TimespanToRestart_SPPROandACC As TimeSpan
+    ''' <summary>
+    ''' How long the restart countdown waits before the unit may be reached again: a plain restart,
+    ''' or one that installs new firmware ("a few minutes", as the reset warning says).
+    ''' </summary>
+    Private TimespanToInstallFirmware_SPPRO As TimeSpan = TimeSpan.FromMinutes(2)
+    Private TimespanToInstallFirmware_ACC As TimeSpan = TimeSpan.FromMinutes(3)
+    Private TimespanToRestart_SPPROandACC As TimeSpan = TimeSpan.FromMinutes(1)
     Private TimeToRestart As DateTime
 
     Private MustWaitToInstallFirmwareForSPPRO As Boolean
     Private MustWaitToInstallFirmwareForACC As Boolean
-    Private WillPerformCrcOnFirmwareForSPPRO As Boolean
-    Private WillPerformCrcOnFirmwareForACC As Boolean
+    ''' <summary>
+    ''' Both units work out the CRC of their buffer: the comms card's blank check reads it too.
+    ''' </summary>
+    Private WillPerformCrcOnFirmwareForSPPRO As Boolean = True
+    Private WillPerformCrcOnFirmwareForACC As Boolean = True
 
     Private ProgramStartTime As DateTime
 
@@ -201,7 +208,12 @@ Partial Public Class fclsFirmwareUpdate
     Private ShuntsOnL2L3L4() As UInt16
     Private AEMORideThroughSetting As UInt16
 
-    Private StandardResetMsg() As Byte
-    Private ResetAllInvertersMsg() As Byte
+    ''' <summary>
+    ''' The reset sent by ForceReset and ForceEthernetReset: &amp;HB055 written to the unit's remote
+    ''' reset word, as the per-unit multi-phase reset writes it. The whole-structure frame is given
+    ''' nowhere else (its note at ForceReset is garbled), so it is the same frame.
+    ''' </summary>
+    Private StandardResetMsg() As Byte = fnRemoteResetMessage()
+    Private ResetAllInvertersMsg() As Byte = fnRemoteResetMessage()
 
 End Class

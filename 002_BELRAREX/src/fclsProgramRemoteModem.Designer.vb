@@ -28,7 +28,7 @@ Partial Class fclsProgramRemoteModem
         Me.Label375 = New System.Windows.Forms.Label
         Me.btnProgramModem = New System.Windows.Forms.Button
         Me.Label1 = New System.Windows.Forms.Label
-        Me.SerialPort1 = New System.IO.Ports.SerialPort(Me.components)
+        Me.SerialPort1 = New BELRAREX.ModemSerialPort(Me.components)
         Me.lblModemProgMainInfo = New System.Windows.Forms.Label
         Me.Label3 = New System.Windows.Forms.Label
         Me.Label4 = New System.Windows.Forms.Label
@@ -261,7 +261,7 @@ Partial Class fclsProgramRemoteModem
     Friend WithEvents btnProgramModem As System.Windows.Forms.Button
     Friend WithEvents cbComPort As BELRAREX.AntiScrollComboBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents SerialPort1 As System.IO.Ports.SerialPort
+    Friend WithEvents SerialPort1 As BELRAREX.ModemSerialPort
     Friend WithEvents lblModemProgMainInfo As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents Label4 As System.Windows.Forms.Label

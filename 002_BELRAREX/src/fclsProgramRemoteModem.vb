@@ -163,10 +163,10 @@ Public Class fclsProgramRemoteModem
                     ' fails the run.
                     strModemAxios = SerialPort1.ReadExisting.ToString
 
-                    If strModemAxios.Contains("ERROR") Then
+                    If fnModemReplyContains(strModemAxios, "ERROR") Then
                         Splash_ModemProgProgress.ReportModemProgFailure("Error programming the modem")
-                        ' Throwing lands in the empty Catch and then Finally, which closes the
-                        ' port. The failure message already shown is the only report to the user.
+                        ' Throwing lands in the Catch, which keeps the failure message already
+                        ' shown, and then Finally, which closes the port.
                         Throw New Exception
                     End If
 
@@ -214,9 +214,7 @@ Public Class fclsProgramRemoteModem
                         Next
                         strModemAxios = SerialPort1.ReadExisting.ToString
 
-                        ' InStr returns a position, or zero when the text is absent, so any
-                        ' nonzero result counts as found.
-                        If InStr(strModemAxios, "OK") Then
+                        If fnModemReplyContains(strModemAxios, "OK") Then
                             Exit For
                         Else
                             If intLoopCounter = _MaxonModmaxBaudRates.Length - 1 Then
@@ -235,7 +233,7 @@ Public Class fclsProgramRemoteModem
 
                     ' The ATI4 reply must contain this model string. Any other modem stops here,
                     ' after the baud rate search but before AT+IPR or any stored setting is sent.
-                    If InStr(strModemAxios, "MM-6280") = 0 Then
+                    If Not fnModemReplyContains(strModemAxios, "MM-6280") Then
                         Splash_ModemProgProgress.ReportModemProgFailure("Maxon Modmax 3G/NextG modem has not been detected." & Chr(13) & Chr(10) & "Please check that the Modem Model matches the connected modem.")
                         Throw New Exception
                     End If
@@ -376,7 +374,7 @@ Public Class fclsProgramRemoteModem
                         Next
                         strModemAxios = SerialPort1.ReadExisting.ToString
 
-                        If InStr(strModemAxios, "OK") Then
+                        If fnModemReplyContains(strModemAxios, "OK") Then
                             Exit For
                         Else
                             If intLoopCounter = _IntermaxBaudRates.Length - 1 Then
@@ -400,7 +398,7 @@ Public Class fclsProgramRemoteModem
 
                     ' Same rule as the modmax case, with this model string expected in the ATI4
                     ' reply.
-                    If InStr(strModemAxios, "EM770") = 0 Then
+                    If Not fnModemReplyContains(strModemAxios, "EM770") Then
                         Splash_ModemProgProgress.ReportModemProgFailure("Maxon Intermax 3G/NextG modem has not been detected." & Chr(13) & Chr(10) & "Please check that the Modem Model matches the connected modem.")
                         Throw New Exception
                     End If
@@ -511,7 +509,7 @@ Public Class fclsProgramRemoteModem
             Next
             strModemAxios = SerialPort1.ReadExisting.ToString
 
-            If InStr(strModemAxios, "OK") = 0 Then
+            If Not fnModemReplyContains(strModemAxios, "OK") Then
                 'Give Up
                 Splash_ModemProgProgress.ReportModemProgFailure("Check that the modem is turned on and connected to COM Port: " & cbComPort.Text & Chr(13) & Chr(10) & "and that the port is not in use by another program")
                 Throw New Exception
@@ -540,6 +538,9 @@ Public Class fclsProgramRemoteModem
             Application.DoEvents()
 
         Catch ex As Exception
+            ' A failure not reported above (the port cannot be opened, or fails) is reported
+            ' here, so the progress box does not stay on "Please wait".
+            If Not Splash_ModemProgProgress.btnCancel.Visible Then Splash_ModemProgProgress.ReportModemProgFailure("Check that the modem is turned on and connected to COM Port: " & cbComPort.Text & Chr(13) & Chr(10) & "and that the port is not in use by another program")
         Finally
             ' Runs on every exit, including Exit Sub and every thrown failure, so the port is
             ' closed before the next attempt.
@@ -553,6 +554,15 @@ Public Class fclsProgramRemoteModem
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' Whether what the modem sent back since the last read holds Expected: a result code ("OK",
+    ''' "ERROR") or the model in its ATI4 answer. Echoed commands and line ends around it do not
+    ''' matter; with result codes off (ATQ1) nothing comes back, which holds nothing.
+    ''' </summary>
+    Friend Shared Function fnModemReplyContains(ByVal Reply As String, ByVal Expected As String) As Boolean
+        Return InStr(Reply, Expected) > 0
+    End Function
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCloseModemProgrammer.Click
         Me.Close()

@@ -130,6 +130,7 @@ Partial Public Class DeviceServer
             Return ClockWords(DateTime.Now + ClockOffset)(CInt(address - ClockAddress))
         End If
         Dim value As UShort
+        If ReadFlashLocked(address, value) Then Return value
         Registers.TryGetValue(address, value)
         Return value
     End Function
@@ -152,6 +153,7 @@ Partial Public Class DeviceServer
     ''' with Registers locked). Each job of the unit that reacts to a write hooks in here.</summary>
     Private Sub AfterWriteLocked(address As UInteger, n As Integer)
         If address <= ClockWriteAddress AndAlso address + CUInt(n) >= ClockWriteAddress + 7UI Then TakeClockWrite()
+        TakeFirmwareWriteLocked(address, n)
     End Sub
 
     ''' <summary>After a write covering the clock write words, moves ClockOffset to match.</summary>
@@ -228,6 +230,7 @@ Partial Public Class DeviceServer
     Public Function ProcessBytes(pending As List(Of Byte)) As List(Of Byte())
         Dim replies As New List(Of Byte())
         Do
+            If Restarting() Then pending.Clear() : Exit Do
             Dim start = pending.FindIndex(Function(b) b = &H51 OrElse b = &H57)
             If start < 0 Then pending.Clear() : Exit Do
             If start > 0 Then
