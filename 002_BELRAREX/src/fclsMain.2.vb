@@ -40,6 +40,7 @@ Partial Public Class fclsMain
         mnuSiteImport.Visible = AllowSPLWImport
 
         mFactory.CheckRAndDModeRegKey()
+        subStartUpHelpAndLicence()
         If RAndDModeEnabled Then mFactory.EnableFactoryExtraFeatures()
         mFactory.ToggleFactoryModeGraphics(RAndDModeEnabled)
         subExtractEmbeddedImagesFromResources()

@@ -173,6 +173,7 @@ Partial Public Class fclsMain
         TXBuffer.Required = True
         CurrentCommsRxState = enCommsRxState.LookingForStart
         HeaderCRCFailures = 0 : BodyCRCFailures = 0 : HeaderTimeouts = 0 : BodyTimeouts = 0 : TotalNumberOfRequestsSent = 0
+        subResetCommsPerformance()
         StopReadingNetwork = False
         Select Case GetCurrentConnectionType()
             Case enConnectionType.Network
@@ -339,7 +340,7 @@ Partial Public Class fclsMain
                         LinkInBuffer.RemoveAt(0)
                         Dropped += 1
                     Loop
-                    If Dropped > 0 Then TimeOfLastReceivedDataMisAlignment = Now
+                    If Dropped > 0 Then TimeOfLastReceivedDataMisAlignment = Now : subCountDataMisAlignment(True)
                     If LinkInBuffer.Count = 0 Then Exit Do
                     CurrentCommsRxState = enCommsRxState.GetHeader
                     TimeOfLastPartialFrame = Now
@@ -377,6 +378,7 @@ Partial Public Class fclsMain
         Loop
         If CurrentCommsRxState <> enCommsRxState.LookingForStart AndAlso (Now - TimeOfLastPartialFrame).TotalMilliseconds > PartialFrameTimeoutInMs Then
             If CurrentCommsRxState = enCommsRxState.GetHeader Then HeaderTimeouts += 1 Else BodyTimeouts += 1
+            subCountDataMisAlignment(False)
             If LinkInBuffer.Count > 0 Then LinkInBuffer.RemoveAt(0)
             CurrentCommsRxState = enCommsRxState.LookingForStart
         End If
@@ -421,6 +423,7 @@ Partial Public Class fclsMain
                         subLinkLost("The unit stopped answering.")
                         Exit Sub
                     End If
+                    subCountReSend(Request)
                     subTransmit(Request)
                 End If
                 InFlight += 1

@@ -176,7 +176,16 @@ Partial Public Class fclsMain
 #End Region
 
 #Region "Display"
+    ''' <summary>
+    ''' Opens the help viewer (a new one if it was closed) at the named section of the manual. In
+    ''' R&amp;D mode the section's name is shown too, for the authors of the help.
+    ''' </summary>
     Friend Sub DisplayHelpDoc(ByVal NamedDestination As String)
+        If objHelpView Is Nothing OrElse objHelpView.IsDisposed Then objHelpView = New fclsPDFHelpViewer
+        objHelpView.Show()
+        objHelpView.BringToFront()
+        objHelpView.DisplayDoc(NamedDestination)
+        If RAndDModeEnabled Then fclsDisplayRightClickHelpLinkName.showNamedDestName(NamedDestination)
     End Sub
 
 #End Region

@@ -16,6 +16,8 @@ Friend Module MainWindow
         Dim Main As fclsMain = Global.BELRAREX.My.MyProject.Forms.fclsMain
         If Not Main.Visible Then
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\" & mGLOBALS.RegistryTitle).DeleteValue("CurrentSite", False)
+            ' As a user who ticked "Don't show me this screen again" on How to Access Help.
+            Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\" & mGLOBALS.RegistryTitle).SetValue("DisplayHelpOnStartUp", 0)
             Main.Show()
             Application.DoEvents()
             ShownAtStart = New String() {Main.cbConnectionType.Text, Main.cbApplicationType.Text, Main.tsslConnectionStatus.Text}
