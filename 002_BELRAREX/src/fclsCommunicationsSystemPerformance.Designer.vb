@@ -305,7 +305,6 @@ Me.btnLogToFile.Visible = False
 '
 'Label9
 '
-Me.Label9.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
 Me.Label9.AutoSize = True
 Me.Label9.Location = New System.Drawing.Point(142, 130)
 Me.Label9.Name = "Label9"

@@ -169,7 +169,11 @@ Public Class fclsCommunicationsSystemPerformance
             FullFileName = DownloadFolder & "\" & FileNameOfFile
             If CreateFilestream(FullFileName, csv, True) = True Then
                 'Open the file location in explorer
-                Process.Start(DownloadFolder)
+                Try
+                    Process.Start(DownloadFolder)
+                Catch
+                    ' No file browser to open the folder with; the log is written all the same.
+                End Try
             End If
         End If
 
