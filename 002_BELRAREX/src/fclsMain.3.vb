@@ -138,6 +138,7 @@ Partial Public Class fclsMain
         If Not fnConnectRead(AddVersionNumber, 4, enFrom.Read_InverterEmbededSoftwareVersionInfo) Then Return "The unit stopped answering."
         If Not fnConnectRead(AddUnitModelNumber, 5, enFrom.Read_InverterSerialNoAndModel) Then Return "The unit stopped answering."
         If Not fnConnectRead(AddCommonScaleForAcVolts, 6, enFrom.Read_CommonScaleFactors) Then Return "The unit stopped answering."
+        If Not fnConnectRead(AddStringInverterSupport, 2, enFrom.Read_InverterSringInverterConfigStatus) Then Return "The unit stopped answering."
         If Not fnConnectRead(AddCommPortActive, 1, enFrom.Read_AllPortsLoggedIn) Then Return "The unit stopped answering."
         Return ""
     End Function

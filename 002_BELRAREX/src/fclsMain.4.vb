@@ -70,6 +70,9 @@ Partial Public Class fclsMain
                 InverterCommsCardRevision = W(2)
                 InverterCommsCardSoftwareVersion = W(4)
                 UnitCommsCardSerialNumber = fnConvert32BitSerialNumberValueToString(W(0), W(1))
+            Case enFrom.Read_InverterSringInverterConfigStatus
+                InverterStringInverterSupportNumber = W(0)
+                InverterCommsCardAttached = W(1)
             Case enFrom.Read_CommonScaleFactors
                 subStoreScaleFactors(W, 0)
             Case enFrom.Read_CommonScaleFactorsWithConfigData
@@ -405,7 +408,7 @@ Partial Public Class fclsMain
                 QueueRead(AddStartOfDataDisplayData_MPPT, NoOfLocationsDataDisplayData_MPPT + 1, enFrom.Read_DisplayedDataTab_Now_Tech_MPPT)
             ElseIf Page Is tabBms Then
                 QueueRead(AddStartOfBmsData, NoOfLocationsBmsData + 1, enFrom.Read_DisplayedDataTab_BMS)
-                QueueRead(AddStartOfBmsModuleData, NoOfLocationsBmsModuleData + 1, enFrom.Read_DisplayedDataTab_BMS_Module)
+                QueueRead(AddStartOfBmsModuleData + CUInt((BMSModuleToRead - 1) * BmsModuleAddressesToReadOriginal), NoOfLocationsBmsModuleData + 1, enFrom.Read_DisplayedDataTab_BMS_Module)
             ElseIf Page Is tabMultiPhaseData Then
                 QueueRead(AddStartOfMultiPhaseData1, NoOfLocationsMultiPhaseData1 + 1, enFrom.Read_DisplayedDataTab_MultiPhase1)
                 QueueRead(AddStartOfMultiPhaseData2, NoOfLocationsMultiPhaseData2 + 1, enFrom.Read_DisplayedDataTab_MultiPhase2)

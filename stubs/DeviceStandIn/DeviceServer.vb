@@ -68,7 +68,7 @@ Partial Public Class DeviceServer
             Registers(&HA000UI) = 1      ' CommPortActive: the port the program talks to
             Registers(&HA00FUI) = 5      ' RemainingMessageSlotsComms1
             Registers(&HA010UI) = 5      ' RemainingMessageSlotsComms2
-            Registers(&HA016UI) = 0      ' CommsCardPresent: none
+            Registers(&HA016UI) = 1      ' CommsCardPresent: a comms card (it links the BMS)
             ' Common scale factors. A raw word w shows as w * scale / 327680 (V, A), power 32-bit
             ' as w * Vscale * Iscale / 26214400 W, temperature as w * scale / 32768 °C.
             Registers(&HA028UI) = 4000   ' AC volts: 0.0122 V per count
@@ -110,6 +110,16 @@ Partial Public Class DeviceServer
             Next
             Registers(&HA10AUI) = 1      ' [76] output mode LED green, steady
             Registers(&HA112UI) = 18842  ' [84] AC load voltage 230 V: AC load LED on
+            ' BMS block (&HA275 + index of subDisplayData_Bms): an LG Chem BMS of two modules.
+            Registers(&HA276UI) = 1      ' [1]  BMS model: LG Chem
+            Registers(&HA287UI) = 2      ' [18] number of modules
+            ' Module N's block starts at &HD000 + 32 * (N - 1) (index of subDisplayData_BmsModules).
+            For Each m In {New UShort() {0, &HE903, 1, 20480, 17039}, New UShort() {&H20, &HEA03, 1, 17920, 16876}}
+                Registers(&HD001UI + m(0)) = m(1) ' [1]  serial, big-endian: 1001 / 1002
+                Registers(&HD004UI + m(0)) = m(2) ' [4]  module type M4863P3S1
+                Registers(&HD00CUI + m(0)) = m(3) ' [12] SoC 80.0 % / 70.0 %
+                Registers(&HD00EUI + m(0)) = m(4) ' [14] volts 52.0 V / 51.5 V
+            Next
         End SyncLock
     End Sub
 
