@@ -45,16 +45,16 @@ Partial Public Class fclsMain
 
     Friend Sub RightClickHelp_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
         If e.Button <> MouseButtons.Right Then Exit Sub
-        Dim Name As String = CType(sender, Control).Name
+        Dim Section As String = CType(sender, Control).Name
         If TypeOf sender Is TabControl Then
             Dim Tabs As TabControl = CType(sender, TabControl)
-            Name = ""
+            Section = ""
             For Index As Integer = 0 To Tabs.TabCount - 1
-                If Tabs.GetTabRect(Index).Contains(e.Location) Then Name = Tabs.TabPages(Index).Name
+                If Tabs.GetTabRect(Index).Contains(e.Location) Then Section = Tabs.TabPages(Index).Name
             Next
-            If Name = "" Then Exit Sub
+            If Section = "" Then Exit Sub
         End If
-        DisplayHelpDoc(".indd:" & Name)
+        DisplayHelpDoc(".indd:" & Section)
     End Sub
 
     ''' <summary>
