@@ -154,11 +154,73 @@ Partial Public Class fclsMain
         System.Media.SystemSounds.Beep.Play()
     End Sub
 
+    ''' <summary>
+    ''' Opens the unit's settings for writing, on the splash the caller shows. First the link logs
+    ''' in (unless chkDoNotLogin is ticked): the 128-bit hash of the site's user access password
+    ''' (DefaultLoginPassword when blank, padded to LoginPasswordSize), one byte a word, goes to
+    ''' AddLoginHash and the unit answers at AddLoginStaus, 0 for refused. Then the settings
+    ''' passcode goes to AddPassCodeStatus, where the unit answers 0 for refused, or else keeps the
+    ''' settings open until 0 is written there. A passcode the unit took is sent again without
+    ''' asking for LastPasscodeTimeout (registry RegLastPasscodeTimeout, seconds); otherwise the
+    ''' user is asked. A refusal stays on the splash until its Ok, which, like Cancel, closes it and
+    ''' sets a busy link back to Connected.
+    ''' </summary>
     Friend Function fnAskForAndVerifyPasscode(ByVal Splash As splashShowProgress) As Boolean
-        Return False
+        Dim Status As UInt16 = UnknownUShort
+        If Not chkDoNotLogin.Checked Then
+            Dim Password As String = If(tbUserAccessPassword.Text = "", DefaultLoginPassword, tbUserAccessPassword.Text).PadRight(LoginPasswordSize)
+            Dim Hash() As Byte = Security.Cryptography.MD5.Create().ComputeHash(System.Text.Encoding.ASCII.GetBytes(Password))
+            If Not WriteArrayToInverterAndWaitForReturn(AddLoginHash, Hash.Select(Function(B) CUShort(B)).ToArray) OrElse Not ReadValuefromInverterAndWaitForReturn(AddLoginStaus, Status) Then Return False
+            If Status = 0 Then
+                Splash.ReportConfigOrServiceSettingFailure("Login refused", "The site's user access password is not the SP PRO's login password.")
+                Return False
+            End If
+        End If
+
+        LastPasscodeTimeout = TimeSpan.FromSeconds(GetRegistryValueDWord(RegLastPasscodeTimeout, 300, ""))
+        Dim AskUser As Boolean = Not PasscodeWasCorrect OrElse Now - LastPasscodeSentTime > LastPasscodeTimeout
+        Do
+            If AskUser Then
+                Splash.OkButtonWasPushed = False
+                Splash.CancelButtonWasPushed = False
+                Splash.tbPassword.Text = ""
+                Splash.AskForPasscode()
+                Do Until Splash.OkButtonWasPushed Or Splash.CancelButtonWasPushed Or Not Splash.Visible Or Not (ConnectionStatus = enConnectionStatus.Connected Or ConnectionStatus = enConnectionStatus.Connected_BusyDownloading)
+                    Threading.Thread.Sleep(10)
+                    Application.DoEvents()
+                Loop
+                If Not Splash.OkButtonWasPushed Then Return False
+                LastPasscodeSentToInverter = Splash.tbPassword.Text
+                Splash.ReportConfigOrServiceSettingProgress("Checking the settings passcode", "", 1)
+            End If
+            Status = UnknownUShort
+            If Not WriteArrayToInverterAndWaitForReturn(AddPassCodeStatus, {CUShort(Val(LastPasscodeSentToInverter))}) OrElse Not ReadValuefromInverterAndWaitForReturn(AddPassCodeStatus, Status) Then Return False
+            LastPasscodeSentTime = Now
+            PasscodeWasCorrect = (Status <> 0)
+            If PasscodeWasCorrect Then Return True
+            If AskUser Then
+                Splash.ReportConfigOrServiceSettingFailure("Incorrect passcode", "The SP PRO refused the settings passcode.")
+                Return False
+            End If
+            AskUser = True
+        Loop
     End Function
 
+    ''' <summary>
+    ''' Sends the settings on the tabs to the unit (ConfigureInverter) while holding the write
+    ''' token. A setting that shows Error stops it. Unless Silent, unsaved changes are first offered
+    ''' for saving to the configuration file, and Cancel there sends nothing. AskFirst asks before
+    ''' settings that were not read from the unit (ShowWarningOnConfigOfInverter) replace its own.
+    ''' </summary>
     Friend Sub SetConfiguration(ByVal AskFirst As Boolean, ByVal Silent As Boolean)
+        If Not CheckConfigurationIsOkBeforeSavingToArray() Then Exit Sub
+        If Not Silent AndAlso Not fnWouldYouLikToSaveConfigChanges() Then Exit Sub
+        If AskFirst And ShowWarningOnConfigOfInverter Then
+            If MessageBox.Show("These settings were not read from this SP PRO." & vbCrLf & vbCrLf & "Send them and replace the SP PRO's configuration?", "BELRAREX", MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
+        End If
+        If Not fnTakeToken("The configuration was not sent.") Then Exit Sub
+        ConfigureInverter()
+        fnReturnToken()
     End Sub
 #End Region
 

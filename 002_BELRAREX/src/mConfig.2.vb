@@ -453,6 +453,9 @@ Partial Module mConfig
 
                         'Verification Failed.  Could not reach the intended SP PRO by it's serial number
                         ConfigureInverterSplash.ReportGenericFailure("Configuration failed", "Could not reach the intended SP PRO by its serial number.")
+                        ChangeDestinationSPProByID(PreviousMultiPhaseBelraRexGatewayID, False)
+                        TXBuffer.Open = True
+                        fclsMain.ChangeConnectionStatus(enConnectionStatus.Connected)
                         Return False
 
                     End If
@@ -462,6 +465,7 @@ Partial Module mConfig
                     CurrentMultiPhaseConfigPhase = Phase
                     If Not UploadOneInvertersConfig(Phase, Slave, ConfigureInverterSplash) Then
                         'If Configuration failed, Send the Connect Command
+                        ChangeDestinationSPProByID(PreviousMultiPhaseBelraRexGatewayID, False)
                         TXBuffer.Open = True
 
                         fclsMain.ChangeConnectionStatus(enConnectionStatus.Connected)
