@@ -120,6 +120,7 @@ Partial Public Class DeviceServer
                 Registers(&HD00CUI + m(0)) = m(3) ' [12] SoC 80.0 % / 70.0 %
                 Registers(&HD00EUI + m(0)) = m(4) ' [14] volts 52.0 V / 51.5 V
             Next
+            LoadLoginAndPasscodePresets()
         End SyncLock
     End Sub
 
@@ -162,6 +163,7 @@ Partial Public Class DeviceServer
     ''' with Registers locked). Each job of the unit that reacts to a write hooks in here.</summary>
     Private Sub AfterWriteLocked(address As UInteger, n As Integer)
         If address <= ClockWriteAddress AndAlso address + CUInt(n) >= ClockWriteAddress + 7UI Then TakeClockWrite()
+        TakeLoginOrPasscodeLocked(address, n)
     End Sub
 
     ''' <summary>After a write covering the clock write words, moves ClockOffset to match.</summary>
