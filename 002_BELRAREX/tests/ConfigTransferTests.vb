@@ -14,8 +14,6 @@ Public Class ConfigTransferTests
     Private ReadOnly Main As fclsMain = MainWindow.Started()
     Private ReadOnly ConnectionTypeBefore As String = Main.cbConnectionType.Text
     Private ReadOnly SitePasswordBefore As String = Main.tbUserAccessPassword.Text
-    Private ReadOnly SplashAnswers As New Queue(Of String)
-    Private WithEvents SplashWatch As New Timer With {.Interval = 100}
 
     Public Sub New()
         Unit.Start()
@@ -29,7 +27,7 @@ Public Class ConfigTransferTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        SplashWatch.Stop()
+        MainWindow.AnswerSplash()
         If mGLOBALS.ConnectionStatus <> mGLOBALS.enConnectionStatus.Disconnected Then Main.subDisConnect(True, False)
         Unit.Stop()
         Main.cbConnectionType.Text = ConnectionTypeBefore
@@ -37,31 +35,6 @@ Public Class ConfigTransferTests
         mSite.SiteSettingHasChanged = False
         mGLOBALS.PasscodeWasCorrect = False
         mConfig.LoadDefaultConfigSettings()
-    End Sub
-
-    ''' <summary>
-    ''' Answers the program's progress box as a user would: a number is typed into its passcode
-    ''' box and sent with its OK button; "Ok" presses the button that closes a report.
-    ''' </summary>
-    Private Sub AnswerSplash(ByVal ParamArray Answers() As String)
-        SplashAnswers.Clear()
-        For Each Answer As String In Answers
-            SplashAnswers.Enqueue(Answer)
-        Next
-        SplashWatch.Start()
-    End Sub
-
-    Private Sub SplashWatch_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles SplashWatch.Tick
-        If SplashAnswers.Count = 0 Then SplashWatch.Stop() : Exit Sub
-        For Each Splash As splashShowProgress In Application.OpenForms.OfType(Of splashShowProgress).ToArray
-            If SplashAnswers.Peek = "Ok" AndAlso Splash.btnCancel.Visible AndAlso Splash.btnCancel.Text = "Ok" Then
-                SplashAnswers.Dequeue()
-                Splash.btnCancel.PerformClick()
-            ElseIf SplashAnswers.Peek <> "Ok" AndAlso Splash.tbPassword.Visible AndAlso Splash.btnOk.Visible Then
-                Splash.tbPassword.Text = SplashAnswers.Dequeue()
-                Splash.btnOk.PerformClick()
-            End If
-        Next
     End Sub
 
     ''' <summary>What the program would send: the common, application, battery and scheduler settings.</summary>
@@ -84,7 +57,7 @@ Public Class ConfigTransferTests
         Main.nudBatterySize.Value = Main.nudBatterySize.Minimum + 100
         Dim Sent As List(Of UInt16(,)) = SettingsToSend()
         MainWindow.AnswerDialogs("No", "Yes")
-        AnswerSplash("1234")
+        MainWindow.AnswerSplash("1234")
         Main.SetConfigurationToolStripMenuItem.PerformClick()
         Assert.Equal(2, MainWindow.DialogsSeen.Count)
         Assert.True(MainWindow.PumpUntil(Function() mGLOBALS.TXBuffer.GetLength = 0))
@@ -112,7 +85,7 @@ Public Class ConfigTransferTests
     Public Sub LoginPasswordLandsInTheUnitsRegisters()
         Main.tbNewPassword.Text = "Farm gate 7"
         MainWindow.AnswerDialogs("No")
-        AnswerSplash("1234")
+        MainWindow.AnswerSplash("1234")
         mConfig.ConfigureUserPassword()
         Assert.True(MainWindow.PumpUntil(Function() mGLOBALS.TXBuffer.GetLength = 0))
         Assert.Equal("Farm gate 7".PadRight(32).Select(Function(c) CUShort(AscW(c))).ToArray, UnitWords(&HC0C5UI, 32))
@@ -123,11 +96,11 @@ Public Class ConfigTransferTests
 
     <Fact>
     Public Sub RefusedPasscodeLeavesTheProgramConnectedAndIdle()
-        AnswerSplash("4321", "Ok")
+        MainWindow.AnswerSplash("4321", "Ok")
         Main.SetConfiguration(False, True)
         Assert.True(MainWindow.PumpUntil(Function() Not Application.OpenForms.OfType(Of splashShowProgress).Any))
         Assert.Equal(mGLOBALS.enConnectionStatus.Connected, mGLOBALS.ConnectionStatus)
-        Assert.Equal(0, SplashAnswers.Count)
+        Assert.Equal(0, MainWindow.SplashAnswers.Count)
         Assert.True(Main.Enabled And mGLOBALS.TXBuffer.Open)
         Assert.False(mGLOBALS.PasscodeWasCorrect)
         Assert.Equal(0US, Unit.GetWord(&HC100UI))
@@ -136,7 +109,7 @@ Public Class ConfigTransferTests
     <Fact>
     Public Sub SitePasswordThatIsNotTheUnitsLoginIsRefusedBeforeThePasscode()
         Main.tbUserAccessPassword.Text = "not this one"
-        AnswerSplash("Ok")
+        MainWindow.AnswerSplash("Ok")
         Main.SetConfiguration(False, True)
         Assert.True(MainWindow.PumpUntil(Function() Not Application.OpenForms.OfType(Of splashShowProgress).Any))
         Assert.Equal(0US, Unit.GetWord(DeviceServer.LoginStatusAddress))
@@ -156,10 +129,10 @@ Public Class ConfigTransferTests
         Main.ListBoxMasterL1.Items.Add("123456")
         Main.ListBoxSlaveL1.Items.Add("654321")
         Try
-            AnswerSplash("1234", "Ok")
+            MainWindow.AnswerSplash("1234", "Ok")
             Main.SetConfiguration(False, True)
             Assert.True(MainWindow.PumpUntil(Function() Not Application.OpenForms.OfType(Of splashShowProgress).Any))
-            Assert.Equal(0, SplashAnswers.Count)
+            Assert.Equal(0, MainWindow.SplashAnswers.Count)
             Assert.Equal(0US, mMultiPhase.CurrentMultiPhaseBelrarexGatewayID)
             Assert.Equal(0US, Unit.GetWord(&HDFDEUI))
             Assert.True(mGLOBALS.TXBuffer.Open)

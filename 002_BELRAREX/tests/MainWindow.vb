@@ -91,4 +91,33 @@ Friend Module MainWindow
         Return Found
     End Function
 
+    ''' <summary>The answers AnswerSplash has not given yet.</summary>
+    Friend ReadOnly SplashAnswers As New Queue(Of String)
+    Private WithEvents SplashWatch As New Timer With {.Interval = 100}
+
+    ''' <summary>
+    ''' Answers the program's progress box as a user would: a number is typed into its passcode
+    ''' box and sent with its OK button; "Ok" presses the button that closes a report.
+    ''' </summary>
+    Friend Sub AnswerSplash(ByVal ParamArray Answers() As String)
+        SplashAnswers.Clear()
+        For Each Answer As String In Answers
+            SplashAnswers.Enqueue(Answer)
+        Next
+        SplashWatch.Start()
+    End Sub
+
+    Private Sub SplashWatch_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles SplashWatch.Tick
+        If SplashAnswers.Count = 0 Then SplashWatch.Stop() : Exit Sub
+        For Each Splash As splashShowProgress In Application.OpenForms.OfType(Of splashShowProgress).ToArray
+            If SplashAnswers.Peek = "Ok" AndAlso Splash.btnCancel.Visible AndAlso Splash.btnCancel.Text = "Ok" Then
+                SplashAnswers.Dequeue()
+                Splash.btnCancel.PerformClick()
+            ElseIf SplashAnswers.Peek <> "Ok" AndAlso Splash.tbPassword.Visible AndAlso Splash.btnOk.Visible Then
+                Splash.tbPassword.Text = SplashAnswers.Dequeue()
+                Splash.btnOk.PerformClick()
+            End If
+        Next
+    End Sub
+
 End Module
