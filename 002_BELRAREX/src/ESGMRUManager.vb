@@ -89,7 +89,9 @@ Public Class ESGMRUManager
 				If i = 0 Then
 					ParentPanelItem.Controls("SiteFile" & CStr(0)).Text = ("There are no recent sites to display.")
 				End If
-
+				' RemoveRecentFile rewrote the key through a handle of its own, so the next pass opens
+				' it again.
+				If LoadEntireMenuCycle Then regKey = Registry.CurrentUser.OpenSubKey(Me.SubKeyName, True)
 			Loop
 		Catch
 			' Do nothing.

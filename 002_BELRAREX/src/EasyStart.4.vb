@@ -13,7 +13,7 @@ Partial Public Class EasyStart
 
         ' The resource name must match the embedded icon exactly; the stream is closed only after
         ' the Icon has been built from it.
-        Dim MyStream As System.IO.Stream = System.Reflection.Assembly.GetEntryAssembly().GetManifestResourceStream("BELRAREX.IconForMainForm.ico")
+        Dim MyStream As System.IO.Stream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream("BELRAREX.IconForMainForm.ico")
         Dim Icon2 As New System.Drawing.Icon(MyStream)
         MyStream.Close()
         Me.Icon = Icon2

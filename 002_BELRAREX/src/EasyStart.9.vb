@@ -499,7 +499,7 @@ Partial Public Class EasyStart
                 ' GridExportLimitKW unconditionally.
                 If rbACGeneric.Checked Then
                     .cbGenericAcCoupling.Text = "Enabled"
-                    .nudExportRampTime.Value = 0
+                    FitNumericUpDown(.nudExportRampTime, 0)
                     .nudSystemSchedule1AcExportCapacity.Value = .nudSystemSchedule1AcExportCapacity.Maximum
                     .nudSystemSchedule2AcExportCapacity.Value = .nudSystemSchedule2AcExportCapacity.Maximum
                     .nudSystemSchedule3AcExportCapacity.Value = .nudSystemSchedule3AcExportCapacity.Maximum

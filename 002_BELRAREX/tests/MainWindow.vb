@@ -16,6 +16,8 @@ Friend Module MainWindow
         Dim Main As fclsMain = Global.BELRAREX.My.MyProject.Forms.fclsMain
         If Not Main.Visible Then
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\" & mGLOBALS.RegistryTitle).DeleteValue("CurrentSite", False)
+            ' As a user who ticked the Easy Start guide's "do not show" box: the guide would hold the start.
+            Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\" & mGLOBALS.RegistryTitle).SetValue("DisableEasyStartGuide", 1)
             Main.Show()
             Application.DoEvents()
             ShownAtStart = New String() {Main.cbConnectionType.Text, Main.cbApplicationType.Text, Main.tsslConnectionStatus.Text}
