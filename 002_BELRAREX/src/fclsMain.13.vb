@@ -19,10 +19,15 @@ Partial Public Class fclsMain
         subShowEasyStartGuide()
     End Sub
 
+    ''' <summary>
+    ''' A guide run to Finish filled the site (the guide clears the completion flag as it opens),
+    ''' so the site is then a change to offer for saving.
+    ''' </summary>
     Friend Sub subShowEasyStartGuide()
         Using Guide As New EasyStart
             Guide.ShowDialog(Me)
         End Using
+        If ConfigWizardHasCompleted Then mSite.SiteSettingHasChanged = True
     End Sub
 
 End Class

@@ -90,6 +90,7 @@ Public Class EasyStartTests
             End Sub))
         Assert.Equal({"Panel2", "Panel3", "Panel4", "Panel5", "Panel5A", "Panel6", "Panel9", "Panel10"}, Pages)
         Assert.True(Main.ConfigWizardHasCompleted)
+        Assert.True(mSite.SiteSettingHasChanged, "site offered for saving")
         Assert.Equal("Creek Farm", Main.tbSiteName.Text)
         Assert.Equal("SPMC482", Main.cbInverterModel.Text)
         Assert.Equal("BMS - Pylontech", Main.cbBatteryType.Text)
@@ -120,11 +121,14 @@ Public Class EasyStartTests
         Next
         Recent.SetValue("0", "/gone/Gone.SPLS;Gone")
         Recent.SetValue("1", Site & ";Creek Farm")
-        Using Guide As New EasyStart
-            Guide.Show()
-            Assert.Equal({"Creek Farm", ""}, {Guide.SiteFriendly0.Text, Guide.SiteFriendly1.Text})
-        End Using
-        IO.File.Delete(Site)
+        Try
+            Using Guide As New EasyStart
+                Guide.Show()
+                Assert.Equal({"Creek Farm", ""}, {Guide.SiteFriendly0.Text, Guide.SiteFriendly1.Text})
+            End Using
+        Finally
+            IO.File.Delete(Site)
+        End Try
     End Sub
 
     ''' <summary>
