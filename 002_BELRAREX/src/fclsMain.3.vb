@@ -138,6 +138,7 @@ Partial Public Class fclsMain
         If Not fnConnectRead(AddVersionNumber, 4, enFrom.Read_InverterEmbededSoftwareVersionInfo) Then Return "The unit stopped answering."
         If Not fnConnectRead(AddUnitModelNumber, 5, enFrom.Read_InverterSerialNoAndModel) Then Return "The unit stopped answering."
         If Not fnConnectRead(AddCommonScaleForAcVolts, 6, enFrom.Read_CommonScaleFactors) Then Return "The unit stopped answering."
+        If Not fnConnectRead(AddStringInverterSupport, 2, enFrom.Read_InverterSringInverterConfigStatus) Then Return "The unit stopped answering."
         If Not fnConnectRead(AddCommPortActive, 1, enFrom.Read_AllPortsLoggedIn) Then Return "The unit stopped answering."
         Return ""
     End Function
@@ -173,6 +174,7 @@ Partial Public Class fclsMain
         TXBuffer.Required = True
         CurrentCommsRxState = enCommsRxState.LookingForStart
         HeaderCRCFailures = 0 : BodyCRCFailures = 0 : HeaderTimeouts = 0 : BodyTimeouts = 0 : TotalNumberOfRequestsSent = 0
+        subResetCommsPerformance()
         StopReadingNetwork = False
         Select Case GetCurrentConnectionType()
             Case enConnectionType.Network
@@ -339,7 +341,7 @@ Partial Public Class fclsMain
                         LinkInBuffer.RemoveAt(0)
                         Dropped += 1
                     Loop
-                    If Dropped > 0 Then TimeOfLastReceivedDataMisAlignment = Now
+                    If Dropped > 0 Then TimeOfLastReceivedDataMisAlignment = Now : subCountDataMisAlignment(True)
                     If LinkInBuffer.Count = 0 Then Exit Do
                     CurrentCommsRxState = enCommsRxState.GetHeader
                     TimeOfLastPartialFrame = Now
@@ -377,6 +379,7 @@ Partial Public Class fclsMain
         Loop
         If CurrentCommsRxState <> enCommsRxState.LookingForStart AndAlso (Now - TimeOfLastPartialFrame).TotalMilliseconds > PartialFrameTimeoutInMs Then
             If CurrentCommsRxState = enCommsRxState.GetHeader Then HeaderTimeouts += 1 Else BodyTimeouts += 1
+            subCountDataMisAlignment(False)
             If LinkInBuffer.Count > 0 Then LinkInBuffer.RemoveAt(0)
             CurrentCommsRxState = enCommsRxState.LookingForStart
         End If
@@ -421,6 +424,7 @@ Partial Public Class fclsMain
                         subLinkLost("The unit stopped answering.")
                         Exit Sub
                     End If
+                    subCountReSend(Request)
                     subTransmit(Request)
                 End If
                 InFlight += 1

@@ -18,6 +18,8 @@ Friend Module MainWindow
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\" & mGLOBALS.RegistryTitle).DeleteValue("CurrentSite", False)
             ' As a user who ticked the Easy Start guide's "do not show" box: the guide would hold the start.
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\" & mGLOBALS.RegistryTitle).SetValue("DisableEasyStartGuide", 1)
+            ' As a user who ticked "Don't show me this screen again" on How to Access Help.
+            Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\" & mGLOBALS.RegistryTitle).SetValue("DisplayHelpOnStartUp", 0)
             Main.Show()
             Application.DoEvents()
             ShownAtStart = New String() {Main.cbConnectionType.Text, Main.cbApplicationType.Text, Main.tsslConnectionStatus.Text}
