@@ -2,7 +2,8 @@ Imports System.IO.Ports
 
 ''' <summary>
 ''' The link to the unit: one engine for every transport. The serial path (Serial, USB through the
-''' FTDI device's serial side, Wireless and Modem) uses SerialPort; the Network path uses Client.
+''' FTDI device's serial side, Wireless and Modem) uses SerialPort; the Network path (and E-Maxx,
+''' at the address its plug-in gives) uses Client; the relay path uses mSelectLive's session.
 ''' A 10 ms timer on the UI thread polls the link (Mono's SerialPort never raises DataReceived),
 ''' parses the replies, hands each to the dispatcher, sends the queued requests paced by the
 ''' unit's receive buffer, resends the lost ones and queues the periodic reads. The wait helpers in
@@ -175,8 +176,9 @@ Partial Public Class fclsMain
         HeaderCRCFailures = 0 : BodyCRCFailures = 0 : HeaderTimeouts = 0 : BodyTimeouts = 0 : TotalNumberOfRequestsSent = 0
         StopReadingNetwork = False
         Select Case GetCurrentConnectionType()
-            Case enConnectionType.Network
+            Case enConnectionType.Network, enConnectionType.Welrivik
                 UseSerial = False
+                If GetCurrentConnectionType() = enConnectionType.Welrivik AndAlso Not MyWelrivikEntry.SetupMyWelrivikConnection() Then Return "The E-Maxx plug-in gave no address for the unit."
                 NetworkLink = New Client(tbIPAddress.Text.Trim, CInt(Val(tbIPPort.Text)))
                 Dim SocketResult As Integer = NetworkLink.OpenSocket()
                 If SocketResult <> 0 Then
@@ -184,8 +186,11 @@ Partial Public Class fclsMain
                     Return "Could not reach " & tbIPAddress.Text & ":" & tbIPPort.Text & " (socket error " & SocketResult & ")."
                 End If
                 PacingBaudRate = Ethernet_Approx_BaudRate
-            Case enConnectionType.SelectLive, enConnectionType.SelectLive2, enConnectionType.SelectLive2UAT, enConnectionType.Welrivik
-                Return cbConnectionType.Text & " links are not available on this machine."
+            Case enConnectionType.SelectLive, enConnectionType.SelectLive2, enConnectionType.SelectLive2UAT
+                UseSerial = False
+                Dim RelayFailure As String = fnOpenRelayLink()
+                If RelayFailure <> "" Then Return RelayFailure
+                PacingBaudRate = Ethernet_Approx_BaudRate
             Case Else
                 UseSerial = True
                 Try
@@ -240,6 +245,7 @@ Partial Public Class fclsMain
             NetworkLink.CloseSocket()
             NetworkLink = Nothing
         End If
+        subCloseRelayLink()
         If SerialPort.IsOpen Then
             Try
                 SerialPort.Close()
@@ -262,6 +268,8 @@ Partial Public Class fclsMain
                     If Received.Length = 0 Then Return False
                     LinkInBuffer.AddRange(Received)
                 End If
+            ElseIf SelectLiveSslStream IsNot Nothing Then
+                LinkInBuffer.AddRange(ReadBytes(SelectLiveSslStream))
             ElseIf SerialPort.IsOpen Then
                 Dim Count As Integer = SerialPort.BytesToRead
                 If Count > 0 Then
@@ -293,6 +301,8 @@ Partial Public Class fclsMain
     Friend Sub SerialPort_Write(ByVal Buffer() As Byte, ByVal Offset As Integer, ByVal Count As Integer)
         If NetworkLink IsNot Nothing Then
             NetworkLink.SendMessage(Buffer, Offset, Count)
+        ElseIf SelectLiveSslStream IsNot Nothing Then
+            WriteBytes(Buffer, Offset, Count)
         ElseIf SerialPort.IsOpen Then
             SerialPort.Write(Buffer, Offset, Count)
         End If

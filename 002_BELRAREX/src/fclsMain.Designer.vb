@@ -4246,6 +4246,7 @@ Partial Class fclsMain
         '
         Me.mnuSiteNewEmaxx.Name = "mnuSiteNewEmaxx"
         Me.mnuSiteNewEmaxx.Text = "New E-Maxx Site"
+        Me.mnuSiteNewEmaxx.Visible = False
         '
         'mnuSiteOpen
         '
@@ -4270,11 +4271,13 @@ Partial Class fclsMain
         'mnuEmaxxToolStripSeparator
         '
         Me.mnuEmaxxToolStripSeparator.Name = "mnuEmaxxToolStripSeparator"
+        Me.mnuEmaxxToolStripSeparator.Visible = False
         '
         'mnuEmaxxSettings
         '
         Me.mnuEmaxxSettings.Name = "mnuEmaxxSettings"
         Me.mnuEmaxxSettings.Text = "E-Maxx Settings..."
+        Me.mnuEmaxxSettings.Visible = False
         '
         'mnuView
         '
@@ -7064,12 +7067,13 @@ Partial Class fclsMain
         '
         Me.tbSelectLivePassword.Location = New System.Drawing.Point(554, 52)
         Me.tbSelectLivePassword.Name = "tbSelectLivePassword"
+        Me.tbSelectLivePassword.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
         Me.tbSelectLivePassword.Size = New System.Drawing.Size(110, 20)
         Me.tbSelectLivePassword.TabIndex = 9
         '
         'lblDetectedDevicesSelectLive
         '
-        Me.lblDetectedDevicesSelectLive.Text = "Detected Devices Select Live"
+        Me.lblDetectedDevicesSelectLive.Text = "Devices on the relay"
         Me.lblDetectedDevicesSelectLive.AutoEllipsis = True
         Me.lblDetectedDevicesSelectLive.Location = New System.Drawing.Point(364, 75)
         Me.lblDetectedDevicesSelectLive.Name = "lblDetectedDevicesSelectLive"
@@ -7078,24 +7082,26 @@ Partial Class fclsMain
         '
         'btnSortSelectLiveSerial
         '
-        Me.btnSortSelectLiveSerial.Text = "Sort Select Live Serial"
+        Me.btnSortSelectLiveSerial.Text = "Serial"
         Me.btnSortSelectLiveSerial.Location = New System.Drawing.Point(364, 98)
         Me.btnSortSelectLiveSerial.Name = "btnSortSelectLiveSerial"
-        Me.btnSortSelectLiveSerial.Size = New System.Drawing.Size(150, 25)
+        Me.btnSortSelectLiveSerial.Font = New System.Drawing.Font("Microsoft Sans Serif", 6.0!)
+        Me.btnSortSelectLiveSerial.Size = New System.Drawing.Size(62, 19)
         Me.btnSortSelectLiveSerial.TabIndex = 11
         '
         'btnSortSelectLiveSiteName
         '
-        Me.btnSortSelectLiveSiteName.Text = "Sort Select Live Site Name"
-        Me.btnSortSelectLiveSiteName.Location = New System.Drawing.Point(364, 126)
+        Me.btnSortSelectLiveSiteName.Text = "Name"
+        Me.btnSortSelectLiveSiteName.Location = New System.Drawing.Point(428, 98)
         Me.btnSortSelectLiveSiteName.Name = "btnSortSelectLiveSiteName"
-        Me.btnSortSelectLiveSiteName.Size = New System.Drawing.Size(150, 25)
+        Me.btnSortSelectLiveSiteName.Font = New System.Drawing.Font("Microsoft Sans Serif", 6.0!)
+        Me.btnSortSelectLiveSiteName.Size = New System.Drawing.Size(80, 19)
         Me.btnSortSelectLiveSiteName.TabIndex = 12
         '
         'lbSelectLiveSerials
         '
         Me.lbSelectLiveSerials.FormattingEnabled = True
-        Me.lbSelectLiveSerials.Location = New System.Drawing.Point(682, 6)
+        Me.lbSelectLiveSerials.Location = New System.Drawing.Point(364, 119)
         Me.lbSelectLiveSerials.Name = "lbSelectLiveSerials"
         Me.lbSelectLiveSerials.Size = New System.Drawing.Size(150, 108)
         Me.lbSelectLiveSerials.TabIndex = 13

@@ -289,10 +289,12 @@ Module mMyWelrivik
             GetMyWelrivikDllPath = ""
 
             'First look in our app folder as we always link the DLL
-            Dim baseDirectory As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().CodeBase)
+            ' The folder is taken from the file's local path: Mono makes "file:/path" of the folder
+            ' part of the code base, which Uri does not take.
+            Dim baseDirectory As String = System.Reflection.Assembly.GetExecutingAssembly().CodeBase
             Dim CurrentDirectory As Uri = New System.Uri(baseDirectory)
 
-            Dim baseFolder As String = CurrentDirectory.LocalPath
+            Dim baseFolder As String = System.IO.Path.GetDirectoryName(CurrentDirectory.LocalPath)
             GetMyWelrivikDllPath = System.IO.Path.Combine(baseFolder, "MyWelrivik.dll")
             If File.Exists(GetMyWelrivikDllPath) Then
                 Exit Function
@@ -326,7 +328,7 @@ Module mMyWelrivik
                         timer.Stop()
                         CallMainWindowSub("Connect")
                     End If
-                ElseIf Not mainWindow.mnuConnect.Enabled And IMyWelrivikEntry.Disconnected Then
+                ElseIf ConnectionStatus = enConnectionStatus.Connected AndAlso IMyWelrivikEntry.Disconnected Then
                     reconnect = True
                     CallMainWindowSub("Disconnect")
                 End If

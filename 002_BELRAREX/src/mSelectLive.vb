@@ -201,8 +201,7 @@ Module mSelectLive
     End Sub
 
     ''' <summary>
-    ''' Returns the whole BufferSize buffer whatever the read count was. Bytes past those read are
-    ''' zero, and the count itself is not returned.
+    ''' Returns the bytes that have arrived, an empty array when none have; it does not wait.
     ''' </summary>
     Friend Function ReadBytes(ByVal secureStream As SslStream) As Byte()
         Dim inBuffer As [Byte]() = New [Byte](BufferSize - 1) {}
@@ -211,6 +210,7 @@ Module mSelectLive
         If SSLClient.Available > 0 Then
             bytes = secureStream.Read(inBuffer, 0, SSLClient.Available)
         End If
+        ReDim Preserve inBuffer(bytes - 1)
 
         Return inBuffer
     End Function
