@@ -17,6 +17,7 @@ Public Class RemoteLinkTests
     Private ReadOnly Unit As New DeviceServer(0)
     Private ReadOnly Relay As New RelayServer(0)
     Private ReadOnly RelayPortBefore As Integer = mSelectLive.SelectLiveServerPort
+    Private ReadOnly SiteFolderBefore As String
     Private ReadOnly ConnectionTypeBefore As String
     Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "belrarex-" & Guid.NewGuid.ToString("N"))
 
@@ -25,6 +26,7 @@ Public Class RemoteLinkTests
         ' The start's own version check has found no web page before a test serves one.
         MainWindow.PumpUntil(Function() Main.WebVersionCheck Is Nothing OrElse Not Main.WebVersionCheck.IsAlive)
         ConnectionTypeBefore = Main.cbConnectionType.Text
+        SiteFolderBefore = mSite.CurrentSiteFolderRootDirectory
         Directory.CreateDirectory(Folder)
         Unit.SetWord(DefaultSettingsTemplate.AddUnitSerialNumber_LoWord, &H6870US) ' 223344
         Unit.SetWord(DefaultSettingsTemplate.AddUnitSerialNumber_HiWord, 3US)
@@ -52,6 +54,7 @@ Public Class RemoteLinkTests
         Unit.Stop()
         mSelectLive.SelectLiveServerPort = RelayPortBefore
         mSite.LoadDefaultSite()
+        mSite.CurrentSiteFolderRootDirectory = SiteFolderBefore
         Main.cbConnectionType.Text = ConnectionTypeBefore
         Directory.Delete(Folder, True)
     End Sub
