@@ -109,7 +109,7 @@ Partial Public Class fclsMain
 
 #Region "E-Maxx plug-in"
     ''' <summary>The plug-in ends its work with the program.</summary>
-    Private Sub fclsMain_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub TearDownPlugIn(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
         MyWelrivikEntry.TearDown()
     End Sub
 #End Region
@@ -120,7 +120,7 @@ Partial Public Class fclsMain
     Private WithEvents tmrWebVersionCheck As New System.Windows.Forms.Timer With {.Interval = 1000}
     Private Const WebCheckTimeoutInMs As Integer = 5000
 
-    Private Sub fclsMain_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+    Private Sub CheckWebVersionOnFirstShow(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
         subStartWebVersionCheck()
     End Sub
 
