@@ -63,8 +63,10 @@ Public Class diaCustomDownloadConfig
         dtpEndDate.MaxDate = mGLOBALS.InverterTime
 
         ' Each date Value change above can check rbDateSelect through the ValueChanged handler.
-        ' This call must stay after them so the dialog opens on "All Available".
+        ' These calls must stay after them so the dialog opens on "All Available". Selecting the
+        ' button does not check it under Mono, so it is checked as well.
         rbDateAll.Select()
+        rbDateAll.Checked = True
 
         gbIncludeSlaves.Visible = mGLOBALS.AllowPhaseFollowers
 

@@ -62,6 +62,7 @@ Partial Public Class fclsMain
         ConnectProgress.ReportConnectSuccess(SP_PROModelString(), True, MessageTimeSuccess)
         If Not ConnectProgress.IsDisposed Then ConnectProgress.Close()
         LastPeriodicReads = DateTime.MinValue
+        mServiceTab.CheckTime()
     End Sub
 
     ''' <summary>The model and serial of the unit, for the connect report.</summary>
@@ -139,6 +140,7 @@ Partial Public Class fclsMain
         If Not fnConnectRead(AddUnitModelNumber, 5, enFrom.Read_InverterSerialNoAndModel) Then Return "The unit stopped answering."
         If Not fnConnectRead(AddCommonScaleForAcVolts, 6, enFrom.Read_CommonScaleFactors) Then Return "The unit stopped answering."
         If Not fnConnectRead(AddCommPortActive, 1, enFrom.Read_AllPortsLoggedIn) Then Return "The unit stopped answering."
+        If Not fnConnectRead(AddReadDateAndTime, 7, enFrom.Read_ServiceTab_DateTime_For_Checking_The_Clock) Then Return "The unit stopped answering."
         Return ""
     End Function
 

@@ -164,6 +164,12 @@ Partial Public Class fclsMain
                 Next
             Case enFrom.Read_ServiceTab_ValueUsedForZeroingShunt
                 ValueUsedForZeroingShunt = W(0)
+            Case enFrom.Read_ServiceTab_DateTime_For_Checking_The_Clock
+                InverterTime = fnClockWordsToDate(W)
+            Case enFrom.Read_ServiceTab_DateTime_ForDisplay
+                InverterTime = fnClockWordsToDate(W)
+                tbInverterDate.Text = InverterTime.ToString("dd/MM/yyyy")
+                tbInverterTime.Text = InverterTime.ToString("HH:mm:ss")
             Case enFrom.Read_InverterCommissionedState
                 Select Case W(0)
                     Case 0 : ActualSP_PROIsCommissioned = enCommissionedState.StateFalse
@@ -419,6 +425,7 @@ Partial Public Class fclsMain
         ElseIf MainTabControl.SelectedTab Is tabService Then
             QueueRead(AddStartOfServiceSettings, NoOfLocationsServiceSettings + 1, enFrom.Read_ServiceTab_AllSettings)
             QueueRead(AddStartOfServiceReadings1, NoOfLocationsServiceReadings1 + 1, enFrom.Read_ServiceTab_Readings1)
+            QueueRead(AddReadDateAndTime, 7, enFrom.Read_ServiceTab_DateTime_ForDisplay)
         End If
     End Sub
 

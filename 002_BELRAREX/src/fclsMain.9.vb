@@ -107,10 +107,14 @@ Partial Public Class fclsMain
     ''' Installer-only service settings are open while the unit is new (it has run for less than
     ''' InverterRunHoursForInstallerOnlyServiceSettings hours) or until the entered installer code
     ''' expires (InstallerOnlySsExpiryDate). The settings tab reads InstallerOnlySS_Enabled; here
-    ''' the advanced group, which needs service settings version 9, follows it.
+    ''' the installer-only groups of the service tab (those mServiceTab.SetState closes when the
+    ''' unit goes) follow it, and the advanced group, which needs service settings version 9.
     ''' </summary>
     Friend Sub EnableOrDisableInstallerOnlyServiceSettings()
         InstallerOnlySS_Enabled = (InverterRunHours < InverterRunHoursForInstallerOnlyServiceSettings) Or (Now < InstallerOnlySsExpiryDate)
+        For Each Group As GroupBox In {gbActiveAntiIslandingSensitivityPercent, gbExportLimit, gbBatteryPlusKacoSupportLimit, gbAllowPowerOverride, gbIndependentGridDisconnect, gbAemoRideThrough, gbActivePowerDisconnect, gbAcSolarFilter, gbSS_CSIPLimits}
+            Group.Enabled = InstallerOnlySS_Enabled
+        Next
         gbInstallerOnlySSAdvanced.Enabled = InstallerOnlySS_Enabled And InverterServiceSettingsVersionNumber >= 9
     End Sub
 #End Region

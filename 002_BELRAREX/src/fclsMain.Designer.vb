@@ -20937,7 +20937,9 @@ Partial Class fclsMain
         '
         'nudExportLimit
         '
-        Me.nudExportLimit.Maximum = New Decimal(New Integer() {65535, 0, 0, 0})
+        Me.nudExportLimit.DecimalPlaces = 1
+        Me.nudExportLimit.Increment = New Decimal(New Integer() {1, 0, 0, 65536})
+        Me.nudExportLimit.Maximum = New Decimal(New Integer() {5000, 0, 0, 0})
         Me.nudExportLimit.Location = New System.Drawing.Point(516, 66)
         Me.nudExportLimit.Name = "nudExportLimit"
         Me.nudExportLimit.Size = New System.Drawing.Size(80, 21)
@@ -26039,7 +26041,7 @@ Partial Class fclsMain
         '
         'lblPhaseLabel
         '
-        Me.lblPhaseLabel.Text = "Phase Label"
+        Me.lblPhaseLabel.Text = ""
         Me.lblPhaseLabel.AutoEllipsis = True
         Me.lblPhaseLabel.Location = New System.Drawing.Point(642, 2107)
         Me.lblPhaseLabel.Name = "lblPhaseLabel"

@@ -74,6 +74,7 @@ Partial Public Class fclsMain
                 tsslConnectionStatus.Text = statusDisconnected
         End Select
         mnuConnect.Text = If(NewStatus = enConnectionStatus.Disconnected, "&Connect", "&Disconnect")
+        mnuDownload.Enabled = (NewStatus = enConnectionStatus.Connected)
         mSite.SetState(NewStatus)
         mConfig.SetState(NewStatus)
         mDataDisplay.subSetState(NewStatus)
@@ -82,7 +83,21 @@ Partial Public Class fclsMain
         mServiceTab.SetState(NewStatus)
     End Sub
 
+    Private KeepAwakeRenewed As DateTime
+
+    ''' <summary>
+    ''' Called again and again while a long download or firmware update runs, so that the PC does
+    ''' not go idle or to sleep under it. Each call at least 30 s after the last holds a sleep and
+    ''' idle inhibitor (systemd-inhibit) for the next minute, so the PC may sleep again a minute
+    ''' after the job stops calling. Where there is no such inhibitor, nothing is held.
+    ''' </summary>
     Friend Sub KeepComputerAwake()
+        If (Now - KeepAwakeRenewed).TotalSeconds < 30 Then Exit Sub
+        KeepAwakeRenewed = Now
+        Try
+            Process.Start(New ProcessStartInfo("systemd-inhibit", "--what=idle:sleep --who=" & SoftwareName & " --why=""Long job in progress"" sleep 60") With {.UseShellExecute = False, .CreateNoWindow = True, .RedirectStandardInput = True, .RedirectStandardOutput = True, .RedirectStandardError = True})
+        Catch
+        End Try
     End Sub
 
     ''' <summary>Last press word read back from a front-panel button register.</summary>

@@ -1718,7 +1718,7 @@ Friend Module mRawDataDownload
         If ArrayOfLoggedDataRecords.Length = 0 Then
             DataStartPosition = 1
         Else
-            DataStartPosition = ArrayOfLoggedDataRecords.Length
+            DataStartPosition = ArrayOfLoggedDataRecords.Length + 1
         End If
 
         'Resize the array of saved 

@@ -1172,63 +1172,70 @@ Module mServiceTab
                 'Also do so if the user agreed to the option to do so when greater than the 15 min and < 23 hours
                 'Also do so if the user has run the CommandLine "TimeSync" option
 
-                Dim timeData As Date
-                timeData = Now 'get the time and date
-                'convert time and date into BCD coded array to be send over Canbus
-                Dim timeAndDateArray(13) As Byte
-
-                ' The array has 14 bytes, 0 to 13. Only the odd indices are filled and the even
-                ' ones stay zero. Each field is BCD, with tens in the high nibble and units in the
-                ' low one. At 14:37:05 the seconds byte is &H05, minutes &H37 and hours &H14.
-                Dim tensSec As Byte = timeData.Second \ 10 'sec
-                Dim unitsSec As Byte = timeData.Second Mod 10 'sec in two byte format
-                timeAndDateArray(1) = (tensSec << 4) Or unitsSec
-
-                Dim tensMin As Byte = timeData.Minute \ 10
-                Dim unitsMin As Byte = timeData.Minute Mod 10
-                timeAndDateArray(3) = (tensMin << 4) Or unitsMin
-
-                Dim tensHour As Byte = timeData.Hour \ 10
-                Dim unitsHour As Byte = timeData.Hour Mod 10
-                timeAndDateArray(5) = (tensHour << 4) Or unitsHour
-
-                ' In .NET DayOfWeek runs from Sunday = 0 to Saturday = 6. It is stored as a plain
-                ' number, not BCD.
-                timeAndDateArray(7) = timeData.DayOfWeek
-
-                Dim TensDay As Byte = timeData.Day \ 10
-                Dim unitsDay As Byte = timeData.Day Mod 10
-                timeAndDateArray(9) = (TensDay << 4) Or unitsDay
-
-                Dim tensMonth As Byte = timeData.Month \ 10
-                Dim unitsMonth As Byte = timeData.Month Mod 10
-
-                ' For years 2000 to 2099, (Year Mod 1000) \ 100 is 0, so bit 7 of the month byte
-                ' is clear; in 2100 it is 1. Shifts bind tighter than Or, so October 2024 gives 0
-                ' << 7 Or 1 << 4 Or 0 = &H10.
-                Dim millenniumYear As Byte = (timeData.Year Mod 1000) \ 100
-                If millenniumYear > 100 Then millenniumYear = 100
-                timeAndDateArray(11) = millenniumYear << 7 Or tensMonth << 4 Or unitsMonth
-
-                ' Year 2024 gives tens 2 and units 4, so byte 13 is &H24. Only the last two digits
-                ' of the year go in this byte.
-                Dim tensYear As Byte = (timeData.Year Mod 100) \ 10
-                Dim unitsYear As Byte = timeData.Year Mod 10
-                If millenniumYear = 100 Then
-                    If tensYear > 20 Then tensYear = 20
-                End If
-                timeAndDateArray(13) = (tensYear << 4) Or unitsYear
-
-                Dim oneinvertersServiceSetting As New clsMessage
-                'create a request for the SP PRO to write the date and time
-                oneinvertersServiceSetting.SetWithCreatedWriteRequest(1900561, fnConvertByteArrayToUShortArray_LittleEndian(timeAndDateArray), enFrom.Write_ServiceTab_WriteServiceSetting)
-                ' The write is only queued. CheckTime returns without waiting, so a connection
-                ' lost before the write is sent is not reported here.
-                TXBuffer.AddRequestToEnd(oneinvertersServiceSetting)
+                SetInverterTime(Now)
 
             End If
 
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Queues the write of the unit's clock (L1's, the one the service tab sets) to timeData, as
+    ''' seven BCD words. CheckTime sets it to the PC's time; the Set Time button to the time chosen.
+    ''' </summary>
+    Friend Sub SetInverterTime(ByVal timeData As Date)
+        'convert time and date into BCD coded array to be send over Canbus
+        Dim timeAndDateArray(13) As Byte
+
+        ' The array has 14 bytes, 0 to 13. Only the odd indices are filled and the even
+        ' ones stay zero. Each field is BCD, with tens in the high nibble and units in the
+        ' low one. At 14:37:05 the seconds byte is &H05, minutes &H37 and hours &H14.
+        Dim tensSec As Byte = timeData.Second \ 10 'sec
+        Dim unitsSec As Byte = timeData.Second Mod 10 'sec in two byte format
+        timeAndDateArray(1) = (tensSec << 4) Or unitsSec
+
+        Dim tensMin As Byte = timeData.Minute \ 10
+        Dim unitsMin As Byte = timeData.Minute Mod 10
+        timeAndDateArray(3) = (tensMin << 4) Or unitsMin
+
+        Dim tensHour As Byte = timeData.Hour \ 10
+        Dim unitsHour As Byte = timeData.Hour Mod 10
+        timeAndDateArray(5) = (tensHour << 4) Or unitsHour
+
+        ' In .NET DayOfWeek runs from Sunday = 0 to Saturday = 6. It is stored as a plain
+        ' number, not BCD.
+        timeAndDateArray(7) = timeData.DayOfWeek
+
+        Dim TensDay As Byte = timeData.Day \ 10
+        Dim unitsDay As Byte = timeData.Day Mod 10
+        timeAndDateArray(9) = (TensDay << 4) Or unitsDay
+
+        Dim tensMonth As Byte = timeData.Month \ 10
+        Dim unitsMonth As Byte = timeData.Month Mod 10
+
+        ' For years 2000 to 2099, (Year Mod 1000) \ 100 is 0, so bit 7 of the month byte
+        ' is clear; in 2100 it is 1. Shifts bind tighter than Or, so October 2024 gives 0
+        ' << 7 Or 1 << 4 Or 0 = &H10.
+        Dim millenniumYear As Byte = (timeData.Year Mod 1000) \ 100
+        If millenniumYear > 100 Then millenniumYear = 100
+        timeAndDateArray(11) = millenniumYear << 7 Or tensMonth << 4 Or unitsMonth
+
+        ' Year 2024 gives tens 2 and units 4, so byte 13 is &H24. Only the last two digits
+        ' of the year go in this byte.
+        Dim tensYear As Byte = (timeData.Year Mod 100) \ 10
+        Dim unitsYear As Byte = timeData.Year Mod 10
+        If millenniumYear = 100 Then
+            If tensYear > 20 Then tensYear = 20
+        End If
+        timeAndDateArray(13) = (tensYear << 4) Or unitsYear
+
+        Dim oneinvertersServiceSetting As New clsMessage
+        'create a request for the SP PRO to write the date and time
+        oneinvertersServiceSetting.SetWithCreatedWriteRequest(1900561, fnConvertByteArrayToUShortArray_LittleEndian(timeAndDateArray), enFrom.Write_ServiceTab_WriteServiceSetting)
+        ' The write is only queued. This returns without waiting, so a connection lost
+        ' before the write is sent is not reported here.
+        TXBuffer.AddRequestToEnd(oneinvertersServiceSetting)
+
     End Sub
 
 

@@ -110,6 +110,7 @@ Partial Public Class DeviceServer
             Next
             Registers(&HA10AUI) = 1      ' [76] output mode LED green, steady
             Registers(&HA112UI) = 18842  ' [84] AC load voltage 230 V: AC load LED on
+            LoadLogPresets()
         End SyncLock
     End Sub
 
@@ -152,6 +153,7 @@ Partial Public Class DeviceServer
     ''' with Registers locked). Each job of the unit that reacts to a write hooks in here.</summary>
     Private Sub AfterWriteLocked(address As UInteger, n As Integer)
         If address <= ClockWriteAddress AndAlso address + CUInt(n) >= ClockWriteAddress + 7UI Then TakeClockWrite()
+        TakeLogSearch(address, n)
     End Sub
 
     ''' <summary>After a write covering the clock write words, moves ClockOffset to match.</summary>
