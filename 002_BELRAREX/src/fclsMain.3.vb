@@ -63,6 +63,7 @@ Partial Public Class fclsMain
         ConnectProgress.ReportConnectSuccess(SP_PROModelString(), True, MessageTimeSuccess)
         If Not ConnectProgress.IsDisposed Then ConnectProgress.Close()
         LastPeriodicReads = DateTime.MinValue
+        mServiceTab.CheckTime()
     End Sub
 
     ''' <summary>The model and serial of the unit, for the connect report.</summary>
@@ -141,6 +142,7 @@ Partial Public Class fclsMain
         If Not fnConnectRead(AddCommonScaleForAcVolts, 6, enFrom.Read_CommonScaleFactors) Then Return "The unit stopped answering."
         If Not fnConnectRead(AddStringInverterSupport, 2, enFrom.Read_InverterSringInverterConfigStatus) Then Return "The unit stopped answering."
         If Not fnConnectRead(AddCommPortActive, 1, enFrom.Read_AllPortsLoggedIn) Then Return "The unit stopped answering."
+        If Not fnConnectRead(AddReadDateAndTime, 7, enFrom.Read_ServiceTab_DateTime_For_Checking_The_Clock) Then Return "The unit stopped answering."
         Return ""
     End Function
 

@@ -121,6 +121,7 @@ Partial Public Class DeviceServer
                 Registers(&HD00EUI + m(0)) = m(4) ' [14] volts 52.0 V / 51.5 V
             Next
             LoadLoginAndPasscodePresets()
+            LoadLogPresets()
         End SyncLock
     End Sub
 
@@ -164,6 +165,7 @@ Partial Public Class DeviceServer
     Private Sub AfterWriteLocked(address As UInteger, n As Integer)
         If address <= ClockWriteAddress AndAlso address + CUInt(n) >= ClockWriteAddress + 7UI Then TakeClockWrite()
         TakeLoginOrPasscodeLocked(address, n)
+        TakeLogSearch(address, n)
     End Sub
 
     ''' <summary>After a write covering the clock write words, moves ClockOffset to match.</summary>
