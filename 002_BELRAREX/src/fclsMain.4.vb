@@ -70,6 +70,9 @@ Partial Public Class fclsMain
                 InverterCommsCardRevision = W(2)
                 InverterCommsCardSoftwareVersion = W(4)
                 UnitCommsCardSerialNumber = fnConvert32BitSerialNumberValueToString(W(0), W(1))
+            Case enFrom.Read_InverterSringInverterConfigStatus
+                InverterStringInverterSupportNumber = W(0)
+                InverterCommsCardAttached = W(1)
             Case enFrom.Read_CommonScaleFactors
                 subStoreScaleFactors(W, 0)
             Case enFrom.Read_CommonScaleFactorsWithConfigData
@@ -164,6 +167,12 @@ Partial Public Class fclsMain
                 Next
             Case enFrom.Read_ServiceTab_ValueUsedForZeroingShunt
                 ValueUsedForZeroingShunt = W(0)
+            Case enFrom.Read_ServiceTab_DateTime_For_Checking_The_Clock
+                InverterTime = fnClockWordsToDate(W)
+            Case enFrom.Read_ServiceTab_DateTime_ForDisplay
+                InverterTime = fnClockWordsToDate(W)
+                tbInverterDate.Text = InverterTime.ToString("dd/MM/yyyy")
+                tbInverterTime.Text = InverterTime.ToString("HH:mm:ss")
             Case enFrom.Read_InverterCommissionedState
                 Select Case W(0)
                     Case 0 : ActualSP_PROIsCommissioned = enCommissionedState.StateFalse
@@ -405,7 +414,7 @@ Partial Public Class fclsMain
                 QueueRead(AddStartOfDataDisplayData_MPPT, NoOfLocationsDataDisplayData_MPPT + 1, enFrom.Read_DisplayedDataTab_Now_Tech_MPPT)
             ElseIf Page Is tabBms Then
                 QueueRead(AddStartOfBmsData, NoOfLocationsBmsData + 1, enFrom.Read_DisplayedDataTab_BMS)
-                QueueRead(AddStartOfBmsModuleData, NoOfLocationsBmsModuleData + 1, enFrom.Read_DisplayedDataTab_BMS_Module)
+                QueueRead(AddStartOfBmsModuleData + CUInt((BMSModuleToRead - 1) * BmsModuleAddressesToReadOriginal), NoOfLocationsBmsModuleData + 1, enFrom.Read_DisplayedDataTab_BMS_Module)
             ElseIf Page Is tabMultiPhaseData Then
                 QueueRead(AddStartOfMultiPhaseData1, NoOfLocationsMultiPhaseData1 + 1, enFrom.Read_DisplayedDataTab_MultiPhase1)
                 QueueRead(AddStartOfMultiPhaseData2, NoOfLocationsMultiPhaseData2 + 1, enFrom.Read_DisplayedDataTab_MultiPhase2)
@@ -419,6 +428,7 @@ Partial Public Class fclsMain
         ElseIf MainTabControl.SelectedTab Is tabService Then
             QueueRead(AddStartOfServiceSettings, NoOfLocationsServiceSettings + 1, enFrom.Read_ServiceTab_AllSettings)
             QueueRead(AddStartOfServiceReadings1, NoOfLocationsServiceReadings1 + 1, enFrom.Read_ServiceTab_Readings1)
+            QueueRead(AddReadDateAndTime, 7, enFrom.Read_ServiceTab_DateTime_ForDisplay)
         End If
     End Sub
 

@@ -16,6 +16,10 @@ Friend Module MainWindow
         Dim Main As fclsMain = Global.BELRAREX.My.MyProject.Forms.fclsMain
         If Not Main.Visible Then
             Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\" & mGLOBALS.RegistryTitle).DeleteValue("CurrentSite", False)
+            ' As a user who ticked the Easy Start guide's "do not show" box: the guide would hold the start.
+            Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\" & mGLOBALS.RegistryTitle).SetValue("DisableEasyStartGuide", 1)
+            ' As a user who ticked "Don't show me this screen again" on How to Access Help.
+            Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\" & mGLOBALS.RegistryTitle).SetValue("DisplayHelpOnStartUp", 0)
             Main.Show()
             Application.DoEvents()
             ShownAtStart = New String() {Main.cbConnectionType.Text, Main.cbApplicationType.Text, Main.tsslConnectionStatus.Text}
@@ -88,5 +92,34 @@ Friend Module MainWindow
         Next
         Return Found
     End Function
+
+    ''' <summary>The answers AnswerSplash has not given yet.</summary>
+    Friend ReadOnly SplashAnswers As New Queue(Of String)
+    Private WithEvents SplashWatch As New Timer With {.Interval = 100}
+
+    ''' <summary>
+    ''' Answers the program's progress box as a user would: a number is typed into its passcode
+    ''' box and sent with its OK button; "Ok" presses the button that closes a report.
+    ''' </summary>
+    Friend Sub AnswerSplash(ByVal ParamArray Answers() As String)
+        SplashAnswers.Clear()
+        For Each Answer As String In Answers
+            SplashAnswers.Enqueue(Answer)
+        Next
+        SplashWatch.Start()
+    End Sub
+
+    Private Sub SplashWatch_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles SplashWatch.Tick
+        If SplashAnswers.Count = 0 Then SplashWatch.Stop() : Exit Sub
+        For Each Splash As splashShowProgress In Application.OpenForms.OfType(Of splashShowProgress).ToArray
+            If SplashAnswers.Peek = "Ok" AndAlso Splash.btnCancel.Visible AndAlso Splash.btnCancel.Text = "Ok" Then
+                SplashAnswers.Dequeue()
+                Splash.btnCancel.PerformClick()
+            ElseIf SplashAnswers.Peek <> "Ok" AndAlso Splash.tbPassword.Visible AndAlso Splash.btnOk.Visible Then
+                Splash.tbPassword.Text = SplashAnswers.Dequeue()
+                Splash.btnOk.PerformClick()
+            End If
+        Next
+    End Sub
 
 End Module
