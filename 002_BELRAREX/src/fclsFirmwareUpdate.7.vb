@@ -82,7 +82,7 @@ Partial Public Class fclsFirmwareUpdate
             ' themselves where they block, so they have the last word on it.
             EnableZmodemIfAllowed()
 
-            If SPPROVersion >= 815 And CurrentStringInverterSupport >= 815 Then
+            If SPPROVersion >= 815 And CurrentVersionNumber >= 815 Then
                 ' BinaryAsUShorts(7) and CurrentStringInverterSupport are compared as bit masks.
                 ' The warning appears only when they share no bit, for example 2 And 4 = 0. It
                 ' never disables anything.

@@ -25,10 +25,11 @@ Public Class FirmwareTests
         Main.tbIPAddress.Text = "127.0.0.1"
         Main.tbIPPort.Text = Unit.Port.ToString
         Main.subConnectToInverterFromFileMenu(mGLOBALS.enConnectionPurpose.Normal)
-        ' The included firmware the form loads on opening is older than the unit's: a warning.
+        ' Opening may warn about the included firmware it loads (older than the unit's, say).
         MainWindow.AnswerDialogs("OK")
         Update = New fclsFirmwareUpdate
         Update.Show()
+        MainWindow.AnswerDialogs()
         ClickOn(Update.lblAdvanced)
     End Sub
 

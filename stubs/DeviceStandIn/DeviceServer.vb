@@ -68,6 +68,7 @@ Partial Public Class DeviceServer
             Registers(&HA000UI) = 1      ' CommPortActive: the port the program talks to
             Registers(&HA00FUI) = 5      ' RemainingMessageSlotsComms1
             Registers(&HA010UI) = 5      ' RemainingMessageSlotsComms2
+            Registers(&HA015UI) = 4      ' string inverter support: Fronius (the firmware update compares it)
             Registers(&HA016UI) = 1      ' CommsCardPresent: a comms card (it links the BMS)
             ' Common scale factors. A raw word w shows as w * scale / 327680 (V, A), power 32-bit
             ' as w * Vscale * Iscale / 26214400 W, temperature as w * scale / 32768 °C.
