@@ -139,6 +139,10 @@ Partial Public Class fclsMain
         If Not fnConnectRead(AddUnitModelNumber, 5, enFrom.Read_InverterSerialNoAndModel) Then Return "The unit stopped answering."
         If Not fnConnectRead(AddCommonScaleForAcVolts, 6, enFrom.Read_CommonScaleFactors) Then Return "The unit stopped answering."
         If Not fnConnectRead(AddCommPortActive, 1, enFrom.Read_AllPortsLoggedIn) Then Return "The unit stopped answering."
+        If Not fnConnectRead(AddCommsCardPresent, 1, enFrom.Read_WaitForReturnValue) Then Return "The unit stopped answering."
+        InverterCommsCardAttached = Read_WaitForReturn_Value
+        If InverterCommsCardAttached >= 1 AndAlso Not fnConnectRead(AddCommsCardSerialNumber_LoWord, 5, enFrom.Read_CommsCardHardwareVersionInfo) Then Return "The unit stopped answering."
+        subLearnTheMultiPhaseSystem()
         Return ""
     End Function
 

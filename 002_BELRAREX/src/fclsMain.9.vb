@@ -38,7 +38,7 @@ Partial Public Class fclsMain
     ''' </summary>
     Friend Sub ShowOrHideMultiPhaseSelector()
         Dim ShowSelector As Boolean = (ConnectionStatus = enConnectionStatus.Connected Or ConnectionStatus = enConnectionStatus.Connected_BusyDownloading) And ActualSP_PROMultiPhaseStructure > 0
-        If Not ShowSelector Then DisplayedPhase = 1
+        If Not ShowSelector Then DisplayedPhase = 1 : mDataDisplay.HideReadingForNonL1 = False
 
         L1ToolStripMenuItem.Visible = ShowSelector
         L2ToolStripMenuItem.Visible = ShowSelector And MultiPhase_L2InUse
@@ -96,6 +96,7 @@ Partial Public Class fclsMain
         ListBoxSlaveL2.Visible = AllowPhaseFollowers
         ListBoxSlaveL3.Visible = AllowPhaseFollowers
         ListBoxSlaveL4.Visible = AllowPhaseFollowers
+        lblMultiPhaseWorkers.Visible = AllowPhaseFollowers
         lblAdvancedMultiphaseNumberOfWorkers.Visible = AllowPhaseFollowers
         lblAdvancedMultiphaseNumberOfWorkersRange.Visible = AllowPhaseFollowers
         nudAdvancedMultiphaseNumberOfWorkers.Visible = AllowPhaseFollowers

@@ -1017,6 +1017,15 @@ Partial Class fclsMain
         Me.lblMultiACSourceStatusL4 = New System.Windows.Forms.Label()
         Me.lblMultiDCSolarTotal = New System.Windows.Forms.Label()
         Me.lblMultiPhaseError = New System.Windows.Forms.Label()
+        Me.lblMultiPhaseDetected = New System.Windows.Forms.Label()
+        Me.lblMultiPhaseNoResponse = New System.Windows.Forms.Label()
+        Me.lblMultiPhaseL1 = New System.Windows.Forms.Label()
+        Me.lblMultiPhaseL2 = New System.Windows.Forms.Label()
+        Me.lblMultiPhaseL3 = New System.Windows.Forms.Label()
+        Me.lblMultiPhaseL4 = New System.Windows.Forms.Label()
+        Me.lblMultiPhaseWorkers = New System.Windows.Forms.Label()
+        Me.lblMultiPhaseShowPhase = New System.Windows.Forms.Label()
+        Me.lblMultiPhaseACISM = New System.Windows.Forms.Label()
         Me.lblMultiplePhase = New System.Windows.Forms.Label()
         Me.lblNowAcPowerKaco1 = New System.Windows.Forms.Label()
         Me.lblNowAcPowerKaco2 = New System.Windows.Forms.Label()
@@ -4717,6 +4726,15 @@ Partial Class fclsMain
         Me.tabMultiPhaseAssignment.Controls.Add(Me.btnSelectL2)
         Me.tabMultiPhaseAssignment.Controls.Add(Me.btnSelectL3)
         Me.tabMultiPhaseAssignment.Controls.Add(Me.btnSelectL4)
+        Me.tabMultiPhaseAssignment.Controls.Add(Me.lblMultiPhaseDetected)
+        Me.tabMultiPhaseAssignment.Controls.Add(Me.lblMultiPhaseNoResponse)
+        Me.tabMultiPhaseAssignment.Controls.Add(Me.lblMultiPhaseL1)
+        Me.tabMultiPhaseAssignment.Controls.Add(Me.lblMultiPhaseL2)
+        Me.tabMultiPhaseAssignment.Controls.Add(Me.lblMultiPhaseL3)
+        Me.tabMultiPhaseAssignment.Controls.Add(Me.lblMultiPhaseL4)
+        Me.tabMultiPhaseAssignment.Controls.Add(Me.lblMultiPhaseWorkers)
+        Me.tabMultiPhaseAssignment.Controls.Add(Me.lblMultiPhaseShowPhase)
+        Me.tabMultiPhaseAssignment.Controls.Add(Me.lblMultiPhaseACISM)
         Me.tabMultiPhaseAssignment.AutoScroll = True
         Me.tabMultiPhaseAssignment.Location = New System.Drawing.Point(4, 22)
         Me.tabMultiPhaseAssignment.Name = "tabMultiPhaseAssignment"
@@ -21657,34 +21675,38 @@ Partial Class fclsMain
         '
         'ListBoxMasterL1
         '
+        Me.ListBoxMasterL1.AllowDrop = True
         Me.ListBoxMasterL1.FormattingEnabled = True
-        Me.ListBoxMasterL1.Location = New System.Drawing.Point(6, 6)
+        Me.ListBoxMasterL1.Location = New System.Drawing.Point(6, 144)
         Me.ListBoxMasterL1.Name = "ListBoxMasterL1"
-        Me.ListBoxMasterL1.Size = New System.Drawing.Size(150, 108)
+        Me.ListBoxMasterL1.Size = New System.Drawing.Size(150, 56)
         Me.ListBoxMasterL1.TabIndex = 0
         '
         'ListBoxMasterL2
         '
+        Me.ListBoxMasterL2.AllowDrop = True
         Me.ListBoxMasterL2.FormattingEnabled = True
-        Me.ListBoxMasterL2.Location = New System.Drawing.Point(6, 117)
+        Me.ListBoxMasterL2.Location = New System.Drawing.Point(168, 144)
         Me.ListBoxMasterL2.Name = "ListBoxMasterL2"
-        Me.ListBoxMasterL2.Size = New System.Drawing.Size(150, 108)
+        Me.ListBoxMasterL2.Size = New System.Drawing.Size(150, 56)
         Me.ListBoxMasterL2.TabIndex = 1
         '
         'ListBoxMasterL3
         '
+        Me.ListBoxMasterL3.AllowDrop = True
         Me.ListBoxMasterL3.FormattingEnabled = True
-        Me.ListBoxMasterL3.Location = New System.Drawing.Point(6, 228)
+        Me.ListBoxMasterL3.Location = New System.Drawing.Point(330, 144)
         Me.ListBoxMasterL3.Name = "ListBoxMasterL3"
-        Me.ListBoxMasterL3.Size = New System.Drawing.Size(150, 108)
+        Me.ListBoxMasterL3.Size = New System.Drawing.Size(150, 56)
         Me.ListBoxMasterL3.TabIndex = 2
         '
         'ListBoxMasterL4
         '
+        Me.ListBoxMasterL4.AllowDrop = True
         Me.ListBoxMasterL4.FormattingEnabled = True
-        Me.ListBoxMasterL4.Location = New System.Drawing.Point(168, 6)
+        Me.ListBoxMasterL4.Location = New System.Drawing.Point(492, 144)
         Me.ListBoxMasterL4.Name = "ListBoxMasterL4"
-        Me.ListBoxMasterL4.Size = New System.Drawing.Size(150, 108)
+        Me.ListBoxMasterL4.Size = New System.Drawing.Size(150, 56)
         Me.ListBoxMasterL4.TabIndex = 3
         '
         'cbDisableAutoTimeSetting
@@ -21705,65 +21727,70 @@ Partial Class fclsMain
         '
         'ListBoxMultiPhaseDetected
         '
+        Me.ListBoxMultiPhaseDetected.AllowDrop = True
         Me.ListBoxMultiPhaseDetected.FormattingEnabled = True
-        Me.ListBoxMultiPhaseDetected.Location = New System.Drawing.Point(168, 117)
+        Me.ListBoxMultiPhaseDetected.Location = New System.Drawing.Point(6, 22)
         Me.ListBoxMultiPhaseDetected.Name = "ListBoxMultiPhaseDetected"
-        Me.ListBoxMultiPhaseDetected.Size = New System.Drawing.Size(150, 108)
+        Me.ListBoxMultiPhaseDetected.Size = New System.Drawing.Size(150, 95)
         Me.ListBoxMultiPhaseDetected.TabIndex = 4
         '
         'ListBoxSlaveL1
         '
+        Me.ListBoxSlaveL1.AllowDrop = True
         Me.ListBoxSlaveL1.FormattingEnabled = True
-        Me.ListBoxSlaveL1.Location = New System.Drawing.Point(168, 228)
+        Me.ListBoxSlaveL1.Location = New System.Drawing.Point(6, 222)
         Me.ListBoxSlaveL1.Name = "ListBoxSlaveL1"
-        Me.ListBoxSlaveL1.Size = New System.Drawing.Size(150, 108)
+        Me.ListBoxSlaveL1.Size = New System.Drawing.Size(150, 95)
         Me.ListBoxSlaveL1.TabIndex = 5
         '
         'ListBoxSlaveL2
         '
+        Me.ListBoxSlaveL2.AllowDrop = True
         Me.ListBoxSlaveL2.FormattingEnabled = True
-        Me.ListBoxSlaveL2.Location = New System.Drawing.Point(330, 6)
+        Me.ListBoxSlaveL2.Location = New System.Drawing.Point(168, 222)
         Me.ListBoxSlaveL2.Name = "ListBoxSlaveL2"
-        Me.ListBoxSlaveL2.Size = New System.Drawing.Size(150, 108)
+        Me.ListBoxSlaveL2.Size = New System.Drawing.Size(150, 95)
         Me.ListBoxSlaveL2.TabIndex = 6
         '
         'ListBoxSlaveL3
         '
+        Me.ListBoxSlaveL3.AllowDrop = True
         Me.ListBoxSlaveL3.FormattingEnabled = True
-        Me.ListBoxSlaveL3.Location = New System.Drawing.Point(330, 117)
+        Me.ListBoxSlaveL3.Location = New System.Drawing.Point(330, 222)
         Me.ListBoxSlaveL3.Name = "ListBoxSlaveL3"
-        Me.ListBoxSlaveL3.Size = New System.Drawing.Size(150, 108)
+        Me.ListBoxSlaveL3.Size = New System.Drawing.Size(150, 95)
         Me.ListBoxSlaveL3.TabIndex = 7
         '
         'ListBoxSlaveL4
         '
+        Me.ListBoxSlaveL4.AllowDrop = True
         Me.ListBoxSlaveL4.FormattingEnabled = True
-        Me.ListBoxSlaveL4.Location = New System.Drawing.Point(330, 228)
+        Me.ListBoxSlaveL4.Location = New System.Drawing.Point(492, 222)
         Me.ListBoxSlaveL4.Name = "ListBoxSlaveL4"
-        Me.ListBoxSlaveL4.Size = New System.Drawing.Size(150, 108)
+        Me.ListBoxSlaveL4.Size = New System.Drawing.Size(150, 95)
         Me.ListBoxSlaveL4.TabIndex = 8
         '
         'ListBoxMultiPhaseNoResponse
         '
         Me.ListBoxMultiPhaseNoResponse.FormattingEnabled = True
-        Me.ListBoxMultiPhaseNoResponse.Location = New System.Drawing.Point(492, 6)
+        Me.ListBoxMultiPhaseNoResponse.Location = New System.Drawing.Point(168, 22)
         Me.ListBoxMultiPhaseNoResponse.Name = "ListBoxMultiPhaseNoResponse"
-        Me.ListBoxMultiPhaseNoResponse.Size = New System.Drawing.Size(150, 108)
+        Me.ListBoxMultiPhaseNoResponse.Size = New System.Drawing.Size(150, 95)
         Me.ListBoxMultiPhaseNoResponse.TabIndex = 9
         '
         'lblMultiPhaseError
         '
         Me.lblMultiPhaseError.Text = "Multi Phase Error"
         Me.lblMultiPhaseError.AutoEllipsis = True
-        Me.lblMultiPhaseError.Location = New System.Drawing.Point(492, 117)
+        Me.lblMultiPhaseError.Location = New System.Drawing.Point(6, 326)
         Me.lblMultiPhaseError.Name = "lblMultiPhaseError"
-        Me.lblMultiPhaseError.Size = New System.Drawing.Size(260, 20)
+        Me.lblMultiPhaseError.Size = New System.Drawing.Size(636, 60)
         Me.lblMultiPhaseError.TabIndex = 10
         '
         'btnMultiPhaseScan
         '
         Me.btnMultiPhaseScan.Text = "Multi Phase Scan"
-        Me.btnMultiPhaseScan.Location = New System.Drawing.Point(492, 140)
+        Me.btnMultiPhaseScan.Location = New System.Drawing.Point(330, 22)
         Me.btnMultiPhaseScan.Name = "btnMultiPhaseScan"
         Me.btnMultiPhaseScan.Size = New System.Drawing.Size(150, 25)
         Me.btnMultiPhaseScan.TabIndex = 11
@@ -21771,7 +21798,7 @@ Partial Class fclsMain
         'btnMultiPhaseSave
         '
         Me.btnMultiPhaseSave.Text = "Multi Phase Save"
-        Me.btnMultiPhaseSave.Location = New System.Drawing.Point(492, 168)
+        Me.btnMultiPhaseSave.Location = New System.Drawing.Point(330, 50)
         Me.btnMultiPhaseSave.Name = "btnMultiPhaseSave"
         Me.btnMultiPhaseSave.Size = New System.Drawing.Size(150, 25)
         Me.btnMultiPhaseSave.TabIndex = 12
@@ -21780,42 +21807,114 @@ Partial Class fclsMain
         '
         Me.chkUnlockDragNDrop.Text = "Unlock Drag N Drop"
         Me.chkUnlockDragNDrop.AutoSize = True
-        Me.chkUnlockDragNDrop.Location = New System.Drawing.Point(492, 196)
+        Me.chkUnlockDragNDrop.Location = New System.Drawing.Point(330, 78)
         Me.chkUnlockDragNDrop.Name = "chkUnlockDragNDrop"
         Me.chkUnlockDragNDrop.Size = New System.Drawing.Size(200, 20)
         Me.chkUnlockDragNDrop.TabIndex = 13
         '
         'btnSelectL1
         '
-        Me.btnSelectL1.Text = "Select L 1"
-        Me.btnSelectL1.Location = New System.Drawing.Point(492, 219)
+        Me.btnSelectL1.Text = "L1"
+        Me.btnSelectL1.Location = New System.Drawing.Point(654, 144)
         Me.btnSelectL1.Name = "btnSelectL1"
         Me.btnSelectL1.Size = New System.Drawing.Size(150, 25)
         Me.btnSelectL1.TabIndex = 14
         '
         'btnSelectL2
         '
-        Me.btnSelectL2.Text = "Select L 2"
-        Me.btnSelectL2.Location = New System.Drawing.Point(492, 247)
+        Me.btnSelectL2.Text = "L2"
+        Me.btnSelectL2.Location = New System.Drawing.Point(654, 172)
         Me.btnSelectL2.Name = "btnSelectL2"
         Me.btnSelectL2.Size = New System.Drawing.Size(150, 25)
         Me.btnSelectL2.TabIndex = 15
         '
         'btnSelectL3
         '
-        Me.btnSelectL3.Text = "Select L 3"
-        Me.btnSelectL3.Location = New System.Drawing.Point(492, 275)
+        Me.btnSelectL3.Text = "L3"
+        Me.btnSelectL3.Location = New System.Drawing.Point(654, 200)
         Me.btnSelectL3.Name = "btnSelectL3"
         Me.btnSelectL3.Size = New System.Drawing.Size(150, 25)
         Me.btnSelectL3.TabIndex = 16
         '
         'btnSelectL4
         '
-        Me.btnSelectL4.Text = "Select L 4"
-        Me.btnSelectL4.Location = New System.Drawing.Point(492, 303)
+        Me.btnSelectL4.Text = "Split"
+        Me.btnSelectL4.Location = New System.Drawing.Point(654, 228)
         Me.btnSelectL4.Name = "btnSelectL4"
         Me.btnSelectL4.Size = New System.Drawing.Size(150, 25)
         Me.btnSelectL4.TabIndex = 17
+        '
+        'lblMultiPhaseDetected
+        '
+        Me.lblMultiPhaseDetected.Text = "Detected"
+        Me.lblMultiPhaseDetected.AutoSize = True
+        Me.lblMultiPhaseDetected.Location = New System.Drawing.Point(6, 6)
+        Me.lblMultiPhaseDetected.Name = "lblMultiPhaseDetected"
+        Me.lblMultiPhaseDetected.TabIndex = 18
+        '
+        'lblMultiPhaseNoResponse
+        '
+        Me.lblMultiPhaseNoResponse.Text = "Not Responding"
+        Me.lblMultiPhaseNoResponse.AutoSize = True
+        Me.lblMultiPhaseNoResponse.Location = New System.Drawing.Point(168, 6)
+        Me.lblMultiPhaseNoResponse.Name = "lblMultiPhaseNoResponse"
+        Me.lblMultiPhaseNoResponse.TabIndex = 19
+        '
+        'lblMultiPhaseL1
+        '
+        Me.lblMultiPhaseL1.Text = "L1 (0°)"
+        Me.lblMultiPhaseL1.AutoSize = True
+        Me.lblMultiPhaseL1.Location = New System.Drawing.Point(6, 128)
+        Me.lblMultiPhaseL1.Name = "lblMultiPhaseL1"
+        Me.lblMultiPhaseL1.TabIndex = 20
+        '
+        'lblMultiPhaseL2
+        '
+        Me.lblMultiPhaseL2.Text = "L2 (120°)"
+        Me.lblMultiPhaseL2.AutoSize = True
+        Me.lblMultiPhaseL2.Location = New System.Drawing.Point(168, 128)
+        Me.lblMultiPhaseL2.Name = "lblMultiPhaseL2"
+        Me.lblMultiPhaseL2.TabIndex = 21
+        '
+        'lblMultiPhaseL3
+        '
+        Me.lblMultiPhaseL3.Text = "L3 (240°)"
+        Me.lblMultiPhaseL3.AutoSize = True
+        Me.lblMultiPhaseL3.Location = New System.Drawing.Point(330, 128)
+        Me.lblMultiPhaseL3.Name = "lblMultiPhaseL3"
+        Me.lblMultiPhaseL3.TabIndex = 22
+        '
+        'lblMultiPhaseL4
+        '
+        Me.lblMultiPhaseL4.Text = "Split (180°)"
+        Me.lblMultiPhaseL4.AutoSize = True
+        Me.lblMultiPhaseL4.Location = New System.Drawing.Point(492, 128)
+        Me.lblMultiPhaseL4.Name = "lblMultiPhaseL4"
+        Me.lblMultiPhaseL4.TabIndex = 23
+        '
+        'lblMultiPhaseWorkers
+        '
+        Me.lblMultiPhaseWorkers.Text = "Workers"
+        Me.lblMultiPhaseWorkers.AutoSize = True
+        Me.lblMultiPhaseWorkers.Location = New System.Drawing.Point(6, 206)
+        Me.lblMultiPhaseWorkers.Name = "lblMultiPhaseWorkers"
+        Me.lblMultiPhaseWorkers.TabIndex = 24
+        '
+        'lblMultiPhaseShowPhase
+        '
+        Me.lblMultiPhaseShowPhase.Text = "Show Phase"
+        Me.lblMultiPhaseShowPhase.AutoSize = True
+        Me.lblMultiPhaseShowPhase.Location = New System.Drawing.Point(654, 128)
+        Me.lblMultiPhaseShowPhase.Name = "lblMultiPhaseShowPhase"
+        Me.lblMultiPhaseShowPhase.TabIndex = 25
+        '
+        'lblMultiPhaseACISM
+        '
+        Me.lblMultiPhaseACISM.Text = "AC Input Safety Monitors"
+        Me.lblMultiPhaseACISM.AutoSize = True
+        Me.lblMultiPhaseACISM.Location = New System.Drawing.Point(816, 6)
+        Me.lblMultiPhaseACISM.Name = "lblMultiPhaseACISM"
+        Me.lblMultiPhaseACISM.TabIndex = 26
         '
         'lbl5MinuteAverageBatteryToStartGeneratorRange
         '
@@ -37290,6 +37389,15 @@ Partial Class fclsMain
     Friend WithEvents lblMultiACSourceStatusL4 As System.Windows.Forms.Label
     Friend WithEvents lblMultiDCSolarTotal As System.Windows.Forms.Label
     Friend WithEvents lblMultiPhaseError As System.Windows.Forms.Label
+    Friend WithEvents lblMultiPhaseDetected As System.Windows.Forms.Label
+    Friend WithEvents lblMultiPhaseNoResponse As System.Windows.Forms.Label
+    Friend WithEvents lblMultiPhaseL1 As System.Windows.Forms.Label
+    Friend WithEvents lblMultiPhaseL2 As System.Windows.Forms.Label
+    Friend WithEvents lblMultiPhaseL3 As System.Windows.Forms.Label
+    Friend WithEvents lblMultiPhaseL4 As System.Windows.Forms.Label
+    Friend WithEvents lblMultiPhaseWorkers As System.Windows.Forms.Label
+    Friend WithEvents lblMultiPhaseShowPhase As System.Windows.Forms.Label
+    Friend WithEvents lblMultiPhaseACISM As System.Windows.Forms.Label
     Friend WithEvents lblMultiplePhase As System.Windows.Forms.Label
     Friend WithEvents lblNowAcPowerKaco1 As System.Windows.Forms.Label
     Friend WithEvents lblNowAcPowerKaco2 As System.Windows.Forms.Label

@@ -1217,6 +1217,7 @@ Module mMultiPhase
                 splashScreen.pbProgressBar.Hide()
                 splashScreen.Show(fclsMain)
                 If Not fclsMain.fnAskForAndVerifyPasscode(splashScreen) Then
+                    If Not splashScreen.IsDisposed Then splashScreen.Close()
                     Return False
                 End If
                 lvTask = New clsMessage()

@@ -152,6 +152,7 @@ Partial Public Class DeviceServer
     ''' with Registers locked). Each job of the unit that reacts to a write hooks in here.</summary>
     Private Sub AfterWriteLocked(address As UInteger, n As Integer)
         If address <= ClockWriteAddress AndAlso address + CUInt(n) >= ClockWriteAddress + 7UI Then TakeClockWrite()
+        AfterMultiPhaseWriteLocked(address, n)
     End Sub
 
     ''' <summary>After a write covering the clock write words, moves ClockOffset to match.</summary>
@@ -245,6 +246,7 @@ Partial Public Class DeviceServer
             Dim frameLength As Integer = If(pending(0) = &H51, 8, 8 + 2 * n + 2)
             If pending.Count < frameLength Then Exit Do
             Dim frame = pending.GetRange(0, frameLength)
+            If IsForSilentUnit(address) Then Note("silent unit: " & Hex(frame)) : pending.RemoveRange(0, frameLength) : Continue Do
             Dim reply As List(Of Byte)
             If pending(0) = &H51 Then
                 reply = New List(Of Byte)(frame)

@@ -1,9 +1,11 @@
 ' A stand-in for the battery inverter on this machine: the command line of the TCP register server
 ' in DeviceServer.vb.
-'   DeviceStandIn.exe <port> [--set ADDR=VALUE]... [--log]
+'   DeviceStandIn.exe <port> [--set ADDR=VALUE]... [--units N [--silent ID]] [--log]
 ' ADDR and VALUE are decimal, or hex with 0x or &H; VALUE may be negative (-32768..65535). --set
 ' overrides a preset; the clock words &H1D0000..&H1D0006 are made from the PC clock on each read, so
-' --set does not change them.
+' --set does not change them. --units makes a multi-phase system of N units behind the gateway
+' (DeviceServer.MultiPhase.vb), each starting from the registers set so far; --silent names the ID
+' (1..N-1, its place in the serial list) of the one that does not answer.
 Imports System.Globalization
 Imports System.Threading
 
@@ -13,6 +15,8 @@ Module Program
         Dim port As Integer = -1
         Dim log As Boolean = False
         Dim sets As New List(Of KeyValuePair(Of UInteger, UShort))
+        Dim units As Integer = 1
+        Dim silent As Integer = -1
         Try
             Dim i = 0
             While i < args.Length
@@ -29,6 +33,14 @@ Module Program
                         If address < 0 OrElse address > UInteger.MaxValue Then Throw New ArgumentException("address out of range: " & parts(0))
                         If value < -32768 OrElse value > 65535 Then Throw New ArgumentException("value out of range: " & parts(1))
                         sets.Add(New KeyValuePair(Of UInteger, UShort)(CUInt(address), CUShort(value And &HFFFF)))
+                    Case "--units"
+                        i += 1
+                        If i >= args.Length Then Throw New ArgumentException("--units needs N")
+                        units = CInt(ParseNumber(args(i)))
+                    Case "--silent"
+                        i += 1
+                        If i >= args.Length Then Throw New ArgumentException("--silent needs an ID")
+                        silent = CInt(ParseNumber(args(i)))
                     Case Else
                         If port >= 0 Then Throw New ArgumentException("unknown argument " & args(i))
                         port = CInt(ParseNumber(args(i)))
@@ -37,9 +49,11 @@ Module Program
                 i += 1
             End While
             If port < 0 Then Throw New ArgumentException("no port given")
+            If units < 1 OrElse units > 64 Then Throw New ArgumentException("--units must be 1 to 64")
+            If silent <> -1 AndAlso (silent < 1 OrElse silent >= units) Then Throw New ArgumentException("--silent must be an ID from 1 to " & (units - 1))
         Catch ex As Exception When TypeOf ex Is ArgumentException OrElse TypeOf ex Is FormatException OrElse TypeOf ex Is OverflowException
             Console.Error.WriteLine("DeviceStandIn: " & ex.Message)
-            Console.Error.WriteLine("usage: DeviceStandIn.exe <port> [--set ADDR=VALUE]... [--log]")
+            Console.Error.WriteLine("usage: DeviceStandIn.exe <port> [--set ADDR=VALUE]... [--units N [--silent ID]] [--log]")
             Return 2
         End Try
 
@@ -47,6 +61,7 @@ Module Program
         For Each kv In sets
             server.Registers(kv.Key) = kv.Value
         Next
+        server.SetUnits(units, silent)
         server.Start()
         Console.WriteLine("DeviceStandIn listening on 127.0.0.1:" & server.Port)
         Console.Out.Flush()
