@@ -99,6 +99,18 @@ Public Class MultiPhaseTests
         Assert.Equal("75.0 %", Main.tbBattSocPercent.Text)
     End Sub
 
+    <Fact>
+    Public Sub DoubleClickFlashesThatUnitsLeds()
+        Units.SetUnits(3)
+        Connect()
+        Dim Row As Drawing.Rectangle = Main.ListBoxMultiPhaseDetected.GetItemRectangle(1)
+        Dim DoubleClick As New MouseEventArgs(MouseButtons.Left, 2, Row.X + 2, Row.Y + 2, 0)
+        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main.ListBoxMultiPhaseDetected, New Object() {DoubleClick})
+        Assert.Equal(150US, Units.UnitWord(2, DefaultSettingsTemplate.AddMultiPhaseFlashBattLeds))
+        Assert.Equal(0US, Units.UnitWord(0, DefaultSettingsTemplate.AddMultiPhaseFlashBattLeds))
+        Assert.Equal(0US, mMultiPhase.CurrentMultiPhaseBelrarexGatewayID)
+    End Sub
+
     ''' <summary>
     ''' A phase manager's code is its phase, 1 to 4 (L1, L2, L3, Split); a worker's code is 4 +
     ''' phase + 4 × its place on that phase (First..Fourth is the phase, L2..L4 the place), which
