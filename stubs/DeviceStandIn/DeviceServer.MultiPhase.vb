@@ -21,17 +21,16 @@ Partial Public Class DeviceServer
     Private ReadOnly UnitSets As New List(Of Dictionary(Of UInteger, UShort))
     Private SelectedUnit As Integer
     ''' <summary>The ID of the unit that answers nothing (-1: none).</summary>
-    Public Property SilentUnit As Integer = -1
+    Private SilentUnit As Integer = -1
 
     ''' <summary>Makes Count units behind the gateway from the present registers: each a copy with
     ''' its own serial (123456 + ID) and its own AC load power (1.5 kW more per ID), all with a
-    ''' comms card that lists them.</summary>
+    ''' comms card (software 3.10, which runs a multi-phase system) that lists them.</summary>
     Public Sub SetUnits(count As Integer, Optional silent As Integer = -1)
         SyncLock Registers
             SilentUnit = silent
             UnitSets.Clear()
             If count <= 1 Then Return
-            Registers(&HA016UI) = 1           ' CommsCardPresent
             Registers(&HA01BUI) = 310         ' comms card software 3.10
             Registers(&HA231UI) = 1           ' AC input safety monitor: switch closed
             For id = 0 To count - 1
