@@ -7,7 +7,8 @@
 ''' </summary>
 Partial Public Class fclsMain
 
-    ''' <summary>The list a serial is being dragged from, and the serial.</summary>
+    ''' <summary>The list a serial is being dragged from, and the serial; the drop takes them
+    ''' (under Mono it may come after DoDragDrop has returned).</summary>
     Private MultiPhaseDragSource As ListBox
     Private MultiPhaseDragSerial As String
 
@@ -102,7 +103,6 @@ Partial Public Class fclsMain
             MultiPhaseDragSource = Source
             MultiPhaseDragSerial = Source.Items(Row).ToString
             Source.DoDragDrop(MultiPhaseDragSerial, DragDropEffects.Move)
-            MultiPhaseDragSource = Nothing
         End If
     End Sub
 
@@ -114,6 +114,7 @@ Partial Public Class fclsMain
         If MultiPhaseDragSource Is Nothing Then Exit Sub
         Dim Target As ListBox = CType(sender, ListBox)
         subMoveMultiPhaseSerial(MultiPhaseDragSource, Target, MultiPhaseDragSerial, Target.IndexFromPoint(Target.PointToClient(New Point(e.X, e.Y))))
+        MultiPhaseDragSource = Nothing
     End Sub
 
     ''' <summary>
