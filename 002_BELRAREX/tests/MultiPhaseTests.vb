@@ -13,6 +13,7 @@ Public Class MultiPhaseTests
     Private ReadOnly Units As New DeviceServer(0)
     Private ReadOnly Main As fclsMain
     Private ReadOnly TimeoutBefore As Integer = mMultiPhase.MultiPhaseBelrarexTimeout
+    Private WithEvents PasscodeWatch As New Timer With {.Interval = 100}
 
     Public Sub New()
         Main = MainWindow.Started()
@@ -25,6 +26,8 @@ Public Class MultiPhaseTests
     Public Sub Dispose() Implements IDisposable.Dispose
         If mGLOBALS.ConnectionStatus <> mGLOBALS.enConnectionStatus.Disconnected Then Main.subDisConnect(True, False)
         Units.Stop()
+        PasscodeWatch.Stop()
+        mGLOBALS.PasscodeWasCorrect = False
         mMultiPhase.MultiPhaseBelrarexTimeout = TimeoutBefore
         mGLOBALS.ActualSP_PROMultiPhaseStructure = 0
         mMultiPhase.UpdateWhichPhasesAreInUse(0)
@@ -36,6 +39,17 @@ Public Class MultiPhaseTests
     Private Sub Connect()
         Main.subConnectToInverterFromFileMenu(mGLOBALS.enConnectionPurpose.Normal)
         Assert.Equal(mGLOBALS.enConnectionStatus.Connected, mGLOBALS.ConnectionStatus)
+    End Sub
+
+    ''' <summary>Types the settings passcode into the progress box when it asks, as a user would.</summary>
+    Private Sub PasscodeWatch_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles PasscodeWatch.Tick
+        For Each Splash As splashShowProgress In Application.OpenForms.OfType(Of splashShowProgress).ToArray
+            If Splash.tbPassword.Visible AndAlso Splash.btnOk.Visible Then
+                PasscodeWatch.Stop()
+                Splash.tbPassword.Text = "1234"
+                Splash.btnOk.PerformClick()
+            End If
+        Next
     End Sub
 
     Private Function Listed(ByVal List As ListBox) As String
@@ -67,13 +81,14 @@ Public Class MultiPhaseTests
         Assert.Equal("Three Phase", Main.tbSiteMultiPhase.Text)
         Assert.True(Main.btnMultiPhaseSave.Enabled)
 
-        MainWindow.AnswerDialogs("text=1234", "text=1234", "text=1234")
+        mGLOBALS.PasscodeWasCorrect = False
+        PasscodeWatch.Start()
         Main.btnMultiPhaseSave.PerformClick()
         For ID As Integer = 0 To 2
             Assert.Equal(3US, Units.UnitWord(ID, DefaultSettingsTemplate.AddAdvancedMultiPhaseStructure))
             Assert.Equal(CUShort(ID + 1), Units.UnitWord(ID, DefaultSettingsTemplate.AddAdvancedMultiPhasePhase))
         Next
-        Assert.True(Main.L3ToolStripMenuItem.Visible)
+        Assert.True(Main.L3ToolStripMenuItem.Available)
     End Sub
 
     <Fact>
