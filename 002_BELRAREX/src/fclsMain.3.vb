@@ -2,7 +2,8 @@ Imports System.IO.Ports
 
 ''' <summary>
 ''' The link to the unit: one engine for every transport. The serial path (Serial, USB through the
-''' FTDI device's serial side, Wireless and Modem) uses SerialPort; the Network path uses Client.
+''' FTDI device's serial side, Wireless and Modem) uses SerialPort; the Network path (and E-Maxx,
+''' at the address its plug-in gives) uses Client; the relay path uses mSelectLive's session.
 ''' A 10 ms timer on the UI thread polls the link (Mono's SerialPort never raises DataReceived),
 ''' parses the replies, hands each to the dispatcher, sends the queued requests paced by the
 ''' unit's receive buffer, resends the lost ones and queues the periodic reads. The wait helpers in
@@ -62,6 +63,7 @@ Partial Public Class fclsMain
         ConnectProgress.ReportConnectSuccess(SP_PROModelString(), True, MessageTimeSuccess)
         If Not ConnectProgress.IsDisposed Then ConnectProgress.Close()
         LastPeriodicReads = DateTime.MinValue
+        mServiceTab.CheckTime()
     End Sub
 
     ''' <summary>The model and serial of the unit, for the connect report.</summary>
@@ -140,6 +142,7 @@ Partial Public Class fclsMain
         If Not fnConnectRead(AddCommonScaleForAcVolts, 6, enFrom.Read_CommonScaleFactors) Then Return "The unit stopped answering."
         If Not fnConnectRead(AddStringInverterSupport, 2, enFrom.Read_InverterSringInverterConfigStatus) Then Return "The unit stopped answering."
         If Not fnConnectRead(AddCommPortActive, 1, enFrom.Read_AllPortsLoggedIn) Then Return "The unit stopped answering."
+        If Not fnConnectRead(AddReadDateAndTime, 7, enFrom.Read_ServiceTab_DateTime_For_Checking_The_Clock) Then Return "The unit stopped answering."
         If InverterCommsCardAttached >= 1 AndAlso Not fnConnectRead(AddCommsCardSerialNumber_LoWord, 5, enFrom.Read_CommsCardHardwareVersionInfo) Then Return "The unit stopped answering."
         subLearnTheMultiPhaseSystem()
         Return ""
@@ -179,8 +182,9 @@ Partial Public Class fclsMain
         subResetCommsPerformance()
         StopReadingNetwork = False
         Select Case GetCurrentConnectionType()
-            Case enConnectionType.Network
+            Case enConnectionType.Network, enConnectionType.Welrivik
                 UseSerial = False
+                If GetCurrentConnectionType() = enConnectionType.Welrivik AndAlso Not MyWelrivikEntry.SetupMyWelrivikConnection() Then Return "The E-Maxx plug-in gave no address for the unit."
                 NetworkLink = New Client(tbIPAddress.Text.Trim, CInt(Val(tbIPPort.Text)))
                 Dim SocketResult As Integer = NetworkLink.OpenSocket()
                 If SocketResult <> 0 Then
@@ -188,8 +192,11 @@ Partial Public Class fclsMain
                     Return "Could not reach " & tbIPAddress.Text & ":" & tbIPPort.Text & " (socket error " & SocketResult & ")."
                 End If
                 PacingBaudRate = Ethernet_Approx_BaudRate
-            Case enConnectionType.SelectLive, enConnectionType.SelectLive2, enConnectionType.SelectLive2UAT, enConnectionType.Welrivik
-                Return cbConnectionType.Text & " links are not available on this machine."
+            Case enConnectionType.SelectLive, enConnectionType.SelectLive2, enConnectionType.SelectLive2UAT
+                UseSerial = False
+                Dim RelayFailure As String = fnOpenRelayLink()
+                If RelayFailure <> "" Then Return RelayFailure
+                PacingBaudRate = Ethernet_Approx_BaudRate
             Case Else
                 UseSerial = True
                 Try
@@ -244,6 +251,7 @@ Partial Public Class fclsMain
             NetworkLink.CloseSocket()
             NetworkLink = Nothing
         End If
+        subCloseRelayLink()
         If SerialPort.IsOpen Then
             Try
                 SerialPort.Close()
@@ -266,6 +274,8 @@ Partial Public Class fclsMain
                     If Received.Length = 0 Then Return False
                     LinkInBuffer.AddRange(Received)
                 End If
+            ElseIf SelectLiveSslStream IsNot Nothing Then
+                LinkInBuffer.AddRange(ReadBytes(SelectLiveSslStream))
             ElseIf SerialPort.IsOpen Then
                 Dim Count As Integer = SerialPort.BytesToRead
                 If Count > 0 Then
@@ -297,6 +307,8 @@ Partial Public Class fclsMain
     Friend Sub SerialPort_Write(ByVal Buffer() As Byte, ByVal Offset As Integer, ByVal Count As Integer)
         If NetworkLink IsNot Nothing Then
             NetworkLink.SendMessage(Buffer, Offset, Count)
+        ElseIf SelectLiveSslStream IsNot Nothing Then
+            WriteBytes(Buffer, Offset, Count)
         ElseIf SerialPort.IsOpen Then
             SerialPort.Write(Buffer, Offset, Count)
         End If

@@ -13,7 +13,6 @@ Public Class MultiPhaseTests
     Private ReadOnly Units As New DeviceServer(0)
     Private ReadOnly Main As fclsMain
     Private ReadOnly TimeoutBefore As Integer = mMultiPhase.MultiPhaseBelrarexTimeout
-    Private WithEvents PasscodeWatch As New Timer With {.Interval = 100}
 
     Public Sub New()
         Main = MainWindow.Started()
@@ -26,7 +25,6 @@ Public Class MultiPhaseTests
     Public Sub Dispose() Implements IDisposable.Dispose
         If mGLOBALS.ConnectionStatus <> mGLOBALS.enConnectionStatus.Disconnected Then Main.subDisConnect(True, False)
         Units.Stop()
-        PasscodeWatch.Stop()
         mGLOBALS.PasscodeWasCorrect = False
         mMultiPhase.MultiPhaseBelrarexTimeout = TimeoutBefore
         mGLOBALS.ActualSP_PROMultiPhaseStructure = 0
@@ -39,17 +37,6 @@ Public Class MultiPhaseTests
     Private Sub Connect()
         Main.subConnectToInverterFromFileMenu(mGLOBALS.enConnectionPurpose.Normal)
         Assert.Equal(mGLOBALS.enConnectionStatus.Connected, mGLOBALS.ConnectionStatus)
-    End Sub
-
-    ''' <summary>Types the settings passcode into the progress box when it asks, as a user would.</summary>
-    Private Sub PasscodeWatch_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles PasscodeWatch.Tick
-        For Each Splash As splashShowProgress In Application.OpenForms.OfType(Of splashShowProgress).ToArray
-            If Splash.tbPassword.Visible AndAlso Splash.btnOk.Visible Then
-                PasscodeWatch.Stop()
-                Splash.tbPassword.Text = "1234"
-                Splash.btnOk.PerformClick()
-            End If
-        Next
     End Sub
 
     Private Function Listed(ByVal List As ListBox) As String
@@ -82,7 +69,7 @@ Public Class MultiPhaseTests
         Assert.True(Main.btnMultiPhaseSave.Enabled)
 
         mGLOBALS.PasscodeWasCorrect = False
-        PasscodeWatch.Start()
+        MainWindow.AnswerSplash("1234")
         Main.btnMultiPhaseSave.PerformClick()
         For ID As Integer = 0 To 2
             Assert.Equal(3US, Units.UnitWord(ID, DefaultSettingsTemplate.AddAdvancedMultiPhaseStructure))
