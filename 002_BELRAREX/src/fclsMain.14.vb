@@ -30,6 +30,7 @@ Partial Public Class fclsMain
         MultiPhaseListOfACISMonitorStates = Nothing
         MultiPhaseListOfACISMonitorSwitchStates = Nothing
         CurrentMultiPhaseBelrarexGatewayID = 0
+        CurrentMultiPhaseSiteStructure = 0
         ActualSP_PROMultiPhaseStructure = 0
         UpdateWhichPhasesAreInUse(0)
         If InverterCommsCardAttached < 1 Or InverterCommsCardSoftwareVersion < ACCFirmwareVersionThatAllowsAdvancedMultiPhase Or InverterConfigurationSettingsVersionNumber < 38 Then Exit Sub

@@ -27,6 +27,7 @@ Public Class MultiPhaseTests
         Units.Stop()
         mGLOBALS.PasscodeWasCorrect = False
         mMultiPhase.MultiPhaseBelrarexTimeout = TimeoutBefore
+        mMultiPhase.CurrentMultiPhaseSiteStructure = 0
         mGLOBALS.ActualSP_PROMultiPhaseStructure = 0
         mMultiPhase.UpdateWhichPhasesAreInUse(0)
         Main.cbConnectionType.Text = "Serial"
