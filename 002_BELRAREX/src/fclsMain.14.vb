@@ -34,6 +34,9 @@ Partial Public Class fclsMain
         ActualSP_PROMultiPhaseStructure = 0
         UpdateWhichPhasesAreInUse(0)
         If InverterCommsCardAttached < 1 Or InverterCommsCardSoftwareVersion < ACCFirmwareVersionThatAllowsAdvancedMultiPhase Or InverterConfigurationSettingsVersionNumber < 38 Then Exit Sub
+        ' The first call reads the card's list; the second has a card with an empty one ("0")
+        ' build it, and otherwise marks the list as good.
+        CheckAccForExistingMultiPhaseList()
         CheckAccForExistingMultiPhaseList()
         If MultiPhaseListOfSerials Is Nothing OrElse MustRebuildMultiPhaseSerialList Then Exit Sub
         subScanMultiPhaseUnits()
