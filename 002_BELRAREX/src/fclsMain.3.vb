@@ -143,6 +143,8 @@ Partial Public Class fclsMain
         If Not fnConnectRead(AddStringInverterSupport, 2, enFrom.Read_InverterSringInverterConfigStatus) Then Return "The unit stopped answering."
         If Not fnConnectRead(AddCommPortActive, 1, enFrom.Read_AllPortsLoggedIn) Then Return "The unit stopped answering."
         If Not fnConnectRead(AddReadDateAndTime, 7, enFrom.Read_ServiceTab_DateTime_For_Checking_The_Clock) Then Return "The unit stopped answering."
+        If InverterCommsCardAttached >= 1 AndAlso Not fnConnectRead(AddCommsCardSerialNumber_LoWord, 5, enFrom.Read_CommsCardHardwareVersionInfo) Then Return "The unit stopped answering."
+        subLearnTheMultiPhaseSystem()
         Return ""
     End Function
 

@@ -168,6 +168,7 @@ Partial Public Class DeviceServer
         If address <= ClockWriteAddress AndAlso address + CUInt(n) >= ClockWriteAddress + 7UI Then TakeClockWrite()
         TakeLoginOrPasscodeLocked(address, n)
         TakeLogSearch(address, n)
+        AfterMultiPhaseWriteLocked(address, n)
         TakeFirmwareWriteLocked(address, n)
     End Sub
 
@@ -263,6 +264,7 @@ Partial Public Class DeviceServer
             Dim frameLength As Integer = If(pending(0) = &H51, 8, 8 + 2 * n + 2)
             If pending.Count < frameLength Then Exit Do
             Dim frame = pending.GetRange(0, frameLength)
+            If IsForSilentUnit(address) Then Note("silent unit: " & Hex(frame)) : pending.RemoveRange(0, frameLength) : Continue Do
             Dim reply As List(Of Byte)
             If pending(0) = &H51 Then
                 reply = New List(Of Byte)(frame)
