@@ -17,9 +17,7 @@ Public Class CommsTests
         ConnectionTypeBefore = Main.cbConnectionType.Text
         Unit.SetWord(DefaultSettingsTemplate.AddBatteryVolts, 16384)
         Unit.Start()
-        Main.cbConnectionType.Text = "Network"
-        Main.tbIPAddress.Text = "127.0.0.1"
-        Main.tbIPPort.Text = Unit.Port.ToString
+        MainWindow.UseStandIn(Unit.Port)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

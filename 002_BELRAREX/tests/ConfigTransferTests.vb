@@ -17,9 +17,7 @@ Public Class ConfigTransferTests
 
     Public Sub New()
         Unit.Start()
-        Main.cbConnectionType.Text = "Network"
-        Main.tbIPAddress.Text = "127.0.0.1"
-        Main.tbIPPort.Text = Unit.Port.ToString
+        MainWindow.UseStandIn(Unit.Port)
         mGLOBALS.PasscodeWasCorrect = False
         mConfig.LoadDefaultConfigSettings()
         Main.subConnectToInverterFromFileMenu(mGLOBALS.enConnectionPurpose.Normal)

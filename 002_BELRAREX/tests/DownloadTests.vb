@@ -21,9 +21,7 @@ Public Class DownloadTests
         Directory.CreateDirectory(Folder)
         mSite.CurrentSiteFileNameAndLoc = Path.Combine(Folder, "Farm.SPLS")
         Unit.Start()
-        Main.cbConnectionType.Text = "Network"
-        Main.tbIPAddress.Text = "127.0.0.1"
-        Main.tbIPPort.Text = Unit.Port.ToString
+        MainWindow.UseStandIn(Unit.Port)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -21,9 +21,7 @@ Public Class FirmwareTests
         ConnectionTypeBefore = Main.cbConnectionType.Text
         Unit.SetWord(DefaultSettingsTemplate.AddAcOutStatus, 0) ' idle: the CRC check waits 10 s, not 30
         Unit.Start()
-        Main.cbConnectionType.Text = "Network"
-        Main.tbIPAddress.Text = "127.0.0.1"
-        Main.tbIPPort.Text = Unit.Port.ToString
+        MainWindow.UseStandIn(Unit.Port)
         Main.subConnectToInverterFromFileMenu(mGLOBALS.enConnectionPurpose.Normal)
         ' Opening may warn about the included firmware it loads (older than the unit's, say).
         MainWindow.AnswerDialogs("OK")
@@ -84,7 +82,7 @@ Public Class FirmwareTests
         Dim Typist As New Timer With {.Interval = 100}
         AddHandler Typist.Tick, Sub()
                                     For Each Dialog As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible And f.Modal).ToArray
-                                        Dim Parts As List(Of Control) = AllControls(Dialog)
+                                        Dim Parts As List(Of Control) = MainWindow.AllControls(Dialog)
                                         Dim Name As ComboBox = Parts.OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
                                         Dim Open As Button = Parts.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Open")
                                         If Name Is Nothing Or Open Is Nothing Then Continue For
@@ -97,15 +95,6 @@ Public Class FirmwareTests
         Update.btnOpenSPPROFlashFile.PerformClick()
         Typist.Dispose()
     End Sub
-
-    Private Shared Function AllControls(ByVal Parent As Control) As List(Of Control)
-        Dim Found As New List(Of Control)
-        For Each Child As Control In Parent.Controls
-            Found.Add(Child)
-            Found.AddRange(AllControls(Child))
-        Next
-        Return Found
-    End Function
 
     <Fact>
     Public Sub FlashFileIsOpenedAndChecked()

@@ -58,9 +58,7 @@ Public Class HelpAndFactoryTests
         Dim ConnectionTypeBefore As String = Main.cbConnectionType.Text
         Unit.Start()
         Try
-            Main.cbConnectionType.Text = "Network"
-            Main.tbIPAddress.Text = "127.0.0.1"
-            Main.tbIPPort.Text = Unit.Port.ToString
+            MainWindow.UseStandIn(Unit.Port)
             Main.subConnectToInverterFromFileMenu(mGLOBALS.enConnectionPurpose.Normal)
             Assert.True(MainWindow.PumpUntil(Function() Window.tbHeaderCRCFailures.Text = "0" And Window.tbConnectionTime.Text <> "00:00:00", 5000))
             Assert.Equal("0", Window.tbDataMisAlignmentsCorrected.Text)

@@ -22,9 +22,7 @@ Public Class LeftOverControlsTests
 
     Private Sub Connect()
         Unit.Start()
-        Main.cbConnectionType.Text = "Network"
-        Main.tbIPAddress.Text = "127.0.0.1"
-        Main.tbIPPort.Text = Unit.Port.ToString
+        MainWindow.UseStandIn(Unit.Port)
         Main.subConnectToInverterFromFileMenu(mGLOBALS.enConnectionPurpose.Normal)
         Assert.Equal(mGLOBALS.enConnectionStatus.Connected, mGLOBALS.ConnectionStatus)
     End Sub

@@ -27,6 +27,14 @@ Friend Module MainWindow
         Return Main
     End Function
 
+    ''' <summary>Points the Site tab's Network link at a device stand-in on this machine, as a user sets it up.</summary>
+    Friend Sub UseStandIn(ByVal Port As Integer)
+        Dim Main As fclsMain = Started()
+        Main.cbConnectionType.Text = "Network"
+        Main.tbIPAddress.Text = "127.0.0.1"
+        Main.tbIPPort.Text = Port.ToString
+    End Sub
+
     ''' <summary>Lets the window and its comms timer run until the condition holds.</summary>
     Friend Function PumpUntil(ByVal Condition As Func(Of Boolean), Optional ByVal TimeoutInMs As Integer = 10000) As Boolean
         Dim Started As DateTime = Now
@@ -84,7 +92,8 @@ Friend Module MainWindow
         Next
     End Sub
 
-    Private Function AllControls(ByVal Parent As Control) As List(Of Control)
+    ''' <summary>A window's controls, nested ones included.</summary>
+    Friend Function AllControls(ByVal Parent As Control) As List(Of Control)
         Dim Found As New List(Of Control)
         For Each Child As Control In Parent.Controls
             Found.Add(Child)

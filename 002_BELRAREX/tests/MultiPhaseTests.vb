@@ -17,9 +17,7 @@ Public Class MultiPhaseTests
     Public Sub New()
         Main = MainWindow.Started()
         Units.Start()
-        Main.cbConnectionType.Text = "Network"
-        Main.tbIPAddress.Text = "127.0.0.1"
-        Main.tbIPPort.Text = Units.Port.ToString
+        MainWindow.UseStandIn(Units.Port)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

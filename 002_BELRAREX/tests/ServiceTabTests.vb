@@ -12,9 +12,7 @@ Public Class ServiceTabTests
 
     Public Sub New()
         Unit.Start()
-        Main.cbConnectionType.Text = "Network"
-        Main.tbIPAddress.Text = "127.0.0.1"
-        Main.tbIPPort.Text = Unit.Port.ToString
+        MainWindow.UseStandIn(Unit.Port)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

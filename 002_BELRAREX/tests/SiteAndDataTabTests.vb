@@ -48,9 +48,7 @@ Public Class SiteAndDataTabTests
 
     <Fact>
     Public Sub ResetButtonWritesItsFlag()
-        Main.cbConnectionType.Text = "Network"
-        Main.tbIPAddress.Text = "127.0.0.1"
-        Main.tbIPPort.Text = Unit.Port.ToString
+        MainWindow.UseStandIn(Unit.Port)
         Main.subConnectToInverterFromFileMenu(mGLOBALS.enConnectionPurpose.Normal)
         Assert.Equal(mGLOBALS.enConnectionStatus.Connected, mGLOBALS.ConnectionStatus)
         Main.MainTabControl.SelectedTab = Main.tabDataView
