@@ -8,4 +8,16 @@ Module EasyStartGlobals
     Friend rtbSavedNextAction As System.Windows.Forms.RichTextBox
     Friend strSavedDateStamp As String
 
+    ''' <summary>
+    ''' Saves the Settings Summary and Next Actions of the guide's last run into the folder of the
+    ''' site that is saved next, as its last page says, stamped with the time the run finished.
+    ''' </summary>
+    Friend Sub SaveSummaryAndNextActionsToSiteFolder(ByVal SiteFolder As String)
+        If rtbSavedSummary Is Nothing Then Exit Sub
+        rtbSavedSummary.SaveFile(SiteFolder & "\Settings Summary " & strSavedDateStamp & ".rtf", System.Windows.Forms.RichTextBoxStreamType.RichText)
+        rtbSavedNextAction.SaveFile(SiteFolder & "\Next Actions " & strSavedDateStamp & ".rtf", System.Windows.Forms.RichTextBoxStreamType.RichText)
+        rtbSavedSummary = Nothing
+        rtbSavedNextAction = Nothing
+    End Sub
+
 End Module

@@ -1155,6 +1155,7 @@ Module mSite
             CurrentSiteFolderRootDirectory = fnRemoveLastNameFromPath(fnRemoveLastNameFromPath(FilenameAndLocToSaveTo))  'Used as default save as folder automaticaly throughout everywhere. (Root Users>User>SupDeskSiteSettings Folder)
 
             SiteSettingHasChanged = False
+            EasyStartGlobals.SaveSummaryAndNextActionsToSiteFolder(fnRemoveLastNameFromPath(FilenameAndLocToSaveTo))
 
             ' The associate buttons are enabled only when disconnected.
             If ConnectionStatus = enConnectionStatus.Disconnected Then

@@ -99,6 +99,16 @@ Public Class EasyStartTests
         Assert.Equal(2D, Main.nudNumberOfKacosConnected.Value)
         Assert.Equal("Solar Hybrid (AS4777.2:2020)", Main.cbApplicationType.Text)
         Assert.Equal("Renewable Only", Main.cbSystemSchedule8ChargerLockout.Text)
+
+        ' The site saved next gets the guide's Settings Summary and Next Actions in its folder.
+        Dim Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "belrarex-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(Folder)
+        Try
+            mSite.SaveSiteToFile(IO.Path.Combine(Folder, "Creek Farm.SPLS"))
+            Assert.Equal(2, IO.Directory.GetFiles(Folder, "*.rtf").Length)
+        Finally
+            IO.Directory.Delete(Folder, True)
+        End Try
     End Sub
 
     <Fact>
