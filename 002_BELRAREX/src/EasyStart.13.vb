@@ -26,24 +26,7 @@ Partial Public Class EasyStart
         ' Re-checked because the connect attempt above may fail. In that case the form is
         ' re-enabled without an update.
         If ConnectionStatus = enConnectionStatus.Connected Then
-            ' ask for password
-            Dim OK As Boolean = True
-            ' The passcode is asked for only when the unit region type is above zero and R&D mode
-            ' is off.
-            If UnitRegionType > 0 And RAndDModeEnabled = False Then
-                If AskForInstallerOnlyPasscode("Required when changing firmware of a Solar Hybrid (AS4777.2:2020) system.") = False Then OK = False
-            End If
-            If OK Then
-                Dim FW As New fclsFirmwareUpdate
-                If mMultiPhase.MultiPhaseListOfSerials IsNot Nothing AndAlso mMultiPhase.MultiPhaseListOfSerials.Length > 1 Then
-                    ScanAllInverterFirmwareVersions()
-                    ' The mismatch warning does not stop the update; the dialog still opens.
-                    If (MultiPhaseAllFirmwareNotSame_SPPRO Or MultiPhaseAllFirmwareNotSame_ACC) Then
-                        MsgBox("ATTENTION: Not all firmware versions are the same." & vbCrLf & vbCrLf & "An update is recommended.")
-                    End If
-                End If
-                FW.ShowDialog()
-            End If
+            fclsMain.subShowFirmwareUpdate(New fclsFirmwareUpdate, Nothing)
             ' Runs whenever a connection was made, including when the passcode was refused.
             fclsMain.subDisConnect(True, True)
             mSite.SiteSettingHasChanged = False
