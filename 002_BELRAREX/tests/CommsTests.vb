@@ -26,14 +26,9 @@ Public Class CommsTests
         Main.cbConnectionType.Text = ConnectionTypeBefore
     End Sub
 
-    Private Sub Connect()
-        Main.subConnectToInverterFromFileMenu(mGLOBALS.enConnectionPurpose.Normal)
-        Assert.Equal(mGLOBALS.enConnectionStatus.Connected, mGLOBALS.ConnectionStatus)
-    End Sub
-
     <Fact>
     Public Sub ConnectLearnsTheUnit()
-        Connect()
+        MainWindow.Connect()
         Assert.Equal(48US, mGLOBALS.InverterConfigurationSettingsVersionNumber)
         Assert.Equal(33US, mGLOBALS.InverterMemoryMapVersionNumber)
         Assert.Equal("123456", mGLOBALS.ActualSP_PROSerialNumberString)
@@ -42,7 +37,7 @@ Public Class CommsTests
 
     <Fact>
     Public Sub NowTabShowsTheUnitsReadings()
-        Connect()
+        MainWindow.Connect()
         Main.MainTabControl.SelectedTab = Main.tabDataView
         Main.DataViewTabControl.SelectedTab = Main.tabNow
         Assert.True(MainWindow.PumpUntil(Function() Main.tbBattSocPercent.Text = "75.0 %"))
@@ -52,7 +47,7 @@ Public Class CommsTests
 
     <Fact>
     Public Sub QuickViewLightsTheLedsAndPressesButtons()
-        Connect()
+        MainWindow.Connect()
         Main.MainTabControl.SelectedTab = Main.tabQuickView
         Assert.True(MainWindow.PumpUntil(Function() Main.picbLED_green_BattIndicator1.Visible))
         Dim Result As mQuickView.enButtonPress
@@ -62,7 +57,7 @@ Public Class CommsTests
 
     <Fact>
     Public Sub DisconnectTellsTheUnitAndClosesTheLink()
-        Connect()
+        MainWindow.Connect()
         Main.subDisConnect(True, False)
         Assert.Equal(mGLOBALS.enConnectionStatus.Disconnected, mGLOBALS.ConnectionStatus)
         Assert.NotEqual(0US, Unit.GetWord(DefaultSettingsTemplate.AddBelraRexDisconnectingComms1))

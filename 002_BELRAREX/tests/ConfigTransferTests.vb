@@ -20,8 +20,7 @@ Public Class ConfigTransferTests
         MainWindow.UseStandIn(Unit.Port)
         mGLOBALS.PasscodeWasCorrect = False
         mConfig.LoadDefaultConfigSettings()
-        Main.subConnectToInverterFromFileMenu(mGLOBALS.enConnectionPurpose.Normal)
-        Assert.Equal(mGLOBALS.enConnectionStatus.Connected, mGLOBALS.ConnectionStatus)
+        MainWindow.Connect()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -35,11 +35,6 @@ Public Class DownloadTests
         Directory.Delete(Folder, True)
     End Sub
 
-    Private Sub Connect()
-        Main.subConnectToInverterFromFileMenu(mGLOBALS.enConnectionPurpose.Normal)
-        Assert.Equal(mGLOBALS.enConnectionStatus.Connected, mGLOBALS.ConnectionStatus)
-    End Sub
-
     ''' <summary>Rows below the header of the one file of this kind in the download folder.</summary>
     Private Function Rows(ByVal Kind As String) As String(,)
         Dim Found() As String = Directory.GetFiles(Folder, "Farm_" & Kind & "_*.CSV", SearchOption.AllDirectories)
@@ -49,7 +44,7 @@ Public Class DownloadTests
 
     <Fact>
     Public Sub CustomDownloadWritesEachDataTypeToCsvAndZipsThem()
-        Connect()
+        MainWindow.Connect()
         MainWindow.AnswerDialogs("Download")
         Main.mnuDownloadCustom.PerformClick()
 
@@ -86,7 +81,7 @@ Public Class DownloadTests
     ''' </summary>
     <Fact>
     Public Sub DateRangeSelectsPartOfTheLog()
-        Connect()
+        MainWindow.Connect()
         mRawDataDownload.subDownloadRawDataOfType(Main, mRawDataDownload.enDownloadType.EventsAndLongTerm, Now.Date.AddDays(-3), Now.Date.AddDays(-1).AddHours(11), mRawDataDownload.enDownloadPhase.L1, False)
 
         Dim Events(,) As String = Rows("EventData")
@@ -101,7 +96,7 @@ Public Class DownloadTests
         For Each Header As UInteger In {&HA2A7UI, &HA266UI, &HA335UI, &HA2E8UI}
             Unit.SetWord(Header + 4UI, 0)
         Next
-        Connect()
+        MainWindow.Connect()
         MainWindow.AnswerDialogs("Download")
         Main.mnuDownloadCustom.PerformClick()
 

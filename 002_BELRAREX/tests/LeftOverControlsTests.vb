@@ -23,8 +23,7 @@ Public Class LeftOverControlsTests
     Private Sub Connect()
         Unit.Start()
         MainWindow.UseStandIn(Unit.Port)
-        Main.subConnectToInverterFromFileMenu(mGLOBALS.enConnectionPurpose.Normal)
-        Assert.Equal(mGLOBALS.enConnectionStatus.Connected, mGLOBALS.ConnectionStatus)
+        MainWindow.Connect()
     End Sub
 
     <Fact>

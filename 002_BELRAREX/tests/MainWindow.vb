@@ -35,6 +35,12 @@ Friend Module MainWindow
         Main.tbIPPort.Text = Port.ToString
     End Sub
 
+    ''' <summary>File > Connect on the link the Site tab is set to; the unit must answer.</summary>
+    Friend Sub Connect()
+        Started().subConnectToInverterFromFileMenu(mGLOBALS.enConnectionPurpose.Normal)
+        Assert.Equal(mGLOBALS.enConnectionStatus.Connected, mGLOBALS.ConnectionStatus)
+    End Sub
+
     ''' <summary>Lets the window and its comms timer run until the condition holds.</summary>
     Friend Function PumpUntil(ByVal Condition As Func(Of Boolean), Optional ByVal TimeoutInMs As Integer = 10000) As Boolean
         Dim Started As DateTime = Now

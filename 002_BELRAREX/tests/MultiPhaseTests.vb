@@ -33,11 +33,6 @@ Public Class MultiPhaseTests
         Main.SiteTabControl.SelectedTab = Main.tabConnection
     End Sub
 
-    Private Sub Connect()
-        Main.subConnectToInverterFromFileMenu(mGLOBALS.enConnectionPurpose.Normal)
-        Assert.Equal(mGLOBALS.enConnectionStatus.Connected, mGLOBALS.ConnectionStatus)
-    End Sub
-
     Private Function Listed(ByVal List As ListBox) As String
         Return String.Join(",", List.Items.Cast(Of Object).Select(Function(Item) Item.ToString))
     End Function
@@ -46,7 +41,7 @@ Public Class MultiPhaseTests
     Public Sub ScanListsTheUnitsAndTheirFirmware()
         Units.SetUnits(3)
         Units.SetUnitWord(2, DefaultSettingsTemplate.AddVersionNumber, 1459)
-        Connect()
+        MainWindow.Connect()
         Assert.Equal("123456", Listed(Main.ListBoxMasterL1))
         Assert.Equal("123457,123458", Listed(Main.ListBoxMultiPhaseDetected))
         Assert.Same(Main.tabMultiPhaseAssignment, Main.SiteTabControl.SelectedTab)
@@ -61,7 +56,7 @@ Public Class MultiPhaseTests
     <Fact>
     Public Sub SaveWritesEachUnitItsPhase()
         Units.SetUnits(3)
-        Connect()
+        MainWindow.Connect()
         Main.subMoveMultiPhaseSerial(Main.ListBoxMultiPhaseDetected, Main.ListBoxMasterL2, "123457", -1)
         Main.subMoveMultiPhaseSerial(Main.ListBoxMultiPhaseDetected, Main.ListBoxMasterL3, "123458", -1)
         Assert.Equal("Three Phase", Main.tbSiteMultiPhase.Text)
@@ -83,7 +78,7 @@ Public Class MultiPhaseTests
         Units.SetUnitWord(0, DefaultSettingsTemplate.AddAdvancedMultiPhaseStructure, 3)
         Units.SetUnitWord(1, DefaultSettingsTemplate.AddAdvancedMultiPhasePhase, mMultiPhase.enMultiPhase.SystemManagerL2)
         Units.SetUnitWord(2, DefaultSettingsTemplate.AddAdvancedMultiPhasePhase, mMultiPhase.enMultiPhase.SystemManagerL3)
-        Connect()
+        MainWindow.Connect()
         Assert.Equal("123457", Listed(Main.ListBoxMasterL2))
         Main.MainTabControl.SelectedTab = Main.tabSite
         Main.SiteTabControl.SelectedTab = Main.tabMultiPhaseAssignment
@@ -103,7 +98,7 @@ Public Class MultiPhaseTests
     <Fact>
     Public Sub DoubleClickFlashesThatUnitsLeds()
         Units.SetUnits(3)
-        Connect()
+        MainWindow.Connect()
         Dim Row As Drawing.Rectangle = Main.ListBoxMultiPhaseDetected.GetItemRectangle(1)
         Dim DoubleClick As New MouseEventArgs(MouseButtons.Left, 2, Row.X + 2, Row.Y + 2, 0)
         GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main.ListBoxMultiPhaseDetected, New Object() {DoubleClick})
@@ -138,7 +133,7 @@ Public Class MultiPhaseTests
     Public Sub UnitThatDoesNotAnswerIsListedAsNotResponding()
         Units.SetUnits(3, silent:=1)
         mMultiPhase.MultiPhaseBelrarexTimeout = 1000
-        Connect()
+        MainWindow.Connect()
         Assert.Equal("123457", Listed(Main.ListBoxMultiPhaseNoResponse))
         Assert.Equal("123458", Listed(Main.ListBoxMultiPhaseDetected))
         Assert.Null(mMultiPhase.MultiPhaseListOfACISMonitorSwitchStates(1))

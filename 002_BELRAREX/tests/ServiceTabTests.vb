@@ -26,8 +26,7 @@ Public Class ServiceTabTests
     End Sub
 
     Private Sub ConnectOnServiceTab()
-        Main.subConnectToInverterFromFileMenu(mGLOBALS.enConnectionPurpose.Normal)
-        Assert.Equal(mGLOBALS.enConnectionStatus.Connected, mGLOBALS.ConnectionStatus)
+        MainWindow.Connect()
         Main.MainTabControl.SelectedTab = Main.tabService
         Application.DoEvents()
     End Sub

@@ -49,8 +49,7 @@ Public Class SiteAndDataTabTests
     <Fact>
     Public Sub ResetButtonWritesItsFlag()
         MainWindow.UseStandIn(Unit.Port)
-        Main.subConnectToInverterFromFileMenu(mGLOBALS.enConnectionPurpose.Normal)
-        Assert.Equal(mGLOBALS.enConnectionStatus.Connected, mGLOBALS.ConnectionStatus)
+        MainWindow.Connect()
         Main.MainTabControl.SelectedTab = Main.tabDataView
         Main.DataViewTabControl.SelectedTab = Main.tabDCHistory
         Application.DoEvents()

@@ -98,31 +98,28 @@ Public Class RelayServer
         Using unit
             Dim unitStream = unit.GetStream()
             Dim back As New Thread(Sub()
-                                       Dim buffer(4095) As Byte
-                                       Try
-                                           Do
-                                               Dim got = unitStream.Read(buffer, 0, buffer.Length)
-                                               If got <= 0 Then Exit Do
-                                               tls.Write(buffer, 0, got)
-                                           Loop
-                                       Catch ex As Exception
-                                       End Try
+                                       Copy(unitStream, tls)
                                        tls.Close()
                                    End Sub) With {.IsBackground = True}
             back.Start()
-            Dim frames(4095) As Byte
-            Try
-                Do
-                    Dim got = tls.Read(frames, 0, frames.Length)
-                    If got <= 0 Then Exit Do
-                    unitStream.Write(frames, 0, got)
-                Loop
-            Catch ex As Exception
-            End Try
+            Copy(tls, unitStream)
             unit.Close()
             back.Join(2000)
         End Using
         Note("session ended")
+    End Sub
+
+    ''' <summary>Copies what arrives from one stream to the other until the first ends or fails.</summary>
+    Private Shared Sub Copy(source As IO.Stream, target As IO.Stream)
+        Dim buffer(4095) As Byte
+        Try
+            Do
+                Dim got = source.Read(buffer, 0, buffer.Length)
+                If got <= 0 Then Exit Do
+                target.Write(buffer, 0, got)
+            Loop
+        Catch ex As Exception
+        End Try
     End Sub
 
     Private Shared Sub Send(tls As SslStream, line As String)
