@@ -81,6 +81,10 @@ namespace DPInstxxSelector
                 if (osMajorVersion >= 6)
                 {
                     cmdPath = Environment.SystemDirectory + "\\pnputil.exe";
+                    if (IntPtr.Size == 4 && IsOS64Bit())
+                    {
+                        cmdPath = Path.GetDirectoryName(Environment.SystemDirectory) + "\\Sysnative\\pnputil.exe";
+                    }
                     cmdPara = "-i -a \"" + workPath + "\\" + "Microchip\\not\\mchpcdc.inf" + "\"";
                 }
                 else
