@@ -59,7 +59,7 @@ Partial Public Class fclsMain
 
     ''' <summary>
     ''' A new connection type brings back the port and rate the site keeps for that type. The USB
-    ''' list is not rebuilt here: mSite builds it only when a USB site is opened (mSite.vb:449-451).
+    ''' list is not rebuilt here: mSite builds it only when a USB site is opened.
     ''' </summary>
     Private Sub cbConnectionType_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbConnectionType.SelectedIndexChanged
         subSelectCorrectCommPortSettingsForConnectionType(cbConnectionType.Text)

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The settings tabs' rules: which settings apply to the chosen application, battery, region and
 ''' firmware, and the defaults loaded when the user picks another application, region or battery.
-''' The marking of changed settings is in fclsMain.8.vb.
+''' The marking of changed settings is in fclsMain.ChangeHighlighting.vb.
 ''' </summary>
 Partial Public Class fclsMain
 
