@@ -6,7 +6,7 @@ Imports DeviceStandIn
 ''' The BMS module buttons, View > Display Amps and Convert Site To Old SP PRO, each used through
 ''' the main window; the first two against the device stand-in over the Network link.
 ''' </summary>
-Public Class LeftOverControlsTests
+Public Class BmsAndDisplayOptionsTests
     Implements IDisposable
 
     Private ReadOnly Unit As New DeviceServer(0)

@@ -1,6 +1,6 @@
 Imports BELRAREX
 
-Public Class GapRulesTests
+Public Class RecordsAndConstantsTests
 
     <Fact>
     Public Sub TextEncrypterRoundTripsAndNeverThrowsOnBadInput()
