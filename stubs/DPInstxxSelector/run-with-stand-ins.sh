@@ -3,7 +3,7 @@
 # with the stand-ins beside this script as its installers, then prints the stand-ins' log.
 set -e
 here=$(cd "$(dirname "$0")" && pwd)
-exe=${1:-$here/../../001_DPInstxxSelector/src/bin/Debug/net48/DPInstxxSelector.exe}
+exe=${1:-$here/../../DPInstxxSelector/src/bin/Debug/net48/DPInstxxSelector.exe}
 d=$(mktemp -d)
 mkdir -p "$d/Win7_8_81" "$d/XP_Vista" "$d/Microchip/not"
 cp "$exe" "$d/"
