@@ -34,7 +34,7 @@ Public Class fclsProgramRemoteModem
         Dim intx As Integer
         Dim intLoopCounter As Integer
 
-        Dim strModemAxios As String = ""
+        Dim strModemReply As String = ""
 
         Dim _ModemProgProgress As String
         Dim _ModemProgProgress_Ellipses As String
@@ -94,7 +94,7 @@ Public Class fclsProgramRemoteModem
                         Sleep(50)
                         Application.DoEvents()
                     Next
-                    strModemAxios = SerialPort1.ReadExisting.ToString
+                    strModemReply = SerialPort1.ReadExisting.ToString
 
                     ' Restoring factory settings is given 15 s (300 steps of 50 ms), far longer
                     ' than the other commands.
@@ -161,9 +161,9 @@ Public Class fclsProgramRemoteModem
                     ' No read happens between the one after the first AT and this one, so this
                     ' holds every reply received in that span. An ERROR from any of those commands
                     ' fails the run.
-                    strModemAxios = SerialPort1.ReadExisting.ToString
+                    strModemReply = SerialPort1.ReadExisting.ToString
 
-                    If fnModemReplyContains(strModemAxios, "ERROR") Then
+                    If strModemReply.Contains("ERROR") Then
                         Splash_ModemProgProgress.ReportModemProgFailure("Error programming the modem")
                         ' Throwing lands in the Catch, which keeps the failure message already
                         ' shown, and then Finally, which closes the port.
@@ -203,7 +203,7 @@ Public Class fclsProgramRemoteModem
 
                         ' Drains bytes received at the previous, possibly wrong, rate so that only
                         ' the reply to ATQ0 is searched for OK.
-                        strModemAxios = SerialPort1.ReadExisting.ToString
+                        strModemReply = SerialPort1.ReadExisting.ToString
 
                         ' Quiet mode left by an earlier run (ATQ1) would suppress the OK result
                         ' code, so ATQ0 turns result codes back on before the reply is tested.
@@ -212,9 +212,11 @@ Public Class fclsProgramRemoteModem
                             Sleep(50)
                             Application.DoEvents()
                         Next
-                        strModemAxios = SerialPort1.ReadExisting.ToString
+                        strModemReply = SerialPort1.ReadExisting.ToString
 
-                        If fnModemReplyContains(strModemAxios, "OK") Then
+                        ' InStr returns a position, or zero when the text is absent, so any
+                        ' nonzero result counts as found.
+                        If InStr(strModemReply, "OK") Then
                             Exit For
                         Else
                             If intLoopCounter = _MaxonModmaxBaudRates.Length - 1 Then
@@ -224,16 +226,16 @@ Public Class fclsProgramRemoteModem
                             End If
                         End If
                     Next
-                    strModemAxios = SerialPort1.ReadExisting.ToString
+                    strModemReply = SerialPort1.ReadExisting.ToString
 
                     SerialPort1.Write("ATI4" & Chr(13))
                     Sleep(200)
                     Application.DoEvents()
-                    strModemAxios = SerialPort1.ReadExisting.ToString
+                    strModemReply = SerialPort1.ReadExisting.ToString
 
                     ' The ATI4 reply must contain this model string. Any other modem stops here,
                     ' after the baud rate search but before AT+IPR or any stored setting is sent.
-                    If Not fnModemReplyContains(strModemAxios, "MM-6280") Then
+                    If InStr(strModemReply, "MM-6280") = 0 Then
                         Splash_ModemProgProgress.ReportModemProgFailure("Maxon Modmax 3G/NextG modem has not been detected." & Chr(13) & Chr(10) & "Please check that the Modem Model matches the connected modem.")
                         Throw New Exception
                     End If
@@ -272,7 +274,7 @@ Public Class fclsProgramRemoteModem
                         Application.DoEvents()
                     Next
 
-                    strModemAxios = SerialPort1.ReadExisting.ToString
+                    strModemReply = SerialPort1.ReadExisting.ToString
 
                     SerialPort1.Write("AT" & Chr(13) & Chr(10))
                     For intx = 0 To 99 Step 50
@@ -365,16 +367,16 @@ Public Class fclsProgramRemoteModem
                             Application.DoEvents()
                         Next
 
-                        strModemAxios = SerialPort1.ReadExisting.ToString
+                        strModemReply = SerialPort1.ReadExisting.ToString
 
                         SerialPort1.Write("ATQ0" & Chr(13) & Chr(10))
                         For intx = 0 To 999 Step 50
                             Sleep(50)
                             Application.DoEvents()
                         Next
-                        strModemAxios = SerialPort1.ReadExisting.ToString
+                        strModemReply = SerialPort1.ReadExisting.ToString
 
-                        If fnModemReplyContains(strModemAxios, "OK") Then
+                        If InStr(strModemReply, "OK") Then
                             Exit For
                         Else
                             If intLoopCounter = _IntermaxBaudRates.Length - 1 Then
@@ -385,7 +387,7 @@ Public Class fclsProgramRemoteModem
                         End If
                     Next
 
-                    strModemAxios = SerialPort1.ReadExisting.ToString
+                    strModemReply = SerialPort1.ReadExisting.ToString
 
                     SerialPort1.Write("ATI4" & Chr(13))
                     For intx = 0 To 199 Step 50
@@ -394,11 +396,11 @@ Public Class fclsProgramRemoteModem
                     Next
 
 
-                    strModemAxios = SerialPort1.ReadExisting.ToString
+                    strModemReply = SerialPort1.ReadExisting.ToString
 
                     ' Same rule as the modmax case, with this model string expected in the ATI4
                     ' reply.
-                    If Not fnModemReplyContains(strModemAxios, "EM770") Then
+                    If InStr(strModemReply, "EM770") = 0 Then
                         Splash_ModemProgProgress.ReportModemProgFailure("Maxon Intermax 3G/NextG modem has not been detected." & Chr(13) & Chr(10) & "Please check that the Modem Model matches the connected modem.")
                         Throw New Exception
                     End If
@@ -433,7 +435,7 @@ Public Class fclsProgramRemoteModem
                         Application.DoEvents()
                     Next
 
-                    strModemAxios = SerialPort1.ReadExisting.ToString
+                    strModemReply = SerialPort1.ReadExisting.ToString
 
                     SerialPort1.Write("AT" & Chr(13) & Chr(10))
                     For intx = 0 To 999 Step 50
@@ -501,15 +503,15 @@ Public Class fclsProgramRemoteModem
 
             ' Shared by all models. With result codes turned on, an OK at the port's current rate
             ' confirms that the modem answers at the chosen rate after programming.
-            strModemAxios = SerialPort1.ReadExisting.ToString
+            strModemReply = SerialPort1.ReadExisting.ToString
             SerialPort1.Write("ATQ0" & Chr(13) & Chr(10))
             For intx = 0 To 999 Step 50
                 Sleep(50)
                 Application.DoEvents()
             Next
-            strModemAxios = SerialPort1.ReadExisting.ToString
+            strModemReply = SerialPort1.ReadExisting.ToString
 
-            If Not fnModemReplyContains(strModemAxios, "OK") Then
+            If InStr(strModemReply, "OK") = 0 Then
                 'Give Up
                 Splash_ModemProgProgress.ReportModemProgFailure("Check that the modem is turned on and connected to COM Port: " & cbComPort.Text & Chr(13) & Chr(10) & "and that the port is not in use by another program")
                 Throw New Exception
@@ -554,15 +556,6 @@ Public Class fclsProgramRemoteModem
         End Try
 
     End Sub
-
-    ''' <summary>
-    ''' Whether what the modem sent back since the last read holds Expected: a result code ("OK",
-    ''' "ERROR") or the model in its ATI4 answer. Echoed commands and line ends around it do not
-    ''' matter; with result codes off (ATQ1) nothing comes back, which holds nothing.
-    ''' </summary>
-    Friend Shared Function fnModemReplyContains(ByVal Reply As String, ByVal Expected As String) As Boolean
-        Return InStr(Reply, Expected) > 0
-    End Function
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCloseModemProgrammer.Click
         Me.Close()

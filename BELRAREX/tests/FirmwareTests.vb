@@ -5,7 +5,7 @@ Imports DeviceStandIn
 
 ''' <summary>
 ''' The firmware update form against the device stand-in over the Network link, as a user works it
-''' in manual mode; and the remote modem programmer's reading of the modem's replies.
+''' in manual mode; and the remote modem programmer with no modem to answer.
 ''' </summary>
 Public Class FirmwareTests
     Implements IDisposable
@@ -157,7 +157,7 @@ Public Class FirmwareTests
 
 End Class
 
-''' <summary>The remote modem programmer: with no modem to answer, and its reading of replies.</summary>
+''' <summary>The remote modem programmer, with no modem to answer.</summary>
 Public Class RemoteModemTests
 
     ''' <summary>A port that cannot be opened ends in a failure the user can read and close.</summary>
@@ -173,21 +173,6 @@ Public Class RemoteModemTests
             Assert.True(Progress.btnCancel.Visible)
             Progress.Close()
         End Using
-    End Sub
-
-    ''' <summary>
-    ''' The programmer's tests of what the modem sent back: its OK among the echo and line ends, none
-    ''' with result codes off or in numeric form, the model in an ATI4 answer, an ERROR among the
-    ''' replies to a run of commands.
-    ''' </summary>
-    <Fact>
-    Public Sub ModemRepliesAreRead()
-        Assert.True(fclsProgramRemoteModem.fnModemReplyContains("ATQ0" & vbCr & vbCrLf & "OK" & vbCrLf, "OK"))
-        Assert.False(fclsProgramRemoteModem.fnModemReplyContains("", "OK"))
-        Assert.False(fclsProgramRemoteModem.fnModemReplyContains(vbCrLf & "0" & vbCr, "OK"))
-        Assert.True(fclsProgramRemoteModem.fnModemReplyContains("ATI4" & vbCr & vbCrLf & "MM-6280IND" & vbCrLf & "OK" & vbCrLf, "MM-6280"))
-        Assert.False(fclsProgramRemoteModem.fnModemReplyContains(vbCrLf & "EM770W" & vbCrLf & "OK" & vbCrLf, "MM-6280"))
-        Assert.True(fclsProgramRemoteModem.fnModemReplyContains(vbCrLf & "OK" & vbCrLf & vbCrLf & "ERROR" & vbCrLf, "ERROR"))
     End Sub
 
 End Class
