@@ -261,7 +261,7 @@ Friend Module mRawDataDownload
 
         Dim FileNameSuffix As String = ""
         Dim FoldersSuffix As String = ""
-        Dim SplahanmeSuffix As String = ""
+        Dim SplashNameSuffix As String = ""
         AlertEvents_NumberOfResetEvents = 0
         AlertEvents_NumberOfNonResetEvents = 0
 
@@ -275,7 +275,7 @@ Friend Module mRawDataDownload
                     'downloading of L1
                     If (PhasesToInclude And mRawDataDownload.enDownloadPhase.L1) = 0 Then Exit For
                     If mGLOBALS.ActualSP_PROMultiPhaseStructure > 0 Then FileNameSuffix = "L1"
-                    SplahanmeSuffix = FileNameSuffix
+                    SplashNameSuffix = FileNameSuffix
                     FoldersSuffix = ""
                     If j = 0 Then
                         ' When the L1 master list is empty the download still runs, from the unit
@@ -298,7 +298,7 @@ Friend Module mRawDataDownload
                             ' Each worker's files go into a Worker subfolder of the download
                             ' folder.
                             FoldersSuffix = "\Worker" & j.ToString
-                            SplahanmeSuffix = FileNameSuffix & " Worker " & j.ToString
+                            SplashNameSuffix = FileNameSuffix & " Worker " & j.ToString
                             FileNameSuffix = FileNameSuffix & "_Worker" & j.ToString
                             If Not ChangeDestinationSPProBySerial(.Items(j - 1).ToString) Then DownloadSuccessFul = False
                             If mMultiPhase.CurrentMultiPhaseBelrarexGatewayID < 0 Then DownloadSuccessFul = False
@@ -311,7 +311,7 @@ Friend Module mRawDataDownload
                     If mGLOBALS.MultiPhase_L2InUse = False Then Exit For
                     If (PhasesToInclude And mRawDataDownload.enDownloadPhase.L2) = 0 Then Exit For
                     FileNameSuffix = "L2"
-                    SplahanmeSuffix = FileNameSuffix
+                    SplashNameSuffix = FileNameSuffix
                     FoldersSuffix = ""
                     If j = 0 Then
                         If My.Forms.fclsMain.ListBoxMasterL2.Items.Count = 0 Then Exit For
@@ -322,7 +322,7 @@ Friend Module mRawDataDownload
                             If .Items.Count < j Then Exit For
                             If .Items(j - 1).ToString = "" Then Exit For
                             FoldersSuffix = "\Worker" & j.ToString
-                            SplahanmeSuffix = FileNameSuffix & " Worker " & j.ToString
+                            SplashNameSuffix = FileNameSuffix & " Worker " & j.ToString
                             FileNameSuffix = FileNameSuffix & "_Worker" & j.ToString
                             If Not ChangeDestinationSPProBySerial(.Items(j - 1).ToString) Then DownloadSuccessFul = False
                             If mMultiPhase.CurrentMultiPhaseBelrarexGatewayID < 0 Then DownloadSuccessFul = False
@@ -335,7 +335,7 @@ Friend Module mRawDataDownload
                     If mGLOBALS.MultiPhase_L3InUse = False Then Exit For
                     If (PhasesToInclude And mRawDataDownload.enDownloadPhase.L3) = 0 Then Exit For
                     FileNameSuffix = "L3"
-                    SplahanmeSuffix = FileNameSuffix
+                    SplashNameSuffix = FileNameSuffix
                     FoldersSuffix = ""
                     If j = 0 Then
                         If My.Forms.fclsMain.ListBoxMasterL3.Items.Count = 0 Then Exit For
@@ -346,7 +346,7 @@ Friend Module mRawDataDownload
                             If .Items.Count < j Then Exit For
                             If .Items(j - 1).ToString = "" Then Exit For
                             FoldersSuffix = "\Worker" & j.ToString
-                            SplahanmeSuffix = FileNameSuffix & " Worker " & j.ToString
+                            SplashNameSuffix = FileNameSuffix & " Worker " & j.ToString
                             FileNameSuffix = FileNameSuffix & "_Worker" & j.ToString
                             If Not ChangeDestinationSPProBySerial(.Items(j - 1).ToString) Then DownloadSuccessFul = False
                             If mMultiPhase.CurrentMultiPhaseBelrarexGatewayID < 0 Then DownloadSuccessFul = False
@@ -359,7 +359,7 @@ Friend Module mRawDataDownload
                     If mGLOBALS.MultiPhase_L4InUse = False Then Exit For
                     If (PhasesToInclude And mRawDataDownload.enDownloadPhase.L4) = 0 Then Exit For
                     FileNameSuffix = "Split"
-                    SplahanmeSuffix = FileNameSuffix
+                    SplashNameSuffix = FileNameSuffix
                     FoldersSuffix = ""
                     If j = 0 Then
                         If My.Forms.fclsMain.ListBoxMasterL4.Items.Count = 0 Then Exit For
@@ -370,7 +370,7 @@ Friend Module mRawDataDownload
                             If .Items.Count < j Then Exit For
                             If .Items(j - 1).ToString = "" Then Exit For
                             FoldersSuffix = "\Worker" & j.ToString
-                            SplahanmeSuffix = FileNameSuffix & " Worker " & j.ToString
+                            SplashNameSuffix = FileNameSuffix & " Worker " & j.ToString
                             FileNameSuffix = FileNameSuffix & "_Worker" & j.ToString
                             If Not ChangeDestinationSPProBySerial(.Items(j - 1).ToString) Then DownloadSuccessFul = False
                             If mMultiPhase.CurrentMultiPhaseBelrarexGatewayID < 0 Then DownloadSuccessFul = False
@@ -386,7 +386,7 @@ Friend Module mRawDataDownload
                 Select Case Downloadtype
 
                     Case enDownloadType.Events
-                        If Not fnDownloadEventData(Splash, 0, 100, StartDate, EndDate, OperationalEventsToDownload, AlertEventsToDownload, SplahanmeSuffix) Then
+                        If Not fnDownloadEventData(Splash, 0, 100, StartDate, EndDate, OperationalEventsToDownload, AlertEventsToDownload, SplashNameSuffix) Then
                             DownloadSuccessFul = False
                         Else
                             CreateDownloadFolder(Splash, SiteFileName, DownloadFolder & FoldersSuffix)
@@ -394,7 +394,7 @@ Friend Module mRawDataDownload
                         End If
 
                     Case enDownloadType.ShortTerm
-                        If Not fnDownloadDetailedData(Splash, 0, 100, StartDate, EndDate, DetailedDataToDownload, SplahanmeSuffix) Then
+                        If Not fnDownloadDetailedData(Splash, 0, 100, StartDate, EndDate, DetailedDataToDownload, SplashNameSuffix) Then
                             DownloadSuccessFul = False
                         Else
                             CreateDownloadFolder(Splash, SiteFileName, DownloadFolder & FoldersSuffix)
@@ -402,7 +402,7 @@ Friend Module mRawDataDownload
                         End If
 
                     Case enDownloadType.LongTerm
-                        If Not fnDownloadDailySummaryData(Splash, 0, 100, StartDate, EndDate, DailySummaryDataToDownload, SplahanmeSuffix) Then
+                        If Not fnDownloadDailySummaryData(Splash, 0, 100, StartDate, EndDate, DailySummaryDataToDownload, SplashNameSuffix) Then
                             DownloadSuccessFul = False
                         Else
                             CreateDownloadFolder(Splash, SiteFileName, DownloadFolder & FoldersSuffix)
@@ -410,9 +410,9 @@ Friend Module mRawDataDownload
                         End If
 
                     Case enDownloadType.EventsAndShortTerm
-                        If Not fnDownloadEventData(Splash, 0, 18, StartDate, EndDate, OperationalEventsToDownload, AlertEventsToDownload, SplahanmeSuffix) Then
+                        If Not fnDownloadEventData(Splash, 0, 18, StartDate, EndDate, OperationalEventsToDownload, AlertEventsToDownload, SplashNameSuffix) Then
                             DownloadSuccessFul = False
-                        ElseIf Not fnDownloadDetailedData(Splash, 18, 82, StartDate, EndDate, DetailedDataToDownload, SplahanmeSuffix) Then
+                        ElseIf Not fnDownloadDetailedData(Splash, 18, 82, StartDate, EndDate, DetailedDataToDownload, SplashNameSuffix) Then
                             DownloadSuccessFul = False
                         Else
                             CreateDownloadFolder(Splash, SiteFileName, DownloadFolder & FoldersSuffix)
@@ -420,9 +420,9 @@ Friend Module mRawDataDownload
                         End If
 
                     Case enDownloadType.EventsAndLongTerm
-                        If Not fnDownloadEventData(Splash, 0, 66, StartDate, EndDate, OperationalEventsToDownload, AlertEventsToDownload, SplahanmeSuffix) Then
+                        If Not fnDownloadEventData(Splash, 0, 66, StartDate, EndDate, OperationalEventsToDownload, AlertEventsToDownload, SplashNameSuffix) Then
                             DownloadSuccessFul = False
-                        ElseIf Not fnDownloadDailySummaryData(Splash, 66, 34, StartDate, EndDate, DailySummaryDataToDownload, SplahanmeSuffix) Then
+                        ElseIf Not fnDownloadDailySummaryData(Splash, 66, 34, StartDate, EndDate, DailySummaryDataToDownload, SplashNameSuffix) Then
                             DownloadSuccessFul = False
                         Else
                             CreateDownloadFolder(Splash, SiteFileName, DownloadFolder & FoldersSuffix)
@@ -430,9 +430,9 @@ Friend Module mRawDataDownload
                         End If
 
                     Case enDownloadType.ShortTermAndLongTerm
-                        If Not fnDownloadDetailedData(Splash, 0, 90, StartDate, EndDate, DetailedDataToDownload, SplahanmeSuffix) Then
+                        If Not fnDownloadDetailedData(Splash, 0, 90, StartDate, EndDate, DetailedDataToDownload, SplashNameSuffix) Then
                             DownloadSuccessFul = False
-                        ElseIf Not fnDownloadDailySummaryData(Splash, 90, 10, StartDate, EndDate, DailySummaryDataToDownload, SplahanmeSuffix) Then
+                        ElseIf Not fnDownloadDailySummaryData(Splash, 90, 10, StartDate, EndDate, DailySummaryDataToDownload, SplashNameSuffix) Then
                             DownloadSuccessFul = False
                         Else
                             CreateDownloadFolder(Splash, SiteFileName, DownloadFolder & FoldersSuffix)
@@ -440,11 +440,11 @@ Friend Module mRawDataDownload
                         End If
 
                     Case enDownloadType.All
-                        If Not fnDownloadEventData(Splash, 0, 16, StartDate, EndDate, OperationalEventsToDownload, AlertEventsToDownload, SplahanmeSuffix) Then
+                        If Not fnDownloadEventData(Splash, 0, 16, StartDate, EndDate, OperationalEventsToDownload, AlertEventsToDownload, SplashNameSuffix) Then
                             DownloadSuccessFul = False
-                        ElseIf Not fnDownloadDetailedData(Splash, 16, 76, StartDate, EndDate, DetailedDataToDownload, SplahanmeSuffix) Then
+                        ElseIf Not fnDownloadDetailedData(Splash, 16, 76, StartDate, EndDate, DetailedDataToDownload, SplashNameSuffix) Then
                             DownloadSuccessFul = False
-                        ElseIf Not fnDownloadDailySummaryData(Splash, 92, 8, StartDate, EndDate, DailySummaryDataToDownload, SplahanmeSuffix) Then
+                        ElseIf Not fnDownloadDailySummaryData(Splash, 92, 8, StartDate, EndDate, DailySummaryDataToDownload, SplashNameSuffix) Then
                             DownloadSuccessFul = False
                         Else
                             CreateDownloadFolder(Splash, SiteFileName, DownloadFolder & FoldersSuffix)
