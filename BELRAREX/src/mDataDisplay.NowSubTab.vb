@@ -209,12 +209,12 @@ Partial Module mDataDisplay
                                     ' tooltip is not updated.
                                     Dim SocPerCent As Single = CSng(fclsMain.tbBattSocPercent.Text.Replace(" %", ""))
                                     Dim SOCPercentDifferenceToFull As Single = (100.0F - SocPerCent) * CSng(fclsMain.nudBatterySize.Value) / 100.0F
-                                    ' The divisor comes from the battery current text written just
-                                    ' above, not from BatteryCurrent, so its " A" suffix must
-                                    ' stay. Example: SOC 60 and nudBatterySize 200 give (100 - 60)
+                                    ' The divisor is BatteryCurrent itself, not the one-decimal
+                                    ' text written just above, so a current that displays as zero
+                                    ' still divides. Example: SOC 60 and nudBatterySize 200 give (100 - 60)
                                     ' * 200 / 100 = 80. At 40 A that is 80 / 40 * 60 = 120
                                     ' minutes, which is over 70 and so is shown in hours.
-                                    Dim TimeToFull As Single = CSng(RealRound(SOCPercentDifferenceToFull / CSng(.Text.Replace(" A", "")) * 60, 1))
+                                    Dim TimeToFull As Single = CSng(RealRound(SOCPercentDifferenceToFull / CSng(BatteryCurrent) * 60, 1))
                                     ' Over 600 minutes shows whole hours, over 70 shows hours to
                                     ' one decimal, and anything else shows minutes.
                                     If TimeToFull > 600 Then
@@ -233,7 +233,7 @@ Partial Module mDataDisplay
                                     ' and size 200 give 30 * 200 / 100 = 60. At -30 A that is 60 /
                                     ' -30 * 60 = -120, shown as 120 minutes and converted to
                                     ' hours.
-                                    Dim TimeToEmpty As Integer = Math.Abs(CInt(SOCPercentDifferenceToEmpty / CSng(.Text.Replace(" A", "")) * 60))
+                                    Dim TimeToEmpty As Integer = Math.Abs(CInt(SOCPercentDifferenceToEmpty / CSng(BatteryCurrent) * 60))
                                     If TimeToEmpty > 600 Then
                                         FineForTimeEstimation = CStr(RealRound(TimeToEmpty / 60.0, 0)) & " hrs"
                                     ElseIf TimeToEmpty > 70 Then
