@@ -19,6 +19,7 @@ Class AntiScrollComboBox
     End Sub
 
     Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
+        MyBase.OnKeyDown(e)
         ' don't allow the keyboard to scroll the combo box
         If DroppedDown Or e.Alt Then
         Else
