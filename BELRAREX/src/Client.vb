@@ -30,7 +30,14 @@ Public Class Client
 
         Try
             If _TCPClient.Connected = True Then
-                Dim x As Integer = _TCPClient.Client.Send(Message, Offset, Length, SocketFlags.None)
+                Dim x As Integer = 0
+                Do While x < Length
+                    Try
+                        x += _TCPClient.Client.Send(Message, Offset + x, Length - x, SocketFlags.None)
+                    Catch sex As SocketException When sex.SocketErrorCode = SocketError.WouldBlock
+                        _TCPClient.Client.Poll(-1, SelectMode.SelectWrite)
+                    End Try
+                Loop
 
             Else 'socket is closed
                 If RAndDModeEnabled = True And DebugBool = True Then MsgBox("SendMessage: Socket is closed")
@@ -96,14 +103,14 @@ Public Class Client
             _TCPClient.Client.DontFragment = True
             _TCPClient.Client.UseOnlyOverlappedIO = True
 
-            _TCPClient.LingerState.Enabled = True
-            _TCPClient.LingerState.LingerTime = 2
+            _TCPClient.LingerState = New LingerOption(True, 2)
 
             _TCPClient.Client.Blocking = False
 
         Catch ex As SocketException
             If RAndDModeEnabled = True And DebugBool = True Then
             End If
+            CloseSocket()
 
             ' Socket errors return their own code, so callers can see values other than 0, 2 and
             ' 6.
@@ -116,6 +123,7 @@ Public Class Client
                 MsgBox("Couldn't open Socket")
                 MsgBox(ex.ToString)
             End If
+            CloseSocket()
 
             winsock = 6
             Return winsock
