@@ -89,13 +89,14 @@ Public Class ESGMRUManager
 				If i = 0 Then
 					ParentPanelItem.Controls("SiteFile" & CStr(0)).Text = ("There are no recent sites to display.")
 				End If
-				' RemoveRecentFile rewrote the key through a handle of its own, so the next pass opens
-				' it again.
-				If LoadEntireMenuCycle Then regKey = Registry.CurrentUser.OpenSubKey(Me.SubKeyName, True)
+				' RemoveRecentFile rewrote the key through a handle of its own, so this handle is closed
+				' and the next pass opens the key again.
+				If LoadEntireMenuCycle Then regKey.Close() : regKey = Registry.CurrentUser.OpenSubKey(Me.SubKeyName, True)
 			Loop
 		Catch
 			' Do nothing.
 		End Try
+		If regKey IsNot Nothing Then regKey.Close()
 
 
 	End Sub
@@ -239,6 +240,8 @@ Public Class ESGMRUManager
 				Return fnRemoveFileMenuText(regKey.GetValue(CStr(FileNumber)))
 			Catch
 				Return ""
+			Finally
+				regKey.Close()
 			End Try
 
 		Catch ex As Exception
