@@ -271,6 +271,7 @@ Partial Public Class EasyStart
 
             Case Else
                 MessageBox.Show("Source of Renewables is invalid. The import cannot continue.")
+                Exit Sub
         End Select
 
         ' '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
