@@ -28,7 +28,7 @@ Partial Public Class EasyStart
             Return False
         Else
             ' The string is converted to a number for this comparison. Both bounds are inclusive.
-            If NewValue < NudToCompare.Minimum Or NewValue > NudToCompare.Maximum Then
+            If Not IsNumeric(NewValue) OrElse NewValue < NudToCompare.Minimum OrElse NewValue > NudToCompare.Maximum Then
                 MessageBox.Show("Error importing from file. The value for " & ParameterName & " is outside the allowable range.")
                 Return False
             Else
