@@ -284,7 +284,7 @@ Partial Public Class EasyStart
             If nudBatteryCount.Value > 1 Then
                 AddText(rtbSummary, "Number of battery modules: " + nudBatteryCount.Value.ToString())
             End If
-            If lblMinBatteryWarningApplication.Text <> "" Then
+            If lblMinBatteryWarningBatt.Text <> "" Then
                 AddTextWarning(rtbSummary, lblMinBatteryWarningBatt.Text)
             End If
         Else
