@@ -974,9 +974,13 @@ Partial Public Class EasyStart
 
                 ' Any exception in the population steps lands here and ends the transfer at that
                 ' point. Settings not yet written keep their previous values, and both completion
-                ' flags stay unset. The message is shown only in R&D mode, so in normal use a
-                ' partial transfer happens silently.
-                If RAndDModeEnabled Then MsgBox("One of the settings was not able to be populated." & vbNewLine & vbNewLine & ex.Message)
+                ' flags stay unset. The message is shown in every mode, and only R&D mode adds the
+                ' exception detail.
+                If RAndDModeEnabled Then
+                    MsgBox("One of the settings was not able to be populated." & vbNewLine & vbNewLine & ex.Message)
+                Else
+                    MsgBox("One of the settings was not able to be populated.")
+                End If
             End Try
 
         End With
