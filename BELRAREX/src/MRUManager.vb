@@ -98,10 +98,11 @@ Public Class MRUManager
                 Catch
                 End Try
             Next
-            ' RemoveRecentFile rewrote the key through a handle of its own, so the next pass opens
-            ' it again.
-            If Success Then RegKey = Registry.CurrentUser.OpenSubKey(SubKeyName, True)
+            ' RemoveRecentFile rewrote the key through a handle of its own, so this handle is closed
+            ' and the next pass opens the key again.
+            If Success Then RegKey.Close() : RegKey = Registry.CurrentUser.OpenSubKey(SubKeyName, True)
         Loop
+        RegKey.Close()
         ' Added after the loop so the closing separator and Clear list appear only once.
         ParentMenuItem.DropDownItems.Add("-")
         menuitem = ParentMenuItem.DropDownItems.Add("Clear list", Nothing, AddressOf _onClearRecentFilesClick)
@@ -361,6 +362,8 @@ Public Class MRUManager
             fnGetFileNameAndPathFromRegistry = fnPathAndFilenameFromMruEntry(RegKey.GetValue(CStr(idx), Nothing))
         Catch
             Return ""
+        Finally
+            RegKey.Close()
         End Try
     End Function
     Public Sub EnableMRUItems(ByVal enabled As Boolean)
