@@ -158,7 +158,7 @@ Public Class clsACISM_Display
         If mMultiPhase.MultiPhaseListOfSerials Is Nothing Then Return
         If mMultiPhase.MultiPhaseListOfACISMonitorSwitchStates.Length <> mMultiPhase.MultiPhaseListOfACISMonitorStates.Length Then Return
         Dim SerialID As UShort = CUShort(Val(cb.Text) - 1)
-        If SerialID >= mMultiPhase.MultiPhaseListOfSerials.GetLength(0) Or SerialID > mMultiPhase.MultiPhaseListOfACISMonitorStates.GetLength(0) Then Return
+        If SerialID >= mMultiPhase.MultiPhaseListOfSerials.GetLength(0) Or SerialID >= mMultiPhase.MultiPhaseListOfACISMonitorStates.GetLength(0) Then Return
         If mMultiPhase.MultiPhaseListOfACISMonitorSwitchStates(SerialID) Is Nothing Then Return
         If e.Clicks = 2 Then
             mMultiPhase.IdentifyFrontPanelLeds(mMultiPhase.MultiPhaseListOfSerials(SerialID), 3000)
