@@ -56,7 +56,7 @@ Public Class clsMessage
         If RequestOrresponseData Is Nothing Then Return ""
         Dim pRequestOrresponseAsHorizontalListString As String = RequestOrresponseData(0)
         For LoopVariable = 1 To RequestOrresponseData.Length - 1 Step 1
-            pRequestOrresponseAsHorizontalListString &= vbCrLf & RequestOrresponseData(LoopVariable)
+            pRequestOrresponseAsHorizontalListString &= " , " & RequestOrresponseData(LoopVariable)
 
         Next LoopVariable
         Return pRequestOrresponseAsHorizontalListString
