@@ -6,8 +6,8 @@ Public Class clsMessageBoxOnNewThread
     Private textToBeDisplayedInMessageBox As String
 
     Public Sub show(ByVal TextToDisp As String, Optional ByVal MessageBoxIcon As MessageBoxIcon = MessageBoxIcon.Exclamation)
-        ' Each started thread reads this field when it runs, so a second show call made before
-        ' then changes the text of the first box.
+        ' Each started thread is given its own copy of the text, so a second show call made before
+        ' it runs does not change the text of the first box.
         textToBeDisplayedInMessageBox = TextToDisp
 
         ' A new Thread is foreground by default, so the process stays up until the box is closed.
@@ -15,13 +15,13 @@ Public Class clsMessageBoxOnNewThread
 
         Select Case MessageBoxIcon
             Case MessageBoxIcon.Information
-                newThread = New Threading.Thread(AddressOf subLowLevelShowMessageBoxInformation)
+                newThread = New Threading.Thread(Sub() MessageBox.Show(TextToDisp, "BELRAREX", MessageBoxButtons.OK, MessageBoxIcon.Information))
             Case MessageBoxIcon.Warning
                 ' Warning and Exclamation share one enum value, so the default Exclamation also
                 ' takes this branch. Only other icons such as Error reach Else.
-                newThread = New Threading.Thread(AddressOf subLowLevelShowMessageBoxWarning)
+                newThread = New Threading.Thread(Sub() MessageBox.Show(TextToDisp, "BELRAREX", MessageBoxButtons.OK, MessageBoxIcon.Warning))
             Case Else
-                newThread = New Threading.Thread(AddressOf subLowLevelShowMessageBoxExclamation)
+                newThread = New Threading.Thread(Sub() MessageBox.Show(TextToDisp, "BELRAREX", MessageBoxButtons.OK, MessageBoxIcon))
         End Select
 
         ' Start the new thread
