@@ -4,7 +4,7 @@ Partial Class clsSendBuffer
     ''' walks the queue with it to find what is in flight and what is still to send.
     ''' </summary>
     Public Function PeekAt(ByVal Index As Integer) As clsMessage
-        SyncLock TXReq
+        SyncLock TXLock
             If Index < 0 Or Index >= TXReq.Length Then Return Nothing
             Return TXReq(Index)
         End SyncLock

@@ -5,6 +5,7 @@
 Class clsSendBuffer
     Private TXReq() As clsMessage
     Private TXReqBACKUP() As clsMessage
+    Private ReadOnly TXLock As New Object
     Private PacketsRequired As Boolean
     Private IsOpenValue As Boolean
 
@@ -20,10 +21,10 @@ Class clsSendBuffer
     End Sub
     Public Sub AddRequestToEnd(ByVal Req As clsMessage)
 
-        ' A duplicate is dropped here, so the copy already queued keeps its place in the queue.
-        If IsInBuffer(Req.GetRequest) Then Exit Sub
+        SyncLock TXLock
+            ' A duplicate is dropped here, so the copy already queued keeps its place in the queue.
+            If IsInBuffer(Req.GetRequest) Then Exit Sub
 
-        SyncLock TXReq
             If TXReq Is Nothing Then
                 ReDim TXReq(0)
                 TXReq(0) = Req
@@ -62,10 +63,10 @@ Class clsSendBuffer
     End Sub
     Public Sub AddRequestToFront(ByVal NewReq As clsMessage)
 
-        ' An identical request already queued is not moved to the front; it stays where it is.
-        If IsInBuffer(NewReq.GetRequest) Then Exit Sub
+        SyncLock TXLock
+            ' An identical request already queued is not moved to the front; it stays where it is.
+            If IsInBuffer(NewReq.GetRequest) Then Exit Sub
 
-        SyncLock TXReq
             If TXReq Is Nothing Then
 
                 ReDim TXReq(0)
@@ -107,21 +108,23 @@ Class clsSendBuffer
         AddRequestToFront(a)
     End Sub
     Public Function GetRequestFromFront() As clsMessage
-        Dim req As New clsMessage
-        If TXReq.Length = 0 Then
-            req = Nothing
+        SyncLock TXLock
+            Dim req As New clsMessage
+            If TXReq.Length = 0 Then
+                req = Nothing
+                Return req
+            End If
+            ' The queue is copied to the backup and then shrunk by one, and entries 1 onward are
+            ' copied back. With 3 queued, TXReq becomes 2 long and gets backup(1) and backup(2). With
+            ' 1 queued, ReDim TXReq(-1) leaves an empty array.
+            ReDim TXReqBACKUP(TXReq.Length - 1)
+            Array.Copy(TXReq, TXReqBACKUP, TXReq.Length)
+            req = TXReq(0)
+            ReDim TXReq(TXReq.Length - 2)
+            Array.Copy(TXReqBACKUP, 1, TXReq, 0, TXReq.Length)
+            ReDim TXReqBACKUP(-1)
             Return req
-        End If
-        ' The queue is copied to the backup and then shrunk by one, and entries 1 onward are
-        ' copied back. With 3 queued, TXReq becomes 2 long and gets backup(1) and backup(2). With
-        ' 1 queued, ReDim TXReq(-1) leaves an empty array.
-        ReDim TXReqBACKUP(TXReq.Length - 1)
-        Array.Copy(TXReq, TXReqBACKUP, TXReq.Length)
-        req = TXReq(0)
-        ReDim TXReq(TXReq.Length - 2)
-        Array.Copy(TXReqBACKUP, 1, TXReq, 0, TXReq.Length)
-        ReDim TXReqBACKUP(-1)
-        Return req
+        End SyncLock
     End Function
     ''' <summary>
     ''' The tail is shifted left one place over the element at index, then the array is shrunk. For
@@ -133,93 +136,101 @@ Class clsSendBuffer
         ReDim Preserve a(UBound(a) - 1)
     End Sub
     Public Function PeekAtFrontRequest() As clsMessage
-        Dim req As New clsMessage
-        If TXReq.Length = 0 Then
-            req = Nothing
+        SyncLock TXLock
+            Dim req As New clsMessage
+            If TXReq.Length = 0 Then
+                req = Nothing
+                Return req
+            End If
+            req = TXReq(0)
             Return req
-        End If
-        req = TXReq(0)
-        Return req
+        End SyncLock
     End Function
     ''' <summary>
     ''' Only the first entry whose bytes match exactly is removed and returned. Nothing is returned
     ''' when there is no match or the queue is empty.
     ''' </summary>
     Public Function RemoveRequest(ByVal req() As Byte) As clsMessage
-        Dim i As Integer = 0
-        Dim return_req As New clsMessage
-        If TXReq.Length = 0 Then
-            return_req = Nothing
-            Return return_req
-        End If
-        Do While i < TXReq.Length
-            If fnCompareByteArray(TXReq(i).GetRequest, req) Then
-                ReDim TXReqBACKUP(TXReq.Length - 1)
-                Array.Copy(TXReq, TXReqBACKUP, TXReq.Length)
-                return_req = TXReq(i)
-                ' With 4 entries and a match at i = 2, the new length is 3. Entries 0..1 are
-                ' copied, then TXReq.Length - i = 1 entry is copied from backup(3) into slot 2.
-                ReDim TXReq(TXReq.Length - 2)
-                Array.Copy(TXReqBACKUP, TXReq, i)
-                Array.Copy(TXReqBACKUP, i + 1, TXReq, i, TXReq.Length - i)
-                ReDim TXReqBACKUP(-1)
+        SyncLock TXLock
+            Dim i As Integer = 0
+            Dim return_req As New clsMessage
+            If TXReq.Length = 0 Then
+                return_req = Nothing
                 Return return_req
-            Else
-                i = i + 1
             End If
-        Loop
-        Return Nothing
+            Do While i < TXReq.Length
+                If fnCompareByteArray(TXReq(i).GetRequest, req) Then
+                    ReDim TXReqBACKUP(TXReq.Length - 1)
+                    Array.Copy(TXReq, TXReqBACKUP, TXReq.Length)
+                    return_req = TXReq(i)
+                    ' With 4 entries and a match at i = 2, the new length is 3. Entries 0..1 are
+                    ' copied, then TXReq.Length - i = 1 entry is copied from backup(3) into slot 2.
+                    ReDim TXReq(TXReq.Length - 2)
+                    Array.Copy(TXReqBACKUP, TXReq, i)
+                    Array.Copy(TXReqBACKUP, i + 1, TXReq, i, TXReq.Length - i)
+                    ReDim TXReqBACKUP(-1)
+                    Return return_req
+                Else
+                    i = i + 1
+                End If
+            Loop
+            Return Nothing
+        End SyncLock
     End Function
     ''' <summary>
     ''' Same removal as RemoveRequest, but only the first 8 bytes of each request are compared.
     ''' </summary>
     Public Function RemoveRequestWithMatchingHeader(ByVal req() As Byte) As clsMessage
-        Dim i As Integer = 0
-        Dim return_req As New clsMessage
-        If TXReq.Length = 0 Then
-            return_req = Nothing
-            Return return_req
-        End If
-        Do While i < TXReq.Length
-            Dim BufferedReq() As Byte = TXReq(i).GetRequest
-            ' Array.Resize pads a shorter array with zeros and cuts a longer one to 8 bytes. A
-            ' request shorter than 8 bytes therefore compares as if zero-filled. Because req is
-            ' ByVal, the caller's array keeps its size.
-            Array.Resize(BufferedReq, 8)
-            Array.Resize(req, 8)
-            If fnCompareByteArray(BufferedReq, req) Then
-                ReDim TXReqBACKUP(TXReq.Length - 1)
-                Array.Copy(TXReq, TXReqBACKUP, TXReq.Length)
-                return_req = TXReq(i)
-                ReDim TXReq(TXReq.Length - 2)
-                Array.Copy(TXReqBACKUP, TXReq, i)
-                Array.Copy(TXReqBACKUP, i + 1, TXReq, i, TXReq.Length - i)
-                ReDim TXReqBACKUP(-1)
+        SyncLock TXLock
+            Dim i As Integer = 0
+            Dim return_req As New clsMessage
+            If TXReq.Length = 0 Then
+                return_req = Nothing
                 Return return_req
-            Else
-                i = i + 1
             End If
-        Loop
-        Return Nothing
+            Do While i < TXReq.Length
+                Dim BufferedReq() As Byte = TXReq(i).GetRequest
+                ' Array.Resize pads a shorter array with zeros and cuts a longer one to 8 bytes. A
+                ' request shorter than 8 bytes therefore compares as if zero-filled. Because req is
+                ' ByVal, the caller's array keeps its size.
+                Array.Resize(BufferedReq, 8)
+                Array.Resize(req, 8)
+                If fnCompareByteArray(BufferedReq, req) Then
+                    ReDim TXReqBACKUP(TXReq.Length - 1)
+                    Array.Copy(TXReq, TXReqBACKUP, TXReq.Length)
+                    return_req = TXReq(i)
+                    ReDim TXReq(TXReq.Length - 2)
+                    Array.Copy(TXReqBACKUP, TXReq, i)
+                    Array.Copy(TXReqBACKUP, i + 1, TXReq, i, TXReq.Length - i)
+                    ReDim TXReqBACKUP(-1)
+                    Return return_req
+                Else
+                    i = i + 1
+                End If
+            Loop
+            Return Nothing
+        End SyncLock
     End Function
     Public Sub RemoveRequests(ByVal FROM As mGLOBALS.enFrom)
-        Dim i As Integer = 0
-        If TXReq.Length = 0 Then Exit Sub
-        Do While i < TXReq.Length
-            ' Every request from FROM is removed. After a removal, i is not advanced because the
-            ' next entry has shifted into index i.
-            If TXReq(i).GetFrom = FROM Then
-                ReDim TXReqBACKUP(TXReq.Length - 1)
-                Array.Copy(TXReq, TXReqBACKUP, TXReq.Length)
-                ReDim TXReq(TXReq.Length - 2)
-                Array.Copy(TXReqBACKUP, TXReq, i)
-                Array.Copy(TXReqBACKUP, i + 1, TXReq, i, TXReq.Length - i)
-                ReDim TXReqBACKUP(-1)
-            Else
-                i = i + 1
-            End If
-        Loop
-        Exit Sub
+        SyncLock TXLock
+            Dim i As Integer = 0
+            If TXReq.Length = 0 Then Exit Sub
+            Do While i < TXReq.Length
+                ' Every request from FROM is removed. After a removal, i is not advanced because the
+                ' next entry has shifted into index i.
+                If TXReq(i).GetFrom = FROM Then
+                    ReDim TXReqBACKUP(TXReq.Length - 1)
+                    Array.Copy(TXReq, TXReqBACKUP, TXReq.Length)
+                    ReDim TXReq(TXReq.Length - 2)
+                    Array.Copy(TXReqBACKUP, TXReq, i)
+                    Array.Copy(TXReqBACKUP, i + 1, TXReq, i, TXReq.Length - i)
+                    ReDim TXReqBACKUP(-1)
+                Else
+                    i = i + 1
+                End If
+            Loop
+            Exit Sub
+        End SyncLock
     End Sub
     Public Function IsInBuffer(ByVal req() As Byte) As Boolean
         Dim i As Integer = 0
@@ -293,8 +304,10 @@ Class clsSendBuffer
         End Set
     End Property
     Public Sub Clear()
-        ReDim TXReq(-1)
-        ReDim TXReqBACKUP(-1)
+        SyncLock TXLock
+            ReDim TXReq(-1)
+            ReDim TXReqBACKUP(-1)
+        End SyncLock
     End Sub
     Public Function GetLength() As Integer
         Return TXReq.Length
