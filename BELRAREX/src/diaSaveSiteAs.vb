@@ -36,6 +36,17 @@ Public Class diaSaveSiteAs
             Exit Sub
         End If
 
+        If tbSiteName.Text.IndexOfAny("\/:*?""<>|.,;[]=".ToCharArray()) >= 0 Then
+            ToolTip1.Show("The ""Site Folder Name"" cannot contain any of the following characters:" + vbLf + Chr(13) + _
+            " \ / : * ? "" < > | . , ; [ ] =", Me, tbSiteName.Location + New Point(5, 2.5 * tbSiteName.Height), 5000)
+            Exit Sub
+        End If
+
+        If tbSiteName.Text.StartsWith(" ") Then
+            ToolTip1.Show("The ""Site Folder Name"" cannot start with a space:", Me, tbSiteName.Location + New Point(5, 2.5 * tbSiteName.Height), 5000)
+            Exit Sub
+        End If
+
 
         ' The trailing backslash was stripped above, so the joined path gets a single separator.
         ' For example, "C:\Sites\" plus "Alpha" gives "C:\Sites\Alpha".
