@@ -132,9 +132,11 @@ Public Class fclsCommunicationsSystemPerformance
 
         ' Cancelling the close and hiding keeps this instance alive, so the counters and log
         ' survive until the window is shown again.
-        e.Cancel = True
+        If e.CloseReason = System.Windows.Forms.CloseReason.UserClosing Then
+            e.Cancel = True
 
-        Me.Hide()
+            Me.Hide()
+        End If
 
     End Sub
 
