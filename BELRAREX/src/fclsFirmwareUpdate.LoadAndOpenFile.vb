@@ -282,7 +282,7 @@ Partial Public Class fclsFirmwareUpdate
             FirmwareBinary = FlashFileImageBinaryReader.ReadBytes(CInt(FirmwareFile.Length)) ' Populates the entire array as read from file, without allowing for unused locations
         Catch ex As Exception
             Call ClearNewFirmwareDetailsFromScreen()
-            MsgBox("The file cannot be opened")
+            If Not SuppressPopups Then MsgBox("The file cannot be opened")
             lblFirmwareStatus.Text = "File is in use by another program"
             OpenFileInUse = True
         Finally
