@@ -177,6 +177,7 @@ Partial Public Class fclsFirmwareUpdate
         Else
             'we have the wrong size file - this could presumably happen in real life when updating firmware or similar
             lblFirmwareStatus.Text = "Included SP PRO Firmware is invalid."
+            SplitFirmwareStream.Close()
             ClearNewFirmwareDetailsFromScreen()
             Exit Sub
         End If
@@ -245,6 +246,7 @@ Partial Public Class fclsFirmwareUpdate
                 Else
                     'we have the wrong size file - this could presumably happen in real life when updating firmware or similar
                     lblFirmwareStatus.Text = "Included Comms Card Firmware is invalid."
+                    AccFirmwareStream.Close()
                     ClearNewFirmwareDetailsFromScreen()
                     Exit Sub
                 End If
