@@ -25,6 +25,7 @@ Public Class fclsPDFHelpViewer
             CType(AxAcroPDFViewer, System.ComponentModel.ISupportInitialize).BeginInit()
             CType(AxAcroPDFViewer, AxAcroPDFLib.AxAcroPDF).Parent = Me
             CType(AxAcroPDFViewer, AxAcroPDFLib.AxAcroPDF).Dock = DockStyle.Fill
+            CType(AxAcroPDFViewer, System.ComponentModel.ISupportInitialize).EndInit()
         End If
         ' Saved bounds win when GetLastWindowPosition applies them. Otherwise the window takes the
         ' right half of the working area. For 1920x1040 that is location (960, 0), width 960 and
