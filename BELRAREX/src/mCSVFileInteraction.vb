@@ -15,7 +15,7 @@ Module mCSVFileInteraction
         Dim FileStringVariable As Int32 = 0
         Dim SqPointerVariable As String = CStr(0)
         Dim NoExceptionsInSub As Boolean = True
-        Dim FileStreamWriter As StreamWriter
+        Dim FileStreamWriter As StreamWriter = Nothing
 
         Try
 
@@ -53,6 +53,7 @@ Module mCSVFileInteraction
             FileStreamWriter.Write(LineOfText)
             FileStreamWriter.Close()
         Catch
+            If FileStreamWriter IsNot Nothing Then FileStreamWriter.Close()
             Return False
         End Try
         Return True
@@ -117,10 +118,9 @@ Module mCSVFileInteraction
                 If Param_CurrentIndexOfSource >= MaximumLength1DimOfReturnedArray Then MaximumLength1DimOfReturnedArray = Param_CurrentIndexOfSource
                 ConstuctorVariable = ""
             ElseIf (FileContentAsAString(CInt(IndexPointerForWalkingFile)) = Chr(&HD) And InsideQuoteMarks = False) Or (FileContentAsAString(CInt(IndexPointerForWalkingFile)) = Chr(&HA) And InsideQuoteMarks = False) Then       'Look for cr <==> Chr(&HD) ... or lf <==> Chr(&HA) 
-                ' The flag alternates on each unquoted CR or LF: the first ends the record and the
-                ' next is skipped. A CRLF pair therefore counts as one break, so line breaks are
-                ' expected as CR LF pairs.
-                If FileStringVariable = True Then
+                ' An unquoted CR or LF ends the record, except an LF that directly follows a CR,
+                ' so a CRLF pair counts as one break.
+                If Not (FileContentAsAString(CInt(IndexPointerForWalkingFile)) = Chr(&HA) AndAlso IndexPointerForWalkingFile > 0 AndAlso FileContentAsAString(CInt(IndexPointerForWalkingFile - 1)) = Chr(&HD)) Then
                     AssignableArray = fnReDim2DArray(AssignableArray, MaximumLength1DimOfReturnedArray, CurrentLineInArray)
                     AssignableArray(CInt(Param_CurrentIndexOfSource), CInt(CurrentLineInArray)) = fnFromCSVFriendly(ConstuctorVariable)
                     CurrentLineInArray += 1
@@ -247,9 +247,9 @@ Module mCSVFileInteraction
             Return CSVfield
         Else
             'remove outer quotes
-            CSVfield = CSVfield.TrimEnd(Chr(&H22))          '&H22 = " 
-            ' TrimStart and TrimEnd strip every leading and trailing quote, not just one.
-            CSVfield = CSVfield.TrimStart(Chr(&H22))         '&H22 = " 
+            If CSVfield.Length > 0 AndAlso CSVfield(CSVfield.Length - 1) = Chr(&H22) Then CSVfield = CSVfield.Substring(0, CSVfield.Length - 1)          '&H22 = " 
+            ' Only one leading and one trailing quote are removed.
+            If CSVfield.Length > 0 AndAlso CSVfield(0) = Chr(&H22) Then CSVfield = CSVfield.Substring(1)         '&H22 = " 
 
             If Not String.IsNullOrEmpty(CSVfield) Then
                 ' Each remaining pair of quotes collapses to one, e.g. ab""c gives ab"c.
