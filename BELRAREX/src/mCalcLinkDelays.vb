@@ -90,9 +90,9 @@ Module mCalcLinkDelays
             ' floor is returned.
             i32_IndexToSecondPacketRequest = i32_EventCount + 1
             ts_DelayBetweenReplies = DataPacketStartAndStopTimes(i32_IndexToSecondPacketRequest) - DataPacketStartAndStopTimes(i32_IndexToFirstPacketReply)
-            ' Only the Seconds and Milliseconds parts are used, so whole minutes drop out: 1 min
-            ' 2.5 s gives 2500.
-            i32_MillisecsBetweenReplies = (ts_DelayBetweenReplies.Seconds * 1000) + ts_DelayBetweenReplies.Milliseconds
+            ' The whole gap is used in milliseconds, so whole minutes count: 1 min
+            ' 2.5 s gives 62500.
+            i32_MillisecsBetweenReplies = CInt(ts_DelayBetweenReplies.Ticks \ TimeSpan.TicksPerMillisecond)
             If i32_MillisecsBetweenReplies > i32_WorstCaseDelaySoFar Then
                 i32_WorstCaseDelaySoFar = i32_MillisecsBetweenReplies
             End If
