@@ -692,6 +692,7 @@ Partial Module mConfig
             ' lowered to 60.
             If InverterConfigurationSettingsVersionNumber < 31 Then
                 .nudResyncDelay.Value = 60
+                .nudResyncDelay.Minimum = 60
                 .nudResyncDelay.Maximum = 60
                 .lblResyncDelayRange.Text = "[60 - 60 s]"
             Else
@@ -699,10 +700,13 @@ Partial Module mConfig
                 .lblResyncDelayRange.Text = "[60 - 300 s]"
 
                 ' R&D mode widens the range to 1 to 600 s and replaces the label set just above.
+                ' Outside it the minimum goes back to 60 s.
                 If RAndDModeEnabled Then
                     .nudResyncDelay.Minimum = 1
                     .nudResyncDelay.Maximum = 600
                     .lblResyncDelayRange.Text = "[1 - 600 s]"
+                Else
+                    .nudResyncDelay.Minimum = 60
                 End If
             End If
 
