@@ -83,13 +83,13 @@ Partial Module mConfig
                 ' GEN24 Symo and Tauro also need comms card software 510 and R&D mode. Otherwise
                 ' they are removed from all four port combos.
                 If InverterConfigurationSettingsVersionNumber >= 47 And InverterCommsCardSoftwareVersion >= 510 And (fclsMain.cbAdvancedMultiPhaseStructure.Text = "Three Phase" Or fclsMain.cbAdvancedMultiPhaseStructure.Text = "Three Phase + Split" Or Allow3PhNonAmp) And RAndDModeEnabled Then
-                    .InsertItem("Fronius GEN24 Symo", 5)
-                    fclsMain.cbKacoPort_L2.InsertItem("Fronius GEN24 Symo", 5)
-                    fclsMain.cbKacoPort_L3.InsertItem("Fronius GEN24 Symo", 5)
+                    .InsertItem("Fronius GEN24 Symo", IndexCounter)
+                    fclsMain.cbKacoPort_L2.InsertItem("Fronius GEN24 Symo", IndexCounter)
+                    fclsMain.cbKacoPort_L3.InsertItem("Fronius GEN24 Symo", IndexCounter)
                     IndexCounter += 1
-                    .InsertItem("Fronius Tauro", 7)
-                    fclsMain.cbKacoPort_L2.InsertItem("Fronius Tauro", 7)
-                    fclsMain.cbKacoPort_L3.InsertItem("Fronius Tauro", 7)
+                    .InsertItem("Fronius Tauro", IndexCounter)
+                    fclsMain.cbKacoPort_L2.InsertItem("Fronius Tauro", IndexCounter)
+                    fclsMain.cbKacoPort_L3.InsertItem("Fronius Tauro", IndexCounter)
                     IndexCounter += 1
                 Else
                     .RemoveItem("Fronius GEN24 Symo")
