@@ -439,6 +439,7 @@ Partial Module mConfig
                 .DoChangeHighLighting(.nudVoltVarHighVoltageStop, False)
                 .DoChangeHighLighting(.nudLeadingVarMax, False)
                 .DoChangeHighLighting(.nudLaggingVarMax, False)
+                .DoChangeHighLighting(.nudCosPowerFactorEnd, False)
 
                 .DoChangeHighLighting(.cbVoltWattMode, False)
                 .DoChangeHighLighting(.cbVoltVarMode, False)
