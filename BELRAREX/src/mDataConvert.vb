@@ -1176,9 +1176,9 @@ Module mDataConvert
         End If
         ' The magnitude is taken before smoothing, so both modes return a non-negative value.
         ConvertResult = CType(Math.Abs(kWValue * ScaleValueForDigit), Decimal)
-        ' Any positive TimeConstantValue halves the step toward the new reading. Its actual size
-        ' is not used here.
-        If TimeConstantValue > 0 Then ConvertResult = CType(Val(LastReading) + (ConvertResult - Val(LastReading)) / 2.0, Decimal)
+        ' Smoothing: new = last + (reading − last) / T. It applies only when TimeConstantValue
+        ' > 0.
+        If TimeConstantValue > 0 Then ConvertResult = CType(Val(LastReading) + (ConvertResult - Val(LastReading)) / TimeConstantValue, Decimal)
 
         If FormatForDisplay Then
             Return Format(RealRound(ConvertResult, DecimalPlaces), ReturnFormatString(DecimalPlaces)) & " kW"
@@ -1581,7 +1581,7 @@ Module mDataConvert
         If FormatForDisplay Then
             Return Format(RealRound(Value, DecimalPlaces), ReturnFormatString(DecimalPlaces)) & " %"
         Else
-            Return Format(RealRound(Value / 256, DecimalPlaces), ReturnFormatString(DecimalPlaces))
+            Return Format(RealRound(Value, DecimalPlaces), ReturnFormatString(DecimalPlaces))
         End If
     End Function
     ''' <summary>
@@ -1604,7 +1604,7 @@ Module mDataConvert
         If FormatForDisplay Then
             Return Format(RealRound(PercentValue, DecimalPlaces), ReturnFormatString(DecimalPlaces)) & " %"
         Else
-            Return Format(RealRound(PercentValue / 256, DecimalPlaces), ReturnFormatString(DecimalPlaces))
+            Return Format(RealRound(PercentValue, DecimalPlaces), ReturnFormatString(DecimalPlaces))
         End If
     End Function
     ''' <summary>
@@ -1616,9 +1616,8 @@ Module mDataConvert
         Comparison = Math.Abs(Comparison)
         Comparitor = Math.Abs(Comparitor)
 
-        ' Only a zero Comparison skips the division. A zero Comparitor with a non-zero Comparison
-        ' throws DivideByZeroException.
-        If Comparison > 0 Then
+        ' A zero Comparitor returns 0% instead of dividing.
+        If Comparitor > 0 Then
             PercentValue = (Comparison / Comparitor) * 100
         Else
             PercentValue = 0
@@ -1627,7 +1626,7 @@ Module mDataConvert
         If FormatForDisplay Then
             Return Format(RealRound(PercentValue, DecimalPlaces), ReturnFormatString(DecimalPlaces)) & " %"
         Else
-            Return Format(RealRound(PercentValue / 256, DecimalPlaces), ReturnFormatString(DecimalPlaces))
+            Return Format(RealRound(PercentValue, DecimalPlaces), ReturnFormatString(DecimalPlaces))
         End If
     End Function
 
@@ -1689,9 +1688,9 @@ Module mDataConvert
 
 
     Friend Function fnConvertSignedHottestTemperatureValueToString(ValueToDisp1 As UInt16, ValueToDisp2 As UInt16, CommonScaleForTemperature As Double, FormatForDisplay As Boolean, DecimalPlaces As Integer) As String
-        ' The comparison is on the raw unsigned words, before sign conversion, so a word from
-        ' &H8000 up ranks above any word below it. Equal words take the second.
-        If ValueToDisp1 > ValueToDisp2 Then
+        ' The comparison is on the sign-converted readings, so a negative reading ranks below any
+        ' positive one. Equal readings take the second.
+        If fnConvertUshortToShort(ValueToDisp1) > fnConvertUshortToShort(ValueToDisp2) Then
             Return fnConvertSignedTemperatureValueToString(ValueToDisp1, CommonScaleForTemperature, FormatForDisplay, DecimalPlaces)
         Else
             Return fnConvertSignedTemperatureValueToString(ValueToDisp2, CommonScaleForTemperature, FormatForDisplay, DecimalPlaces)
@@ -2435,7 +2434,7 @@ Module mDataConvert
         Dim CapacityInKW As Integer
         CapacityInKW = fnConvertMpptModelNumberToCapacityInKW(ModelValue, BatteryVoltageValue)
         If FormatForDisplay Then
-            Return CapacityInKW.ToString & " A"
+            Return CapacityInKW.ToString & " kW"
         Else
             Return CapacityInKW.ToString
         End If
