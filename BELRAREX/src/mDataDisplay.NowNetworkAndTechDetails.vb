@@ -471,10 +471,8 @@ Partial Module mDataDisplay
             With .tbDisableBELRAREXLoginPassword
                 If DisplayControlNameForDebug = False Then
                     If InverterMemoryMapVersionNumber >= 16 Then
-                        ' The flag counts as set when either register is nonzero. For example, 1
-                        ' Or 0 gives 1. The Or of two UInt16 values always fits, so CUShort cannot
-                        ' overflow.
-                        SystemStructureDefined = CUShort(ValueArray(7) Or ValueArray(8))
+                        ' The flag counts as set when register 8 is nonzero.
+                        SystemStructureDefined = ValueArray(8)
                         .Text = mDataConvert.fnConvertFactorySettingBooleanValueToString(SystemStructureDefined)
                         .Visible = (.Text = "Enabled")
                         fclsMain.lblDisableBELRAREXLoginPassword.Visible = (.Text = "Enabled")
