@@ -271,7 +271,7 @@ Partial Module mDataDisplay
                 ElseIf HideReadingForNonL1 = True Then
                     .Text = "-"
                 Else
-                    .Text = fnConvertSignedDCPeakShuntPowerValueToString(ValueArray(21), Shunt2Name, ExpansionCardEnabled, DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2)
+                    .Text = fnConvertSignedDCPeakShuntPowerValueToString(ValueArray(21), Shunt2Name, ExpansionCardEnabled, DispDataCommonScaleForDcVolts, DispDataCommonScaleForDcCurrent, True, 2)
                 End If
             End With
 
