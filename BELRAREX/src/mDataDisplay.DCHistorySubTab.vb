@@ -349,7 +349,7 @@ Partial Module mDataDisplay
             'Shunt 2 kWh Previous acc
             With .tbShunt2kWhPreviousAcc
                 If DisplayControlNameForDebug = False Then
-                    .Text = fnConvertSignedDCShuntEnergyValueInKwhToString(ValueArray(53), Shunt2Name, ExpansionCardEnabled, DispDataCommonScaleForDcVolts, DispDataCommonScaleForDcCurrent, True, 1)
+                    .Text = fnConvertSignedDCShuntEnergyValueInKwhToString(ValueArray(52), Shunt2Name, ExpansionCardEnabled, DispDataCommonScaleForDcVolts, DispDataCommonScaleForDcCurrent, True, 1)
                 Else
                     .Text = .Name
                 End If
@@ -358,7 +358,7 @@ Partial Module mDataDisplay
             'Shunt 2 Peak Power Previous acc
             With .tbDCShunt2PeakPowerPrevious
                 If DisplayControlNameForDebug = False Then
-                    .Text = fnConvertSignedDCPeakShuntPowerValueToString(ValueArray(52), Shunt2Name, ExpansionCardEnabled, DispDataCommonScaleForDcVolts, DispDataCommonScaleForDcCurrent, True, 1)
+                    .Text = fnConvertSignedDCPeakShuntPowerValueToString(ValueArray(53), Shunt2Name, ExpansionCardEnabled, DispDataCommonScaleForDcVolts, DispDataCommonScaleForDcCurrent, True, 1)
                 Else
                     .Text = .Name
                 End If
