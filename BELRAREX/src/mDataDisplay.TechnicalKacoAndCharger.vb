@@ -299,7 +299,7 @@ Partial Module mDataDisplay
                         .tbTechDataTemperatureKaco4.Text = "Inverter Offline"
                     Else
 
-                        .tbTechDataAcPowerKaco4.Text = fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(BmsModuleAddressesToReadOriginal), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2)
+                        .tbTechDataAcPowerKaco4.Text = fnConvertSignedACPowerValueToStringAndRemoveSign(ValueArray(32), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2)
                         If StringInverterDetectedOnManagedAC = enStringInverterSupport.Fronius Then
                             .tbTechDataAcVoltsKaco4.Text = "-"
                             .tbTechDataDcVoltsKaco4.Text = "-"
