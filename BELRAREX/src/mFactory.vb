@@ -256,6 +256,7 @@ Module mFactory
             If Not InverterConfigurationSettingsVersionNumber >= 31 Then
 
                 .nudResyncDelay.Value = 60
+                .nudResyncDelay.Minimum = 60
                 .nudResyncDelay.Maximum = 60
                 .lblResyncDelayRange.Text = "[60 - 60 s]"
 
