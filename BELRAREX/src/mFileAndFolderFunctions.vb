@@ -304,6 +304,8 @@ Module mFileAndFolderFunctions
         objLink.WindowStyle = 1
         objLink.Save()
 
+        Return True
+
     End Function
 
     Public Sub CopyPerformanceViewerToMyDocuments()
@@ -317,7 +319,11 @@ Module mFileAndFolderFunctions
             Dim ExcelCheck As RegistryKey = Registry.ClassesRoot.OpenSubKey("excel.application")
 
             'do we have excel on this pc?
-            If ExcelCheck Is Nothing = True Or System.IO.File.Exists(ResourceFolderPath & "SPPRO Performance Data Viewer.xls") = False Then Exit Sub
+            If ExcelCheck Is Nothing = True Then Exit Sub
+            If System.IO.File.Exists(ResourceFolderPath & "SPPRO Performance Data Viewer.xls") = False Then
+                ExcelCheck.Close()
+                Exit Sub
+            End If
 
             'ok, there is office on the pc and the template exists too. lets see if the file exists yet
             ExcelCheck.Close()
@@ -387,7 +393,7 @@ Module mFileAndFolderFunctions
             TempStart = AddedBackslashLength
         Loop
 
-        NewFileName = Mid(FileName, TempStart)
+        NewFileName = Mid(FileName, Math.Max(CInt(TempStart), 1))
         LenFilenameOnly = Len(NewFileName)
 
         '************************* FINAL CALCULATIONS FOR NEW FILENAME
