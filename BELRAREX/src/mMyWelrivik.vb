@@ -71,6 +71,7 @@ Module mMyWelrivik
 
             Catch ex As Exception
                 MyWelrivikEntryMain = Nothing
+                IMyWelrivikEntry = Nothing
             End Try
         End Sub
 
@@ -273,10 +274,11 @@ Module mMyWelrivik
             GetMyWelrivikDllRegistryValue = ""
             Try
                 ' Fallback location for the DLL. A missing key or value yields "".
-                Dim regKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Welrivik\MyWelrivikBelraRexPlugIn")
-                If regKey IsNot Nothing Then
-                    GetMyWelrivikDllRegistryValue = regKey.GetValue("MyWelrivikDLL").ToString
-                End If
+                Using regKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Welrivik\MyWelrivikBelraRexPlugIn")
+                    If regKey IsNot Nothing Then
+                        GetMyWelrivikDllRegistryValue = regKey.GetValue("MyWelrivikDLL").ToString
+                    End If
+                End Using
 
             Catch ex As Exception
 
