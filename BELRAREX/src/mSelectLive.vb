@@ -208,7 +208,7 @@ Module mSelectLive
         Dim bytes = 0
 
         If SSLClient.Available > 0 Then
-            bytes = secureStream.Read(inBuffer, 0, SSLClient.Available)
+            bytes = secureStream.Read(inBuffer, 0, inBuffer.Length)
         End If
         ReDim Preserve inBuffer(bytes - 1)
 
@@ -228,6 +228,7 @@ Module mSelectLive
 
         WaitAWhile(100, False)
         Dim MaxWait As Date = Now.AddMilliseconds(fclsMain.MaxWaitTimeSelectLive)
+        Dim textDecoder As Decoder = Encoding.UTF8.GetDecoder()
 
         Do
             blnDone = False
@@ -240,7 +241,6 @@ Module mSelectLive
                 Exit Do
             End Try
 
-            Dim textDecoder As Decoder = Encoding.UTF8.GetDecoder()
             Dim resultChars As Char() = New Char(textDecoder.GetCharCount(inBuffer, 0, bytes) - 1) {}
             textDecoder.GetChars(inBuffer, 0, bytes, resultChars, 0)
 
@@ -248,7 +248,7 @@ Module mSelectLive
 
             ' A reply is complete when its last two characters are CR LF, for example "READY"
             ' followed by CR LF.
-            If (sb.Length > 0 AndAlso (sb(sb.Length - 2) = vbCr And sb(sb.Length - 1) = vbLf)) Then blnDone = True
+            If (sb.Length > 1 AndAlso (sb(sb.Length - 2) = vbCr And sb(sb.Length - 1) = vbLf)) Then blnDone = True
             If Now > MaxWait Then
                 Exit Do
             End If
@@ -296,6 +296,7 @@ Module mSelectLive
                 ' previous size.
                 Return
             End Try
+            If bytes = 0 Then Return
 
             Dim resultChars As Char() = New Char(textDecoder.GetCharCount(inBuffer, 0, bytes) - 1) {}
             textDecoder.GetChars(inBuffer, 0, bytes, resultChars, 0)
@@ -380,6 +381,7 @@ ProcessReceivedLines:
             blnListIncomplete = True
             GoTo NextStage
         End Try
+        If bytes = 0 Then GoTo NextStage
 
         ' This decoder is shared across reads in this method, so a UTF-8 character split between
         ' two chunks is joined correctly.
@@ -434,6 +436,7 @@ NextStage:
                 blnListIncomplete = True
                 Exit Do
             End Try
+            If bytes = 0 Then Exit Do
             Dim textDecoder As Decoder = Encoding.UTF8.GetDecoder()
             Dim resultChars As Char() = New Char(textDecoder.GetCharCount(inBuffer, 0, bytes) - 1) {}
             textDecoder.GetChars(inBuffer, 0, bytes, resultChars, 0)
@@ -451,12 +454,12 @@ NextStage:
                 NumberOfDevices = CInt(Val(Mid(receivedText, i + 8, j - i - 8)))
                 If NumberOfDevices = 0 Then Return Nothing
                 If i > 1 Then receivedText = receivedText.Remove(0, i - 1)
-                receivedText = receivedText.Remove(0, (j + 1))
+                receivedText = receivedText.Remove(0, (j + 1) - (i - 1))
             End If
 
             ' A chunk ending in CR LF is treated as a possible end of the list. The header count
             ' then decides whether it really is the end.
-            If resultChars(resultChars.Length - 2) = vbCr And resultChars(resultChars.Length - 1) = vbLf Then
+            If sb.Length > 1 AndAlso sb(sb.Length - 2) = vbCr AndAlso sb(sb.Length - 1) = vbLf Then
                 blnListIncomplete = True
             End If
 
