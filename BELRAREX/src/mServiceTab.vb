@@ -287,7 +287,7 @@ Module mServiceTab
                     .nudChargeEfficiencySS.Enabled = showL1OnlySettings()
                     .btnSetChargeEfficiencyIndex.Enabled = showL1OnlySettings()
                 Else
-                    .ToolTip1.SetToolTip(.gbSynchOverloadShutdownCountTrips, "This feature requires the SP PRO have a later firmware")
+                    .ToolTip1.SetToolTip(.gbChargeEfficiencyIndexSS, "This feature requires the SP PRO have a later firmware")
                 End If
 
                 ' Needs both memory map version 30 and comms card software 500 or later. Otherwise
@@ -974,27 +974,33 @@ Module mServiceTab
 
                 End Select
 
-                ' ConnectionWasLostWhileReading is never cleared inside the loop. Once one phase
-                ' cannot be selected, every later phase also takes this branch and is not read.
-                ' Rows that were not read keep the zeros from the New above, and they are still
-                ' written to the file for each phase in use.
+                ' Once one phase cannot be selected, the unit selected before the save is
+                ' selected again and False is returned without writing a file, so rows that were
+                ' not read are never saved as settings.
                 If ConnectionWasLostWhileReading Then
                     ChangeDestinationSPProByID(PreviousMultiPhaseBelraRexGatewayID, False)
                     TXBuffer.Open = True
+                    Return False
                 Else
-                    ' A failed download of one phase does not end the loop. TXBuffer.Open is set
-                    ' back to True and the next phase is still tried.
-                    If DownloadOneInvertersServiceSettings() <> enGetConfigResult.OK Then
+                    ' A lost connection while downloading one phase ends the save the same way.
+                    ' For any other result TXBuffer.Open is set back to True and the next phase is
+                    ' still tried.
+                    Dim DownloadResult As enGetConfigResult = DownloadOneInvertersServiceSettings()
+                    If DownloadResult <> enGetConfigResult.OK Then
                         'if connection was lost (or other problem)
                         TXBuffer.Open = True
+                        If DownloadResult = enGetConfigResult.LOST_CONNECTION Then
+                            ChangeDestinationSPProByID(PreviousMultiPhaseBelraRexGatewayID, False)
+                            Return False
+                        End If
                     End If
 
                 End If
 
             Next
 
-            ' Runs after every phase has been handled, whatever the outcome, so the unit selected
-            ' before the save is selected again.
+            ' Runs after every phase has been handled, so the unit selected before the save is
+            ' selected again.
             ChangeDestinationSPProByID(PreviousMultiPhaseBelraRexGatewayID, False)
             TXBuffer.Open = True
 
@@ -1404,6 +1410,7 @@ Module mServiceTab
                 ' IDs are written from the highest down, so L1 at ID 0 is written last. The first
                 ' failure ends the sub. The out of range flag is cleared before leaving so the
                 ' next write is not refused because of it.
+                SingleServiceSettingWriteOccurredSuccessfully = True
                 For ii As Integer = MultiPhaseListOfSerials.Length - 1 To 0 Step -1
                     Call ChangeDestinationSPProByID(ii, False)
 
@@ -1416,6 +1423,7 @@ Module mServiceTab
                         Else
                             splashConfigProgress.ReportConfigOrServiceSettingFailure(ConfigFailMessage, "The Connection has been lost")
                         End If
+                        Call ChangeDestinationSPProByID(PreviousMultiPhaseBelraRexGatewayID, False)
                         TXBuffer.Open = True
                         Exit Sub
                     End If
@@ -1453,6 +1461,7 @@ Module mServiceTab
                 ' serial is absent.
                 If Not OkToContinueWithWrite Then
                     splashConfigProgress.ReportConfigOrServiceSettingFailure(ConfigFailMessage, ConfigFailMultiPhaseReason)
+                    Call ChangeDestinationSPProByID(PreviousMultiPhaseBelraRexGatewayID, False)
                     TXBuffer.Open = True
                     Exit Sub
                 End If
@@ -1513,7 +1522,14 @@ Module mServiceTab
                     End If
 
                 Next
-                If SingleServiceSettingWriteOccurredSuccessfully Then splashConfigProgress.ReportConfigOrServiceSettingSuccess(ConfigSuccessMessage, "", 1000)
+                If SingleServiceSettingWriteOccurredSuccessfully Then
+                    splashConfigProgress.ReportConfigOrServiceSettingSuccess(ConfigSuccessMessage, "", 1000)
+                ElseIf OneOrMoreServiceSettingWasOutOfRange Then
+                    OneOrMoreServiceSettingWasOutOfRange = False
+                    splashConfigProgress.ReportConfigOrServiceSettingFailure(ConfigFailMessage, ConfigFailReason)
+                Else
+                    splashConfigProgress.ReportConfigOrServiceSettingFailure(ConfigFailMessage, "The Connection has been lost")
+                End If
 
             ElseIf ServiceSettingTarget = enServiceSettingTarget.L1_Only Then
                 ChangeDestinationSPProByID(0, False)
@@ -1566,7 +1582,7 @@ Module mServiceTab
 
         TXBuffer.Open = True
         'if required, inform the user that a restart is required
-        If RestartRequired Then
+        If RestartRequired And SingleServiceSettingWriteOccurredSuccessfully Then
             ' On Yes the inverter is reset and the dialog is closed here. On Later the dialog is
             ' closed below.
             If splashConfigProgress.AskYesNo("Setting " & Action & " succeeded", "The SP PRO must be restarted for the setting to take effect.", "Restart Now", "Later") = splashShowProgress.YesNoAnswer.Yes Then
