@@ -33,6 +33,7 @@ Module mSite
     ''' </summary>
     Friend SiteSettingHasChanged As Boolean = False
     Friend SiteSettingSilentSave As Boolean = True
+    Private SiteSaveFailed As Boolean = False
 #End Region
 
 #Region "Enable Disable the Site Option Menus"
@@ -888,7 +889,7 @@ Module mSite
 
         Dim NewSessionName As String = ""
         Dim Result As DialogResult
-        Dim SaveSiteAsWindow As diaSaveSiteAs
+        Dim SaveSiteAsWindow As diaSaveSiteAs = Nothing
         Dim NewSiteFolder As String
 
         Try
@@ -921,6 +922,7 @@ Module mSite
             If CurrentSiteFileNameAndLoc <> "" And ForceSaveAsFunctionality = False Then        'Site HAS already been saved, normal save as it has already been saved
                 NewSessionName = CurrentSiteFileNameAndLoc
                 SaveSiteToFile(NewSessionName)
+                If SiteSaveFailed Then Return False
 #End Region
 
 #Region "The site has been saved or we are pushing save as, either way run save as, save with new name, put in the auto load registry"
@@ -968,10 +970,12 @@ Module mSite
                     End If
 
                     SaveSiteAsWindow.Dispose()
-                    ' SaveSiteToFile catches its own exceptions and returns nothing, so True here
-                    ' means a save was attempted.
+                    ' SaveSiteToFile catches its own exceptions and flags a failed save, so True
+                    ' here means the save completed.
                     SaveSiteToFile(NewSessionName)
+                    If SiteSaveFailed Then Return False
                 Else
+                    SaveSiteAsWindow.Dispose()
                     Return False
                 End If
 #End Region
@@ -983,6 +987,7 @@ Module mSite
             If RAndDModeEnabled Or DebugForEmbeddedPC Then
                 MsgBox("failed - fnSaveSiteOrSaveSiteAs")
             End If
+            If SaveSiteAsWindow IsNot Nothing Then SaveSiteAsWindow.Dispose()
             Return False
         End Try
 
@@ -996,6 +1001,7 @@ Module mSite
         Dim SiteSettings(,) As String                                        'Easiest way to save CSV files as a text file in vb.net
         Dim EncryptPasswordSelectLiveFile As mEncryption.TextEncrypter
 
+        SiteSaveFailed = False
         Try 'To save the site to a file
 
 #Region "Manage Image Files & Write Image Pris to Site Settings Array"
@@ -1145,6 +1151,7 @@ Module mSite
             ' old values.
             If Not subCreateAndWriteToCSVFile(FilenameAndLocToSaveTo, SiteSettings) Then
                 MessageBox.Show("The site could not be saved to " & FilenameAndLocToSaveTo, "BELRAREX", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                SiteSaveFailed = True
                 Exit Sub
             End If
 
@@ -1186,6 +1193,7 @@ Module mSite
             If RAndDModeEnabled Or DebugForEmbeddedPC Then
                 MsgBox("failed - subLoadSiteToFile")
             End If
+            SiteSaveFailed = True
 
         End Try
 
