@@ -97,9 +97,9 @@ Public NotInheritable Class splashShowProgress
 
         If File.Exists(ViewerSpreadsheetAsResourceFilePathName) Then
             Try
-                ' File.Copy does not overwrite. If the spreadsheet is already in the download
-                ' folder, the copy throws and the message box shows instead of the viewer opening.
-                File.Copy(ViewerSpreadsheetAsResourceFilePathName, ViewerSpreadsheetFilePathName)
+                ' File.Copy overwrites any spreadsheet already in the download folder. If the copy
+                ' throws, the message box shows instead of the viewer opening.
+                File.Copy(ViewerSpreadsheetAsResourceFilePathName, ViewerSpreadsheetFilePathName, True)
                 Process.Start(ViewerSpreadsheetFilePathName)
             Catch
                 MsgBox("Could not copy file. It might be in use.")
@@ -1107,9 +1107,9 @@ Public NotInheritable Class splashShowProgress
 
         ResumeLayout()
 
-        ' This wait has no timeout and does not check visibility or the connection. Only a flag
-        ' ends it.
-        Do While (Not CancelButtonWasPushed And Not OkButtonWasPushed)
+        ' This wait has no timeout and does not check the connection. Only a flag, or the form
+        ' being hidden or closed, ends it.
+        Do While (Not CancelButtonWasPushed And Not OkButtonWasPushed) And Me.Visible
             Threading.Thread.Sleep(50)
             Application.DoEvents()
         Loop
@@ -1155,7 +1155,7 @@ Public NotInheritable Class splashShowProgress
         lblSmallText.Text = SmallLabelText
         ResumeLayout()
 
-        Do While (Not CancelButtonWasPushed And Not OkButtonWasPushed)
+        Do While (Not CancelButtonWasPushed And Not OkButtonWasPushed) And Me.Visible
             Threading.Thread.Sleep(50)
             Application.DoEvents()
         Loop
