@@ -45,6 +45,18 @@ Public Class CommsTests
         Assert.EndsWith(" V", Main.tbBatteryVolts.Text)
     End Sub
 
+    ''' <summary>The heat sink box shows the hotter of its two sensors, also when the other reads below zero.</summary>
+    <Fact>
+    Public Sub TechnicalTabShowsTheHotterHeatsinkSensor()
+        Unit.SetWord(m_MoreAddressingInfo.AddStartOfTechnicalDataDisplayData + 34UI, &HFF00US)
+        Unit.SetWord(m_MoreAddressingInfo.AddStartOfTechnicalDataDisplayData + 35UI, &H100US)
+        MainWindow.Connect()
+        Main.MainTabControl.SelectedTab = Main.tabDataView
+        Main.DataViewTabControl.SelectedTab = Main.tabTechnicalData
+        Dim Hotter As String = mDataConvert.fnConvertSignedTemperatureValueToString(&H100US, mGLOBALS.DispDataCommonScaleForTemperature, True, 0)
+        Assert.True(MainWindow.PumpUntil(Function() Main.tbHeatsinkTemperature.Text = Hotter), Hotter & " / " & Main.tbHeatsinkTemperature.Text)
+    End Sub
+
     <Fact>
     Public Sub QuickViewLightsTheLedsAndPressesButtons()
         MainWindow.Connect()

@@ -25,6 +25,7 @@ Public Class SiteConfigFileTests
         Main.tbAddress.Text = "1 Creek Road"
         Main.cbConnectionType.Text = "Network"
         Main.tbSelectLivePassword.Text = "s3cret"
+        Main.tbSystemIntegrator.Text = """Best"" Solar"
         Dim SiteFile As String = Path.Combine(Folder, "Farm", "Farm.SPLS")
         mSite.SaveSiteToFile(SiteFile)
         Assert.True(File.Exists(SiteFile), "site file")
@@ -37,7 +38,30 @@ Public Class SiteConfigFileTests
         Assert.Equal("1 Creek Road", Main.tbAddress.Text)
         Assert.Equal("Network", Main.cbConnectionType.Text)
         Assert.Equal("s3cret", Main.tbSelectLivePassword.Text)
+        Assert.Equal("""Best"" Solar", Main.tbSystemIntegrator.Text)
         Assert.Equal(SiteFile, Main.mruManager.fnGetFileNameAndPathFromRegistry("&0: Farm"))
+
+        ' The same file with its lines ending in LF alone, as another editor may leave it.
+        File.WriteAllText(SiteFile, File.ReadAllText(SiteFile).Replace(vbCrLf, vbLf))
+        mSite.LoadDefaultSite()
+        MainWindow.AnswerDialogs("OK")
+        Assert.True(mSite.LoadUserDefinedSite(SiteFile), "load with LF")
+        Assert.Empty(MainWindow.DialogsSeen)
+        MainWindow.AnswerDialogs()
+        Assert.Equal("1 Creek Road", Main.tbAddress.Text)
+    End Sub
+
+    ''' <summary>A site file that cannot be written (here a folder stands in its place) is not taken as saved.</summary>
+    <Fact>
+    Public Sub SiteThatCannotBeWrittenIsNotTakenAsSaved()
+        mSite.LoadDefaultSite()
+        Main.tbSiteName.Text = "Farm"
+        mSite.CurrentSiteFileNameAndLoc = Path.Combine(Folder, "Farm", "Farm.SPLS")
+        Directory.CreateDirectory(mSite.CurrentSiteFileNameAndLoc)
+        MainWindow.AnswerDialogs("OK")
+        Assert.False(mSite.fnSaveSiteOrSaveSiteAs(False))
+        MainWindow.AnswerDialogs()
+        mSite.LoadDefaultSite()
     End Sub
 
     <Fact>
