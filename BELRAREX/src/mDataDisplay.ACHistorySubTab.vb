@@ -233,10 +233,8 @@ Partial Module mDataDisplay
             With .tbACInputKWHYearAcc
                 'KWH
                 If displaycontrolnamefordebug = False Then
-                    ' The constant BmsModuleAddressesToReadOriginal equals 32, so this reads words
-                    ' 32 and 33 as the AC input year total. Changing that constant for any other
-                    ' use moves this field to different words.
-                    .Text = fnConvert32BitUnSignedACEnergyValueInkWhToString(ValueArray(BmsModuleAddressesToReadOriginal), ValueArray(33), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 0)
+                    ' Words 32 and 33 hold the AC input year total.
+                    .Text = fnConvert32BitUnSignedACEnergyValueInkWhToString(ValueArray(32), ValueArray(33), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 0)
                 Else
                     .Text = .Name
                 End If

@@ -336,9 +336,8 @@ Partial Module mDataDisplay
             Else
                 .picBmsStatus5.Image = Nothing
             End If
-            ' This mask relies on BmsModuleAddressesToReadOriginal being 32, which is bit 5,
-            ' module 6. Changing the constant moves which bit lights triangle 6.
-            If (BitwiseList And BmsModuleAddressesToReadOriginal) <> 0 Then
+            ' Bit 5 (32) is module 6.
+            If (BitwiseList And 32) <> 0 Then
                 .picBmsStatus6.Image = DirectCast(bmpWarning16, Image)
             Else
                 .picBmsStatus6.Image = Nothing

@@ -752,13 +752,11 @@ Partial Module mDataDisplay
                             .BackColor = Colour_DisplayTextBackNormal
                         Else
                             If ValueArray(33) > 0 Then
-                                ' BmsModuleAddressesToReadOriginal is 32, so this reads word 32 of
-                                ' ValueArray as the local export-on-demand target. Changing that
-                                ' constant for any other use moves this reading too.
-                                .Text = fnConvertSignedACPowerValueToString(ValueArray(BmsModuleAddressesToReadOriginal), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2, True) & " Recovering"
+                                ' Word 32 is the local export-on-demand target.
+                                .Text = fnConvertSignedACPowerValueToString(ValueArray(32), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2, True) & " Recovering"
                                 .BackColor = Colour_DisplayTextBackWarning
                             Else
-                                .Text = fnConvertSignedACPowerValueToString(ValueArray(BmsModuleAddressesToReadOriginal), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2, True)
+                                .Text = fnConvertSignedACPowerValueToString(ValueArray(32), DispDataCommonScaleForAcVolts, DispDataCommonScaleForAcCurrent, True, 2, True)
                                 .BackColor = Colour_DisplayTextBackNormal
                             End If
                         End If

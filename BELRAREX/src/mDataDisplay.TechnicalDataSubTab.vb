@@ -971,10 +971,8 @@ Partial Module mDataDisplay
         'Build Time
         With fclsMain.tbBuildTime
             If displaycontrolnamefordebug = False Then
-                ' The index is the constant BmsModuleAddressesToReadOriginal, so this reads
-                ' element 32 as the build time. Any change to that constant also changes which
-                ' register is shown here.
-                .Text = fnConvertTimeThatWasStoredInBCDToString(ValueArray(BmsModuleAddressesToReadOriginal))
+                ' Element 32 holds the build time.
+                .Text = fnConvertTimeThatWasStoredInBCDToString(ValueArray(32))
             Else
                 .Text = .Name
             End If
