@@ -184,7 +184,6 @@ Partial Module mDataDisplay
         Dim lblTechDataKacoModel4_Text As String
         Dim lblTechDataKacoModel5_Text As String
         Dim InverterIsPresent As Boolean
-        Dim SystemStructureDefined As UInt16
 
         With fclsMain
             .ShowOrHideKacoDataviewGroupBoxes(DisplayControlNameForDebug)
@@ -471,9 +470,7 @@ Partial Module mDataDisplay
             With .tbDisableBELRAREXLoginPassword
                 If DisplayControlNameForDebug = False Then
                     If InverterMemoryMapVersionNumber >= 16 Then
-                        ' The flag counts as set when register 8 is nonzero.
-                        SystemStructureDefined = ValueArray(8)
-                        .Text = mDataConvert.fnConvertFactorySettingBooleanValueToString(SystemStructureDefined)
+                        .Text = mDataConvert.fnConvertFactorySettingBooleanValueToString(ValueArray(8))
                         .Visible = (.Text = "Enabled")
                         fclsMain.lblDisableBELRAREXLoginPassword.Visible = (.Text = "Enabled")
                     Else
