@@ -34,7 +34,7 @@ Public Class Client
                 Do While x < Length
                     Try
                         x += _TCPClient.Client.Send(Message, Offset + x, Length - x, SocketFlags.None)
-                    Catch sex As SocketException When sex.SocketErrorCode = SocketError.WouldBlock
+                    Catch ex As SocketException When ex.SocketErrorCode = SocketError.WouldBlock
                         _TCPClient.Client.Poll(-1, SelectMode.SelectWrite)
                     End Try
                 Loop
