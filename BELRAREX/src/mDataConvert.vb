@@ -1176,8 +1176,7 @@ Module mDataConvert
         End If
         ' The magnitude is taken before smoothing, so both modes return a non-negative value.
         ConvertResult = CType(Math.Abs(kWValue * ScaleValueForDigit), Decimal)
-        ' Smoothing: new = last + (reading − last) / T. It applies only when TimeConstantValue
-        ' > 0.
+        ' Smoothing: new = last + (reading − last) / T, only when TimeConstantValue > 0.
         If TimeConstantValue > 0 Then ConvertResult = CType(Val(LastReading) + (ConvertResult - Val(LastReading)) / TimeConstantValue, Decimal)
 
         If FormatForDisplay Then
