@@ -79,7 +79,6 @@ Module mCSVFileInteraction
         Param_CurrentIndexOfSource = 0
         Dim Param_CurrentIndexOf1DimArray As Int64 = 0
         Dim ConstuctorVariable As String = ""
-        Dim FileStringVariable As Boolean = True
         Dim CurrentLineInArray As Int64 = 0
 
         'open the file or deal with any other errors
@@ -124,10 +123,6 @@ Module mCSVFileInteraction
                     AssignableArray = fnReDim2DArray(AssignableArray, MaximumLength1DimOfReturnedArray, CurrentLineInArray)
                     AssignableArray(CInt(Param_CurrentIndexOfSource), CInt(CurrentLineInArray)) = fnFromCSVFriendly(ConstuctorVariable)
                     CurrentLineInArray += 1
-                    FileStringVariable = False
-                Else
-                    CurrentLineInArray = CurrentLineInArray
-                    FileStringVariable = True
                 End If
                 Param_CurrentIndexOfSource = 0
                 ConstuctorVariable = ""
