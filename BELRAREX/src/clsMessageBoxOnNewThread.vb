@@ -11,18 +11,8 @@ Public Class clsMessageBoxOnNewThread
         textToBeDisplayedInMessageBox = TextToDisp
 
         ' A new Thread is foreground by default, so the process stays up until the box is closed.
-        Dim newThread As Threading.Thread
-
-        Select Case MessageBoxIcon
-            Case MessageBoxIcon.Information
-                newThread = New Threading.Thread(Sub() MessageBox.Show(TextToDisp, "BELRAREX", MessageBoxButtons.OK, MessageBoxIcon.Information))
-            Case MessageBoxIcon.Warning
-                ' Warning and Exclamation share one enum value, so the default Exclamation also
-                ' takes this branch. Only other icons such as Error reach Else.
-                newThread = New Threading.Thread(Sub() MessageBox.Show(TextToDisp, "BELRAREX", MessageBoxButtons.OK, MessageBoxIcon.Warning))
-            Case Else
-                newThread = New Threading.Thread(Sub() MessageBox.Show(TextToDisp, "BELRAREX", MessageBoxButtons.OK, MessageBoxIcon))
-        End Select
+        ' The box shows the icon asked for.
+        Dim newThread As New Threading.Thread(Sub() MessageBox.Show(TextToDisp, "BELRAREX", MessageBoxButtons.OK, MessageBoxIcon))
 
         ' Start the new thread
         newThread.Start()
