@@ -378,6 +378,13 @@ Friend Module mRawDataDownload
                     End If
                 End If
 
+                ' A unit that could not be switched to is not read, so no other unit's data is
+                ' filed under its name.
+                If DownloadSuccessFul = False Then
+                    Splash.ReportRawDataDownloadFailure("Download failed", "Could not switch to SP PRO " & SplashNameSuffix)
+                    Exit For
+                End If
+
                 ' Cleared before each unit so that records of one unit never reach the files of
                 ' the next.
                 ReInitialiseRawDataDownloadSystem()

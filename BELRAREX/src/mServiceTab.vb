@@ -1412,9 +1412,9 @@ Module mServiceTab
                 ' next write is not refused because of it.
                 SingleServiceSettingWriteOccurredSuccessfully = True
                 For ii As Integer = MultiPhaseListOfSerials.Length - 1 To 0 Step -1
-                    Call ChangeDestinationSPProByID(ii, False)
-
-                    If Not SetSingleServiceSetting(Action, AdddressToWriteValueTo, ValueToWriteToInverter) Then
+                    ' A unit that cannot be switched to fails like a lost write, instead of the
+                    ' previous unit being written again in its place.
+                    If Not ChangeDestinationSPProByID(ii, False) OrElse Not SetSingleServiceSetting(Action, AdddressToWriteValueTo, ValueToWriteToInverter) Then
 
                         'if an individual service setting attempted to set a value that was out of range, then display a specific message
                         If OneOrMoreServiceSettingWasOutOfRange Then

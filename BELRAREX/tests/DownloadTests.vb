@@ -30,6 +30,9 @@ Public Class DownloadTests
         Next
         If mGLOBALS.ConnectionStatus <> mGLOBALS.enConnectionStatus.Disconnected Then Main.subDisConnect(True, False)
         Unit.Stop()
+        mMultiPhase.CurrentMultiPhaseSiteStructure = 0
+        mGLOBALS.ActualSP_PROMultiPhaseStructure = 0
+        mMultiPhase.UpdateWhichPhasesAreInUse(0)
         Main.cbConnectionType.Text = "Serial"
         mSite.CurrentSiteFileNameAndLoc = SiteBefore
         Directory.Delete(Folder, True)
@@ -89,6 +92,25 @@ Public Class DownloadTests
         Assert.Equal(Now.Date.AddDays(-2).ToString("dd/MM/yyyy") & " - 12:00:00", Events(1, 1))
         Assert.Equal(1 + 2, Rows("DailySummaryData").GetLength(0))
         Assert.Empty(Directory.GetFiles(Folder, "Farm_DetailedData_*", SearchOption.AllDirectories))
+    End Sub
+
+    ''' <summary>
+    ''' A three-phase system whose L2 unit was swapped since the scan: L1 is filed, then the
+    ''' download stops at L2 and says so, and files nothing under L2.
+    ''' </summary>
+    <Fact>
+    Public Sub DownloadStopsAtAPhaseWhoseUnitCannotBeReached()
+        Unit.SetUnits(3)
+        Unit.SetUnitWord(0, DefaultSettingsTemplate.AddAdvancedMultiPhaseStructure, 3)
+        Unit.SetUnitWord(1, DefaultSettingsTemplate.AddAdvancedMultiPhasePhase, mMultiPhase.enMultiPhase.SystemManagerL2)
+        Unit.SetUnitWord(2, DefaultSettingsTemplate.AddAdvancedMultiPhasePhase, mMultiPhase.enMultiPhase.SystemManagerL3)
+        MainWindow.Connect()
+        Unit.SetUnitWord(1, &HA05EUI, 0)
+        mRawDataDownload.subDownloadRawDataOfType(Main, mRawDataDownload.enDownloadType.Events, Now.Date.AddDays(-30), Now, mRawDataDownload.enDownloadPhase.All, False)
+
+        Assert.Single(Directory.GetFiles(Folder, "Farm_L1_EventData_*", SearchOption.AllDirectories))
+        Assert.Empty(Directory.GetFiles(Folder, "Farm_L2_*", SearchOption.AllDirectories))
+        Assert.Equal("Download failed", Application.OpenForms.OfType(Of splashShowProgress).Single.lblHeadingText.Text)
     End Sub
 
     <Fact>
