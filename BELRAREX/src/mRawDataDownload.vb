@@ -1624,7 +1624,7 @@ Friend Module mRawDataDownload
         'Copy the logged data into the output
         For Row = 0 To LoggedDataRecords.Length - 1
             For Column = 0 To LoggedDataRecords(0).LogDataAsStringArray.Length - 1
-                OutputArray(Row + 1, Column) = LoggedDataRecords(Row).LogDataAsStringArray(Column)
+                OutputArray(Row + DataTemplateArray.GetLength(0), Column) = LoggedDataRecords(Row).LogDataAsStringArray(Column)
             Next
         Next
 
