@@ -499,19 +499,23 @@ Partial Public Class fclsFirmwareUpdate
             Else
 
                 Dim CurrentMinimumStringInverter As UShort = CurrentStringInverterSupport
-                Dim BinaryMinimumStringInverter As UShort = BinaryAsUShorts(7)
+                Dim BinaryMinimumStringInverter As UShort = If(BinaryAsUShorts Is Nothing, CurrentStringInverterSupport, BinaryAsUShorts(7))
                 Dim StringInverterSelectedInConfig As UShort = fnConvertStringInverterConfigToStringInverterSupportRequired(CurrentStringInverterInConfig)
 
 
-                Dim SPPROVersion As UShort = BinaryAsUShorts(2)
+                ' With only a Comms Card image loaded, the SP PRO keeps the version it runs.
+                Dim SPPROVersion As UShort = If(BinaryAsUShorts Is Nothing, CurrentVersionNumber, BinaryAsUShorts(2))
                 Dim CommsVersion As UShort = 0
 
                 Dim CurrentStringInverterSupportOK As Boolean = (CurrentMinimumStringInverter And StringInverterSelectedInConfig) = StringInverterSelectedInConfig
 
-                ' The stored version is firmware already loaded and waiting for a restart. If the
-                ' user picked exactly that version, nothing new is sent and only a restart is
-                ' needed. For example, stored 1500 and selected 1500 gives a pending restart.
-                If (SelectHistoricalBinaries_UserSelected Or SelectUnifiedBinary_UserSelected) And CurrentStoredVersionNumber = SPPROVersion Then
+                If BinaryAsUShorts Is Nothing Then
+                    'if no SP PRO firmware is loaded, then this is not applicable
+                    SPPROVersionSameAsPrevious = True
+                ElseIf (SelectHistoricalBinaries_UserSelected Or SelectUnifiedBinary_UserSelected) And CurrentStoredVersionNumber = SPPROVersion Then
+                    ' The stored version is firmware already loaded and waiting for a restart. If
+                    ' the user picked exactly that version, nothing new is sent and only a restart
+                    ' is needed. For example, stored 1500 and selected 1500 gives a pending restart.
                     SPPROVersionSameAsPrevious = True
                     SPPROWillBeUpdatedAfterPriorRestart = True
                     MustWaitToInstallFirmwareForSPPRO = True
