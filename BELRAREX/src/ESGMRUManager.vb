@@ -225,7 +225,7 @@ Public Class ESGMRUManager
 		Try
 			' Only one character is read, so only positions 0 to 9 can be looked up. A non-digit
 			' there throws and "" is returned.
-			FileNumber = Convert.ToInt16(Mid(FileMenuText, 2, 1)) 'keyHasOnlyOneDigit - 2nd char of menu text
+			FileNumber = Convert.ToInt16(Mid(FileMenuText, 1, 1)) 'keyHasOnlyOneDigit - 1st char of menu text
 
 			'open registry key
 			regKey = Registry.CurrentUser.OpenSubKey(Me.SubKeyName, False)
